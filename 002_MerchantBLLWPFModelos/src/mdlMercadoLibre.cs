@@ -620,10 +620,10 @@ namespace MerchantBLLWPF.Modelos
 
                 for (int i = 0; i < images.Count; i++)
                 {
-                    images[i].Crop((int)CmADPI(21.59), i < images.Count - 1 ? (int)CmADPI(13.5) : (int)CmADPI(16));
+                    images[i].Crop((uint)CmADPI(21.59), i < images.Count - 1 ? (uint)CmADPI(13.5) : (uint)CmADPI(16));
                     // Resets the page geometry left by Crop so the written PDF pages do not carry
                     // the old offset.
-                    images[i].RePage();
+                    images[i].ResetPage();
                 }
 
                 string dest = @"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf";

@@ -126,12 +126,12 @@ Module ModelStock
                                                comments,
                                                source_location_id,
                                                destination_location_id,
-                                               Optional c1 As Object = "0.00",
-                                               Optional c2 As Object = "0.00",
-                                               Optional c3 As Object = "0.00",
-                                               Optional c4 As Object = "0.00",
-                                               Optional c5 As Object = "0.00",
-                                               Optional c6 As Object = "0.00") _
+                                               Optional c1 = "0.00",
+                                               Optional c2 = "0.00",
+                                               Optional c3 = "0.00",
+                                               Optional c4 = "0.00",
+                                               Optional c5 = "0.00",
+                                               Optional c6 = "0.00") _
                                                As Boolean
 
 
@@ -410,12 +410,12 @@ Module ModelStock
 
     Public Function _AddStockMove(user_id, product_id, source_location_id, destination_location_id,
                                         status_id, move_type_id, source, quantity, comments,
-                                         Optional c1 As Object = "0.00",
-                                               Optional c2 As Object = "0.00",
-                                               Optional c3 As Object = "0.00",
-                                               Optional c4 As Object = "0.00",
-                                               Optional c5 As Object = "0.00",
-                                               Optional c6 As Object = "0.00") As Boolean
+                                         Optional c1 = "0.00",
+                                               Optional c2 = "0.00",
+                                               Optional c3 = "0.00",
+                                               Optional c4 = "0.00",
+                                               Optional c5 = "0.00",
+                                               Optional c6 = "0.00") As Boolean
         Dim cmd As New MySqlCommand
         Dim cmdBal As New MySqlCommand
 
