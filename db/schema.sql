@@ -27,3 +27,235 @@ CREATE TABLE m_configuration (
   name VARCHAR(100) NOT NULL UNIQUE,
   value TEXT
 );
+
+CREATE TABLE supplier (
+  supplier_id INT AUTO_INCREMENT PRIMARY KEY,
+  supplier_name VARCHAR(150) NOT NULL,
+  active TINYINT NOT NULL DEFAULT 1
+);
+
+CREATE TABLE customer (
+  customer_id INT AUTO_INCREMENT PRIMARY KEY,
+  customer_name VARCHAR(150) NOT NULL
+);
+
+CREATE TABLE channel (
+  channel_id INT AUTO_INCREMENT PRIMARY KEY,
+  channel_name VARCHAR(100) NOT NULL
+);
+
+CREATE TABLE carrier (
+  carrier_id INT AUTO_INCREMENT PRIMARY KEY,
+  carrier_name VARCHAR(100) NOT NULL,
+  active TINYINT NOT NULL DEFAULT 1
+);
+
+CREATE TABLE warehouse (
+  warehouse_id INT AUTO_INCREMENT PRIMARY KEY,
+  warehouse_name VARCHAR(100) NOT NULL,
+  reference VARCHAR(100) NOT NULL,
+  warehouse_type_id INT NOT NULL DEFAULT 1,
+  active TINYINT NOT NULL DEFAULT 1
+);
+
+CREATE TABLE location (
+  location_id INT AUTO_INCREMENT PRIMARY KEY,
+  warehouse_id INT NOT NULL,
+  location_name VARCHAR(100) NOT NULL,
+  location_type_id INT NOT NULL DEFAULT 1,
+  barcode VARCHAR(100),
+  active TINYINT NOT NULL DEFAULT 1
+);
+
+CREATE TABLE product (
+  product_id INT AUTO_INCREMENT PRIMARY KEY,
+  seller_sku VARCHAR(100),
+  reference VARCHAR(100),
+  product_name VARCHAR(255),
+  supplier_id INT,
+  codebar VARCHAR(100),
+  cost DECIMAL(12,2) NOT NULL DEFAULT 0,
+  cost_tax_inc DECIMAL(12,2) NOT NULL DEFAULT 0,
+  cost_tax_exc DECIMAL(12,2) NOT NULL DEFAULT 0,
+  is_kit TINYINT NOT NULL DEFAULT 0,
+  package_quantity INT NOT NULL DEFAULT 0,
+  weight DECIMAL(10,2) NOT NULL DEFAULT 0,
+  height DECIMAL(10,2) NOT NULL DEFAULT 0,
+  width DECIMAL(10,2) NOT NULL DEFAULT 0,
+  length DECIMAL(10,2) NOT NULL DEFAULT 0
+);
+
+CREATE TABLE product_location (
+  product_location_id INT AUTO_INCREMENT PRIMARY KEY,
+  product_id INT NOT NULL,
+  location_id INT NOT NULL,
+  quantity INT NOT NULL DEFAULT 0
+);
+
+CREATE TABLE sale_order_status (
+  sale_order_status_id INT PRIMARY KEY,
+  status_name VARCHAR(100) NOT NULL
+);
+
+CREATE TABLE sale_order_type (
+  sale_order_type_id INT PRIMARY KEY,
+  order_sale_name VARCHAR(100) NOT NULL
+);
+
+CREATE TABLE sale_mkp_status (
+  sale_mkp_status_id INT AUTO_INCREMENT PRIMARY KEY,
+  status_name VARCHAR(100) NOT NULL
+);
+
+CREATE TABLE merchant_action (
+  action_id INT AUTO_INCREMENT PRIMARY KEY,
+  action_name VARCHAR(100) NOT NULL,
+  action_form VARCHAR(100) NOT NULL,
+  action_active TINYINT NOT NULL DEFAULT 1,
+  action_order INT NOT NULL DEFAULT 0
+);
+
+CREATE TABLE sale_order_header (
+  sale_order_id INT AUTO_INCREMENT PRIMARY KEY,
+  customer_id INT,
+  user_id INT,
+  channel_id INT,
+  sale_order_type_id INT NOT NULL DEFAULT 1,
+  sale_order_status_id INT NOT NULL DEFAULT 1,
+  carrier_id INT,
+  warehouse_id INT,
+  count_items INT NOT NULL DEFAULT 1,
+  reference_order_number VARCHAR(100),
+  shipping_status VARCHAR(50),
+  shipping_substatus VARCHAR(50),
+  carrier_shipping_status VARCHAR(255),
+  multiguia_flag TINYINT NOT NULL DEFAULT 0,
+  tracking_number VARCHAR(100),
+  shipping_recipient VARCHAR(150),
+  shipping_state VARCHAR(100),
+  shipping_neighborhood VARCHAR(150),
+  shipping_address1 VARCHAR(255),
+  shipping_address2 VARCHAR(255),
+  shipping_city VARCHAR(100),
+  shipping_phone VARCHAR(50),
+  shipping_zipcode VARCHAR(20),
+  shipping_id_number VARCHAR(100),
+  comments TEXT,
+  mediation_status VARCHAR(50),
+  location_id_kit VARCHAR(100),
+  shipment_provider VARCHAR(100),
+  pack_id VARCHAR(100),
+  carrier_date_tracking DATETIME,
+  date_add DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
+);
+
+CREATE TABLE sale_order_detail (
+  sale_order_detail_id INT AUTO_INCREMENT PRIMARY KEY,
+  sale_order_id INT NOT NULL,
+  product_id INT NOT NULL,
+  quantity INT NOT NULL DEFAULT 1,
+  flag VARCHAR(50),
+  unit_price_tax_inc DECIMAL(12,2) NOT NULL DEFAULT 0,
+  sale_order_status_id INT NOT NULL DEFAULT 1,
+  product_avg_cost DECIMAL(12,2) NOT NULL DEFAULT 0,
+  combination VARCHAR(255),
+  date_add DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
+);
+
+CREATE TABLE sale_order_tracking (
+  sale_order_tracking_id INT AUTO_INCREMENT PRIMARY KEY,
+  sale_order_id INT NOT NULL,
+  sale_order_detail_id INT,
+  sale_order_status_id INT NOT NULL,
+  date_created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
+);
+
+CREATE TABLE sale_order_warranty (
+  sale_order_warranty_id INT AUTO_INCREMENT PRIMARY KEY,
+  sale_order_id INT NOT NULL,
+  tracking_number VARCHAR(100),
+  date_created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
+);
+
+CREATE TABLE shipping_label_info (
+  shipping_label_info_id INT AUTO_INCREMENT PRIMARY KEY,
+  sale_order_id INT NOT NULL,
+  tracking_number VARCHAR(100),
+  carrier_name VARCHAR(100),
+  date_created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
+);
+
+CREATE TABLE purchase_order_status (
+  purchase_order_status_id INT PRIMARY KEY,
+  status_name VARCHAR(100) NOT NULL
+);
+
+CREATE TABLE purchase_order_detail (
+  purchase_order_detail_id INT AUTO_INCREMENT PRIMARY KEY,
+  purchase_order_id INT NOT NULL,
+  product_id INT NOT NULL,
+  purchase_order_status_id INT NOT NULL DEFAULT 1
+);
+
+CREATE TABLE sale_order_refunds (
+  sale_order_refund_id INT AUTO_INCREMENT PRIMARY KEY,
+  sale_order_id INT NOT NULL,
+  payment_id VARCHAR(10),
+  TipoDevolucion VARCHAR(10),
+  Total DECIMAL(12,2) NOT NULL DEFAULT 0,
+  CantidadDevolver DECIMAL(12,2) NOT NULL DEFAULT 0,
+  Observacion TEXT,
+  Factura VARCHAR(50),
+  FechaSolicitudDevolucion DATETIME,
+  FechaEntradaAlmacen DATETIME,
+  NombreCliente VARCHAR(150),
+  RutCiente VARCHAR(50),
+  TipoCuenta VARCHAR(10),
+  CLABE VARCHAR(150),
+  bank_id VARCHAR(10),
+  user_created INT,
+  status_refund INT
+);
+
+CREATE TABLE return_manifest (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  batch VARCHAR(50) NOT NULL,
+  carrier_id INT NOT NULL,
+  warehouse_id INT NOT NULL,
+  user_id INT NOT NULL,
+  date_created DATETIME,
+  date_sync DATETIME,
+  trackingnumber_return VARCHAR(100) NOT NULL,
+  id_return INT
+);
+
+CREATE TABLE tblResults (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  channel_name VARCHAR(100),
+  meli_oid VARCHAR(100),
+  sale_order_id INT,
+  product VARCHAR(100),
+  result VARCHAR(50),
+  date_created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
+);
+
+CREATE VIEW v_getSaleOrderHeaderList AS
+SELECT soh.sale_order_id, soh.customer_id, c.customer_name, soh.sale_order_type_id, sot.order_sale_name,
+       soh.sale_order_status_id, sos.status_name, soh.date_add
+FROM sale_order_header soh
+  LEFT JOIN customer c ON c.customer_id = soh.customer_id
+  LEFT JOIN sale_order_type sot ON sot.sale_order_type_id = soh.sale_order_type_id
+  LEFT JOIN sale_order_status sos ON sos.sale_order_status_id = soh.sale_order_status_id;
+
+CREATE VIEW mu_v_locationinfo AS
+SELECT l.location_id, l.location_name, l.location_type_id, l.barcode,
+       w.warehouse_id, w.warehouse_name, w.reference, w.warehouse_type_id
+FROM location l
+  JOIN warehouse w ON w.warehouse_id = l.warehouse_id;
+
+CREATE VIEW mu_v_product_to_location AS
+SELECT pl.product_id, pl.location_id, pl.quantity, l.location_name, l.location_type_id, l.barcode,
+       w.warehouse_id, w.warehouse_name, w.reference, w.warehouse_type_id
+FROM product_location pl
+  JOIN location l ON l.location_id = pl.location_id
+  JOIN warehouse w ON w.warehouse_id = l.warehouse_id;

@@ -2452,8 +2452,8 @@ Module ModelBsale_Fact
                 Dim dt_consulta_envio As DataTable = _GetDataTable(sql_consultaEnvio)
 
                 If dt_consulta_envio IsNot Nothing AndAlso dt_consulta_envio.Rows.Count > 0 Then
-                    Dim shipping_cost As Double = If(IsDBNull(dt_consulta_envio(0)("shipping_cost")), 0, Convert.ToDouble(dt_consulta_envio(0)("shipping_cost")))
-                    Dim shipping_amount As Double = If(IsDBNull(dt_consulta_envio(0)("shipping_amount")), 0, Convert.ToDouble(dt_consulta_envio(0)("shipping_amount")))
+                    Dim shipping_cost As Double = If(IsDBNull(dt_consulta_envio.Rows(0)("shipping_cost")), 0, Convert.ToDouble(dt_consulta_envio.Rows(0)("shipping_cost")))
+                    Dim shipping_amount As Double = If(IsDBNull(dt_consulta_envio.Rows(0)("shipping_amount")), 0, Convert.ToDouble(dt_consulta_envio.Rows(0)("shipping_amount")))
                     Dim senvio As Double
 
                     ' Under Option Compare Text this literal matches regardless of case. That name

@@ -291,27 +291,27 @@ Partial Public Class ShippmentList
             request.Headers("X-AUTH-TOKEN") = endpoint_wsp_apikey
             request.Method = "POST"
             request.ContentType = "application/json"
-            jsonToPost = "{""P_COD_CLIENTE"": " & JsonText(cliente_merchant) & ",
-                        ""P_NOMBRE"": " & JsonText(destinatario) & ",
-                        ""P_DIRECCION"": " & JsonText(direccion) & ",  
-                        ""P_COMUNA"": " & JsonText(ciudad) & ",
-                        ""P_GUIA"":  " & JsonText(referencia) & ",
-                        ""P_BULTOS"":  " & JsonText(bultos) & ",
-                        ""P_ALTO"":  " & JsonText(alto) & ",
-                        ""P_ANCHO"":  " & JsonText(ancho) & ",
-                        ""P_LARGO"":  " & JsonText(largo) & ",
-                        ""P_BULTOS"":  " & JsonText(bultos) & ",
-                        ""P_VIA"":  " & JsonText(via) & ",
-                        ""P_TIPO_CARGA"":  " & JsonText(tipo_carga) & ",
-                        ""P_CENTRO_COSTO"":  " & JsonText(centro_costo) & ",
-                        ""P_TELEFONO"":  " & JsonText(telefono) & ",
-                        ""P_BARRA"":  " & JsonText(barra) & ",
-                        ""P_PESO"":  " & JsonText(peso_final) & ",
-                        ""P_BOLETA"": " & JsonText(boleta) & ",
-                        ""P_VALOR"":  " & JsonText(valor) & ",
-                        ""P_IDENTIFICADOR"":  " & JsonText(identificador) & ",
-                        ""P_COBRO"":  " & JsonText(cobro) & ",
-                        ""P_EMAIL"":  " & JsonText(email) & "
+            jsonToPost = "{""P_COD_CLIENTE"": " & JsonQuoted(cliente_merchant) & ",
+                        ""P_NOMBRE"": " & JsonQuoted(destinatario) & ",
+                        ""P_DIRECCION"": " & JsonQuoted(direccion) & ",  
+                        ""P_COMUNA"": " & JsonQuoted(ciudad) & ",
+                        ""P_GUIA"":  " & JsonQuoted(referencia) & ",
+                        ""P_BULTOS"":  " & JsonQuoted(bultos) & ",
+                        ""P_ALTO"":  " & JsonQuoted(alto) & ",
+                        ""P_ANCHO"":  " & JsonQuoted(ancho) & ",
+                        ""P_LARGO"":  " & JsonQuoted(largo) & ",
+                        ""P_BULTOS"":  " & JsonQuoted(bultos) & ",
+                        ""P_VIA"":  " & JsonQuoted(via) & ",
+                        ""P_TIPO_CARGA"":  " & JsonQuoted(tipo_carga) & ",
+                        ""P_CENTRO_COSTO"":  " & JsonQuoted(centro_costo) & ",
+                        ""P_TELEFONO"":  " & JsonQuoted(telefono) & ",
+                        ""P_BARRA"":  " & JsonQuoted(barra) & ",
+                        ""P_PESO"":  " & JsonQuoted(peso_final) & ",
+                        ""P_BOLETA"": " & JsonQuoted(boleta) & ",
+                        ""P_VALOR"":  " & JsonQuoted(valor) & ",
+                        ""P_IDENTIFICADOR"":  " & JsonQuoted(identificador) & ",
+                        ""P_COBRO"":  " & JsonQuoted(cobro) & ",
+                        ""P_EMAIL"":  " & JsonQuoted(email) & "
                      }"
 
             request.GetRequestStream().Write(Encoding.UTF8.GetBytes(jsonToPost), 0, Encoding.UTF8.GetBytes(jsonToPost).Count)
@@ -453,8 +453,8 @@ Partial Public Class ShippmentList
             request.Headers("X-AUTH-TOKEN") = endpoint_wsp_apikey
             request.Method = "POST"
             request.ContentType = "application/json"
-            jsonToPost = "{""P_COD_CLIENTE"": " & JsonText(codigo_cliente) & ",
-                        ""P_BARRA"":  " & JsonText(barra) & "
+            jsonToPost = "{""P_COD_CLIENTE"": " & JsonQuoted(codigo_cliente) & ",
+                        ""P_BARRA"":  " & JsonQuoted(barra) & "
                      }"
 
 
@@ -485,7 +485,7 @@ Partial Public Class ShippmentList
     ''' turns Nothing and DBNull into "", so a missing value is posted as "". For example, 2190
     ''' becomes "2190" and ab"c becomes "ab\"c".
     ''' </summary>
-    Private Shared Function JsonText(value As Object) As String
+    Private Shared Function JsonQuoted(value As Object) As String
         Return JsonConvert.ToString(Convert.ToString(value))
     End Function
 

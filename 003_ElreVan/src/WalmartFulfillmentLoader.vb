@@ -53,8 +53,8 @@ Public Class WalmartFulfillmentLoader
 
         Dim filas As New List(Of Dictionary(Of String, String))
 
-        ' Runs on every read, before the package is opened.
-        ExcelPackage.License.SetNonCommercialOrganization("ElreVan")
+        ' The served EPPlus 4.5.3.3 is LGPL and has no licence setting, so this line of EPPlus 5 and newer stays a comment:
+        ' ExcelPackage.License.SetNonCommercialOrganization("ElreVan")
 
         Using paquete As New ExcelPackage(New FileInfo(ruta))
             Dim hoja = paquete.Workbook.Worksheets(0)

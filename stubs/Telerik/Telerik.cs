@@ -10,7 +10,7 @@ using System.Windows.Forms;
 namespace Telerik.WinControls
 {
     public enum RadDropDownStyle { DropDown, DropDownList }
-    public enum RadMessageIcon { None, Info, Question, Exclamation, Error }
+    public enum RadMessageIcon { Info, Question, Exclamation, Error }
 
     /// <summary>The element tree root of a control; here only its layout flags.</summary>
     public class RadElement
@@ -38,35 +38,55 @@ namespace Telerik.WinControls
                 case RadMessageIcon.Info: return MessageBoxIcon.Information;
                 case RadMessageIcon.Question: return MessageBoxIcon.Question;
                 case RadMessageIcon.Exclamation: return MessageBoxIcon.Exclamation;
-                case RadMessageIcon.Error: return MessageBoxIcon.Error;
-                default: return MessageBoxIcon.None;
+                default: return MessageBoxIcon.Error;
             }
         }
 
-        public static DialogResult Show(string text) => MessageBox.Show(text);
-        public static DialogResult Show(string text, string caption) => MessageBox.Show(text, caption);
         public static DialogResult Show(string text, string caption, MessageBoxButtons buttons) => MessageBox.Show(text, caption, buttons);
         public static DialogResult Show(string text, string caption, MessageBoxButtons buttons, RadMessageIcon icon) => MessageBox.Show(text, caption, buttons, Icono(icon));
-        public static DialogResult Show(IWin32Window owner, string text, string caption, MessageBoxButtons buttons, RadMessageIcon icon) => MessageBox.Show(owner, text, caption, buttons, Icono(icon));
     }
+}
+
+namespace Telerik.WinControls.Data
+{
+    /// <summary>Read-only view of a list's items (what SelectedItems returns).</summary>
+    public interface IReadOnlyCollection<T> : IEnumerable<T> { }
 }
 
 namespace Telerik.WinControls.Enumerations
 {
-    public enum ToggleState { Off, On, Indeterminate }
+    public enum ToggleState { Off, On }
 }
 
 namespace Telerik.WinControls.Themes
 {
-    public class Office2010BlueTheme
+    public class Office2010BlueTheme { }
+}
+
+namespace Telerik.WinControls.UI.Data
+{
+    public delegate void PositionChangedEventHandler(object sender, PositionChangedEventArgs e);
+
+    public class PositionChangedEventArgs : EventArgs
     {
-        public string ThemeName => "Office2010Blue";
+        public PositionChangedEventArgs(int position) { Position = position; }
+        public int Position { get; }
     }
 }
 
 namespace Telerik.WinControls.UI
 {
+    using Telerik.WinControls.Data;
     using Telerik.WinControls.Enumerations;
+    using Telerik.WinControls.UI.Data;
+
+    public delegate void StateChangedEventHandler(object sender, StateChangedEventArgs args);
+
+    public class StateChangedEventArgs : EventArgs
+    {
+        public StateChangedEventArgs(ToggleState toggleState) { ToggleState = toggleState; }
+        public ToggleState ToggleState { get; }
+    }
 
     public class RadForm : Form, ISupportInitialize
     {
@@ -81,16 +101,14 @@ namespace Telerik.WinControls.UI
         void ISupportInitialize.BeginInit() { }
         void ISupportInitialize.EndInit() { }
         public RadLabel() { AutoSize = true; }
-        public RadElement RootElement { get; } = new RadElement();
-        public string ThemeName { get; set; }
     }
 
     public class RadButton : Button, ISupportInitialize
     {
         void ISupportInitialize.BeginInit() { }
         void ISupportInitialize.EndInit() { }
-        public RadElement RootElement { get; } = new RadElement();
-        public string ThemeName { get; set; }
+        public ContentAlignment TextAlignment { get => TextAlign; set => TextAlign = value; }
+        public ContentAlignment ImageAlignment { get => ImageAlign; set => ImageAlign = value; }
     }
 
     public class RadTextBox : TextBox, ISupportInitialize
@@ -98,8 +116,8 @@ namespace Telerik.WinControls.UI
         void ISupportInitialize.BeginInit() { }
         void ISupportInitialize.EndInit() { }
         public RadElement RootElement { get; } = new RadElement();
-        public string ThemeName { get; set; }
-        public string NullText { get; set; }
+        /// <summary>Hint text Telerik shows inside the empty box.</summary>
+        public string EmbeddedLabelText { get; set; }
     }
 
     public class RadMaskedEditBox : MaskedTextBox, ISupportInitialize
@@ -107,21 +125,21 @@ namespace Telerik.WinControls.UI
         void ISupportInitialize.BeginInit() { }
         void ISupportInitialize.EndInit() { }
         public MaskType MaskType { get; set; }
-        public string ThemeName { get; set; }
     }
 
-    public enum MaskType { None, Standard, Regex, EMail, IP, DateTime, Numeric }
+    public enum MaskType { None, EMail }
 
     public class RadCheckBox : CheckBox, ISupportInitialize
     {
         void ISupportInitialize.BeginInit() { }
         void ISupportInitialize.EndInit() { }
-        public string ThemeName { get; set; }
-        public RadElement RootElement { get; } = new RadElement();
-        public ToggleState ToggleState
+        public ContentAlignment TextAlignment { get => TextAlign; set => TextAlign = value; }
+        public event StateChangedEventHandler ToggleStateChanged;
+
+        protected override void OnCheckedChanged(EventArgs e)
         {
-            get => Checked ? ToggleState.On : ToggleState.Off;
-            set => Checked = value == ToggleState.On;
+            base.OnCheckedChanged(e);
+            ToggleStateChanged?.Invoke(this, new StateChangedEventArgs(Checked ? ToggleState.On : ToggleState.Off));
         }
     }
 
@@ -129,8 +147,12 @@ namespace Telerik.WinControls.UI
     {
         void ISupportInitialize.BeginInit() { }
         void ISupportInitialize.EndInit() { }
-        public string ThemeName { get; set; }
-        public RadElement RootElement { get; } = new RadElement();
+        public bool IsChecked { get => Checked; set => Checked = value; }
+        public CheckState CheckState
+        {
+            get => Checked ? CheckState.Checked : CheckState.Unchecked;
+            set => Checked = value == CheckState.Checked;
+        }
         public ToggleState ToggleState
         {
             get => Checked ? ToggleState.On : ToggleState.Off;
@@ -138,32 +160,81 @@ namespace Telerik.WinControls.UI
         }
     }
 
-    /// <summary>An item of a list control: its text and value.</summary>
+    /// <summary>An item of a list control: its text and value, or the data row it shows.</summary>
     public class RadListDataItem
     {
-        public RadListDataItem() { }
-        public RadListDataItem(string text) { Text = text; }
-        public RadListDataItem(string text, object value) { Text = text; Value = value; }
+        internal IList owner;
+
         public string Text { get; set; }
         public object Value { get; set; }
-        public object DataBoundItem { get; internal set; }
-        public bool Selected { get; set; }
-        public object this[string column] => (DataBoundItem as System.Data.DataRowView)?[column];
+        public Font Font { get; set; }
+        public object DataBoundItem { get; private set; }
+        /// <summary>Position of the item in its list, -1 when it is in none.</summary>
+        public int Index => owner == null ? -1 : owner.IndexOf(DataBoundItem ?? this);
+        /// <summary>A field of the bound row.</summary>
+        public object this[string name] => DataBoundItem == null ? null : TypeDescriptor.GetProperties(DataBoundItem).Find(name, true)?.GetValue(DataBoundItem);
         public override string ToString() => Text;
+
+        /// <summary>The item that a list entry stands for: the entry itself, or one made for a bound row.</summary>
+        internal static RadListDataItem For(ListControl list, IList items, object entry)
+        {
+            if (entry is RadListDataItem item) return item;
+            var prop = string.IsNullOrEmpty(list.ValueMember) ? null : TypeDescriptor.GetProperties(entry).Find(list.ValueMember, true);
+            return new RadListDataItem
+            {
+                Text = list.GetItemText(entry),
+                Value = prop == null ? entry : prop.GetValue(entry),
+                DataBoundItem = entry,
+                owner = items
+            };
+        }
+    }
+
+    /// <summary>The items of a RadDropDownList, kept in the ComboBox's own item list.</summary>
+    public class RadListDataItemCollection : IEnumerable<RadListDataItem>
+    {
+        private readonly ComboBox list;
+        internal RadListDataItemCollection(ComboBox list) { this.list = list; }
+
+        public void Add(RadListDataItem item)
+        {
+            item.owner = list.Items;
+            list.Items.Add(item);
+        }
+
+        internal RadListDataItem this[int index] => RadListDataItem.For(list, list.Items, list.Items[index]);
+
+        public IEnumerator<RadListDataItem> GetEnumerator()
+        {
+            for (int i = 0; i < list.Items.Count; i++) yield return this[i];
+        }
+
+        IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
 
     public class RadDropDownList : ComboBox, ISupportInitialize
     {
         void ISupportInitialize.BeginInit() { }
         void ISupportInitialize.EndInit() { }
-        public RadDropDownList() { base.DropDownStyle = ComboBoxStyle.DropDownList; }
-        public RadElement RootElement { get; } = new RadElement();
-        public string ThemeName { get; set; }
+        public RadDropDownList()
+        {
+            base.DropDownStyle = ComboBoxStyle.DropDownList;
+            Items = new RadListDataItemCollection(this);
+        }
         public bool DropDownAnimationEnabled { get; set; }
         public new RadDropDownStyle DropDownStyle
         {
             get => base.DropDownStyle == ComboBoxStyle.DropDownList ? RadDropDownStyle.DropDownList : RadDropDownStyle.DropDown;
             set => base.DropDownStyle = value == RadDropDownStyle.DropDownList ? ComboBoxStyle.DropDownList : ComboBoxStyle.DropDown;
+        }
+        public new RadListDataItemCollection Items { get; }
+        public new RadListDataItem SelectedItem => SelectedIndex < 0 ? null : Items[SelectedIndex];
+        public new event PositionChangedEventHandler SelectedIndexChanged;
+
+        protected override void OnSelectedIndexChanged(EventArgs e)
+        {
+            base.OnSelectedIndexChanged(e);
+            SelectedIndexChanged?.Invoke(this, new PositionChangedEventArgs(SelectedIndex));
         }
     }
 
@@ -171,14 +242,26 @@ namespace Telerik.WinControls.UI
     {
         void ISupportInitialize.BeginInit() { }
         void ISupportInitialize.EndInit() { }
-        public RadElement RootElement { get; } = new RadElement();
-        public string ThemeName { get; set; }
+        public new IReadOnlyCollection<RadListDataItem> SelectedItems => new SelectedListItems(this);
+
+        private sealed class SelectedListItems : IReadOnlyCollection<RadListDataItem>
+        {
+            private readonly RadListControl list;
+            public SelectedListItems(RadListControl list) { this.list = list; }
+
+            public IEnumerator<RadListDataItem> GetEnumerator()
+            {
+                foreach (int i in list.SelectedIndices) yield return RadListDataItem.For(list, list.Items, list.Items[i]);
+            }
+
+            IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
+        }
     }
 
     public class WaitingBarIndicatorElement : RadElement { }
 
     public enum GridViewAutoSizeColumnsMode { None, Fill }
-    public enum ScrollState { AutoHide, AlwaysShow, AlwaysHide }
+    public enum ScrollState { AutoHide, AlwaysShow }
     public enum GridViewSelectionMode { FullRowSelect, CellSelect }
     public class TableViewDefinition { }
 
@@ -224,7 +307,7 @@ namespace Telerik.WinControls.UI
         public RadGridView() { MasterTemplate = new GridViewTemplate(this); }
         public GridViewTemplate MasterTemplate { get; }
         public bool ShowGroupPanel { get; set; }
-        public new bool AutoScroll { get; set; }
+        public bool AutoScroll { get; set; }
     }
 
     public class RadWaitingBar : ProgressBar, ISupportInitialize
@@ -234,6 +317,5 @@ namespace Telerik.WinControls.UI
         public RadWaitingBar() { Style = ProgressBarStyle.Marquee; }
         public List<WaitingBarIndicatorElement> WaitingIndicators { get; } = new List<WaitingBarIndicatorElement>();
         public void StartWaiting() { MarqueeAnimationSpeed = 30; }
-        public void StopWaiting() { MarqueeAnimationSpeed = 0; }
     }
 }

@@ -1,0 +1,3 @@
+Public Class AccountingAdvanceSupplierList
+
+End Class

@@ -1,0 +1,3 @@
+Public Class AccountingCreditNote
+
+End Class

@@ -1,0 +1,3 @@
+Public Class AccountingInvoiceList
+
+End Class

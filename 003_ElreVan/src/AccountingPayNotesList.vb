@@ -1,0 +1,3 @@
+Public Class AccountingPayNotesList
+
+End Class

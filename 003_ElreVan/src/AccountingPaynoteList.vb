@@ -1,0 +1,3 @@
+Public Class AccountingPaynoteList
+
+End Class

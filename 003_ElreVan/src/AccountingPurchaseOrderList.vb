@@ -1,0 +1,3 @@
+Public Class AccountingPurchaseOrderList
+
+End Class

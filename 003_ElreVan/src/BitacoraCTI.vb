@@ -1,0 +1,3 @@
+Public Class BitacoraCTI
+
+End Class

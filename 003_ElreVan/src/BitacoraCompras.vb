@@ -1,0 +1,3 @@
+Public Class BitacoraCompras
+
+End Class

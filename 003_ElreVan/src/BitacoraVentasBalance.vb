@@ -1,0 +1,3 @@
+Public Class BitacoraVentasBalance
+
+End Class

@@ -1,0 +1,3 @@
+Public Class BitacoraVentasCS
+
+End Class

@@ -1,0 +1,3 @@
+Public Class CatPublicacionesML
+
+End Class

@@ -1,0 +1,3 @@
+Public Class LocationListfrm
+
+End Class

@@ -1,0 +1,3 @@
+Public Class MerchantVersion
+
+End Class

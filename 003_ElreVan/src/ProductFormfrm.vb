@@ -1,0 +1,4 @@
+Public Class ProductFormfrm
+    Public EsNuevo As Boolean
+
+End Class

@@ -1,0 +1,47 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class PurchaseOrderForm
+    Inherits Telerik.WinControls.UI.RadForm
+
+    'Form reemplaza a Dispose para limpiar la lista de componentes.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Requerido por el Diseñador de Windows Forms
+    Private components As System.ComponentModel.IContainer
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.PurchaseOrderIdTXT = New Telerik.WinControls.UI.RadTextBox()
+        Me.SuspendLayout()
+        '
+        'PurchaseOrderIdTXT
+        '
+        Me.PurchaseOrderIdTXT.Location = New System.Drawing.Point(12, 12)
+        Me.PurchaseOrderIdTXT.Name = "PurchaseOrderIdTXT"
+        Me.PurchaseOrderIdTXT.Size = New System.Drawing.Size(120, 20)
+        Me.PurchaseOrderIdTXT.TabIndex = 0
+        '
+        'PurchaseOrderForm
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(800, 450)
+        Me.Controls.Add(Me.PurchaseOrderIdTXT)
+        Me.Name = "PurchaseOrderForm"
+        Me.RootElement.ApplyShapeToControl = True
+        Me.Text = "Nueva"
+        Me.ThemeName = "Fluent"
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents PurchaseOrderIdTXT As Telerik.WinControls.UI.RadTextBox
+End Class

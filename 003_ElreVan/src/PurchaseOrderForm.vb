@@ -1,0 +1,3 @@
+Public Class PurchaseOrderForm
+
+End Class

@@ -1,0 +1,3 @@
+Public Class PurchaseOrderList
+
+End Class

@@ -1,0 +1,3 @@
+Public Class Refund_List
+
+End Class

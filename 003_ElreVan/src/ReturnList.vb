@@ -1,0 +1,3 @@
+Public Class ReturnList
+
+End Class

@@ -1,0 +1,3 @@
+Public Class ReturnSearchbyTrackingNumber
+
+End Class

@@ -1,0 +1,3 @@
+Public Class SaleOrderFormfrm
+
+End Class

@@ -1,0 +1,3 @@
+Public Class SaleOrderListfrm
+
+End Class

@@ -1,0 +1,3 @@
+Public Class ShippmentQuote
+
+End Class

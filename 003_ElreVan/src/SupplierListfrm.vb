@@ -1,0 +1,3 @@
+Public Class SupplierListfrm
+
+End Class

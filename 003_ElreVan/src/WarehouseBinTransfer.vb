@@ -1,0 +1,3 @@
+Public Class WarehouseBinTransfer
+
+End Class

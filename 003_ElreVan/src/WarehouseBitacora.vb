@@ -1,0 +1,3 @@
+Public Class WarehouseBitacora
+
+End Class

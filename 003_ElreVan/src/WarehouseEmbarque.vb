@@ -1,0 +1,3 @@
+Public Class WarehouseEmbarque
+
+End Class

@@ -1,0 +1,3 @@
+Public Class WarehouseEmbarqueList
+
+End Class

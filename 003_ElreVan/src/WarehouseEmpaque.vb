@@ -1,0 +1,3 @@
+Public Class WarehouseEmpaque
+
+End Class

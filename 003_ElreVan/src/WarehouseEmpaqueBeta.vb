@@ -1,0 +1,3 @@
+Public Class WarehouseEmpaqueBeta
+
+End Class

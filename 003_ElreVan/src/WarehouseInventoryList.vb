@@ -1,0 +1,3 @@
+Public Class WarehouseInventoryList
+
+End Class

@@ -1,0 +1,3 @@
+Public Class WarehouseInventoryListByLocation
+
+End Class

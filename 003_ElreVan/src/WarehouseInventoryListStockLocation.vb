@@ -1,0 +1,4 @@
+Public Class WarehouseInventoryListStockLocation
+    Public product_id As Integer
+
+End Class

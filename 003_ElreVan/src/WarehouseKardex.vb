@@ -1,0 +1,3 @@
+Public Class WarehouseKardex
+
+End Class

@@ -1,0 +1,3 @@
+Public Class WarehouseListfrm
+
+End Class

@@ -1,0 +1,3 @@
+Public Class WarehousePackageReception
+
+End Class

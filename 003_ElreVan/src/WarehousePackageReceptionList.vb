@@ -1,0 +1,3 @@
+Public Class WarehousePackageReceptionList
+
+End Class

@@ -1,0 +1,3 @@
+Public Class WarehousePickingList
+
+End Class

@@ -1,0 +1,3 @@
+Public Class WarehousePurchaseOrderList
+
+End Class

@@ -1,0 +1,3 @@
+Public Class WarehouseStockMoves
+
+End Class

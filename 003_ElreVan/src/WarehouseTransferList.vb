@@ -1,0 +1,3 @@
+Public Class WarehouseTransferList
+
+End Class
