@@ -91,6 +91,6 @@ Public Class StartTests
             opened += 1
         Next
         closer.Stop()
-        Assert.True(opened >= 50, opened & " menu items with a handler")
+        Assert.Equal(58, opened)
     End Sub
 End Class
