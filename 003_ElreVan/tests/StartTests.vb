@@ -29,6 +29,7 @@ Public Class StartTests
         SignIn("admin", "admin")
         Assert.Equal("1", Main.UserID_lbl.Text)
         Assert.Equal("admin@elrevan.local", Main.UserEmail_lbl.Text)
+        Assert.Equal("127.0.0.1", Main.MDIStatus_lbl.Text)
         Dim row = ModelUser.ds_userinfo.Tables(0).Rows(0)
         Assert.Equal(1, CInt(row("warehouse_id")))
         Assert.Equal("ZebraAlmacen", row("printer1").ToString())
