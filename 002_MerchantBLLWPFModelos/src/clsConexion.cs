@@ -9,9 +9,9 @@ namespace MerchantBLLWPF.Modelos
     /// </summary>
     public class clsConexion
     {
-        private static MySqlCommand Comando(MySqlConnection conn, string sql, MySqlParameter[] parametros, CommandType tipo)
+        internal static MySqlCommand Comando(MySqlConnection conn, string sql, MySqlParameter[] parametros, CommandType tipo, MySqlTransaction trans = null)
         {
-            var cmd = new MySqlCommand(sql, conn) { CommandType = tipo };
+            var cmd = new MySqlCommand(sql, conn, trans) { CommandType = tipo };
             foreach (var p in parametros ?? new MySqlParameter[0])
                 cmd.Parameters.Add(p.Clone());
             return cmd;
@@ -69,13 +69,7 @@ namespace MerchantBLLWPF.Modelos
             trans = conn.BeginTransaction();
         }
 
-        private MySqlCommand Comando(string sql, MySqlParameter[] parametros, CommandType tipo)
-        {
-            var cmd = new MySqlCommand(sql, conn, trans) { CommandType = tipo };
-            foreach (var p in parametros ?? new MySqlParameter[0])
-                cmd.Parameters.Add(p.Clone());
-            return cmd;
-        }
+        private MySqlCommand Comando(string sql, MySqlParameter[] parametros, CommandType tipo) => clsConexion.Comando(conn, sql, parametros, tipo, trans);
 
         public int EjecutaConsulta(string sql, MySqlParameter[] parametros, CommandType tipo) => Comando(sql, parametros, tipo).ExecuteNonQuery();
 

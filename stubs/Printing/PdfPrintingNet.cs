@@ -3,10 +3,7 @@
 // appSettings "PrintSpoolFolder" (default "spool") instead of printing. The licence arguments are
 // taken, no key is made, and the library reports itself unlicensed.
 using System;
-using System.Configuration;
 using System.IO;
-using System.Text;
-using System.Threading;
 
 namespace PdfPrintingNet
 {
@@ -15,8 +12,6 @@ namespace PdfPrintingNet
         public enum Status { Ok, FileNotFound, Error }
 
         public enum ScaleTypes { DefaultOrFit2Printable, NoScaling, NoScale }
-
-        private static int trabajos;
 
         public PdfPrint(string company, string licenseKey) { }
 
@@ -37,13 +32,7 @@ namespace PdfPrintingNet
             if (!File.Exists(pdfFile)) return Status.FileNotFound;
             try
             {
-                var carpeta = ConfigurationManager.AppSettings["PrintSpoolFolder"];
-                if (string.IsNullOrEmpty(carpeta)) carpeta = "spool";
-                Directory.CreateDirectory(carpeta);
-                var impresora = new StringBuilder();
-                foreach (char c in PrinterName ?? "") impresora.Append(char.IsLetterOrDigit(c) || c == '-' || c == '.' ? c : '_');
-                var nombre = Path.Combine(carpeta, string.Format("{0:yyyyMMdd_HHmmss_fff}_{1}_{2}", DateTime.Now,
-                    Interlocked.Increment(ref trabajos), impresora));
+                var nombre = Spool.NewJob(PrinterName);
                 File.Copy(pdfFile, nombre + ".pdf");
                 File.WriteAllLines(nombre + ".job", new[]
                 {
