@@ -13,4 +13,4 @@ if [ -z "$DISPLAY" ]; then
   echo "No display was set: the program runs on Xvfb display :99"
 fi
 cd 003_ElreVan/src/bin/Debug/net48
-MONO_IOMAP=all exec mono ElreVan.exe
+exec mono ElreVan.exe

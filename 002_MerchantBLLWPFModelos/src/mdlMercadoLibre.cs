@@ -265,7 +265,7 @@ namespace MerchantBLLWPF.Modelos
         {
             try
             {
-                string dest = @"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf";
+                string dest = clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf");
                 PdfReader reader = new PdfReader(new MemoryStream(Convert.FromBase64String(origenBase64)));
                 Rectangle size = reader.GetPageSizeWithRotation(1);
                 float height = size.Height;
@@ -292,7 +292,7 @@ namespace MerchantBLLWPF.Modelos
 
                 doc.Close();
 
-                return Convert.ToBase64String(File.ReadAllBytes(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf"));
+                return Convert.ToBase64String(File.ReadAllBytes(clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf")));
             }
             catch (Exception ex)
             {
@@ -308,7 +308,7 @@ namespace MerchantBLLWPF.Modelos
         {
             try
             {
-                string dest = @"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf";
+                string dest = clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf");
                 PdfReader reader = new PdfReader(new MemoryStream(Convert.FromBase64String(origenBase64)));
                 Rectangle size = reader.GetPageSizeWithRotation(1);
                 float height = size.Height;
@@ -334,7 +334,7 @@ namespace MerchantBLLWPF.Modelos
 
                 doc.Close();
 
-                return Convert.ToBase64String(File.ReadAllBytes(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf"));
+                return Convert.ToBase64String(File.ReadAllBytes(clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf")));
             }
             catch (Exception ex)
             {
@@ -350,7 +350,7 @@ namespace MerchantBLLWPF.Modelos
         {
             try
             {
-                string dest = @"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf";
+                string dest = clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf");
                 PdfReader reader = new PdfReader(new MemoryStream(Convert.FromBase64String(origenBase64)));
 
                 Rectangle newSize = new Rectangle(CmAUnits(10), CmAUnits(15));
@@ -373,7 +373,7 @@ namespace MerchantBLLWPF.Modelos
 
                 doc.Close();
 
-                return Convert.ToBase64String(File.ReadAllBytes(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf"));
+                return Convert.ToBase64String(File.ReadAllBytes(clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf")));
             }
             catch (Exception ex)
             {
@@ -388,7 +388,7 @@ namespace MerchantBLLWPF.Modelos
         {
             try
             {
-                string dest = @"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf";
+                string dest = clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf");
                 PdfReader reader = new PdfReader(new MemoryStream(Convert.FromBase64String(origenBase64)));
 
                 Rectangle newSize = new Rectangle(CmAUnits(10), CmAUnits(15));
@@ -411,7 +411,7 @@ namespace MerchantBLLWPF.Modelos
 
                 doc.Close();
 
-                return Convert.ToBase64String(File.ReadAllBytes(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf"));
+                return Convert.ToBase64String(File.ReadAllBytes(clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf")));
             }
             catch (Exception ex)
             {
@@ -426,7 +426,7 @@ namespace MerchantBLLWPF.Modelos
         {
             try
             {
-                string dest = @"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf";
+                string dest = clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf");
                 PdfReader reader = new PdfReader(new MemoryStream(Convert.FromBase64String(origenBase64)));
 
                 Rectangle newSize = new Rectangle(CmAUnits(10), CmAUnits(15));
@@ -449,7 +449,7 @@ namespace MerchantBLLWPF.Modelos
 
                 doc.Close();
 
-                return Convert.ToBase64String(File.ReadAllBytes(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf"));
+                return Convert.ToBase64String(File.ReadAllBytes(clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf")));
             }
             catch (Exception ex)
             {
@@ -464,7 +464,7 @@ namespace MerchantBLLWPF.Modelos
         {
             try
             {
-                string dest = @"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf";
+                string dest = clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf");
                 PdfReader reader = new PdfReader(new MemoryStream(Convert.FromBase64String(origenBase64)));
 
                 Rectangle newSize = new Rectangle(CmAUnits(10), CmAUnits(15));
@@ -487,7 +487,7 @@ namespace MerchantBLLWPF.Modelos
 
                 doc.Close();
 
-                return Convert.ToBase64String(File.ReadAllBytes(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf"));
+                return Convert.ToBase64String(File.ReadAllBytes(clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf")));
             }
             catch (Exception ex)
             {
@@ -504,7 +504,7 @@ namespace MerchantBLLWPF.Modelos
         {
             try
             {
-                string dest = @"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf";
+                string dest = clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf");
                 PdfReader reader = new PdfReader(new MemoryStream(Convert.FromBase64String(origenBase64)));
                 Rectangle size = reader.GetPageSizeWithRotation(1);
                 float height = size.Height;
@@ -537,7 +537,7 @@ namespace MerchantBLLWPF.Modelos
 
                 doc.Close();
 
-                return Convert.ToBase64String(File.ReadAllBytes(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf"));
+                return Convert.ToBase64String(File.ReadAllBytes(clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf")));
             }
             catch (Exception ex)
             {
@@ -553,7 +553,7 @@ namespace MerchantBLLWPF.Modelos
         {
             try
             {
-                string dest = @"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf";
+                string dest = clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf");
                 PdfReader reader = new PdfReader(new MemoryStream(Convert.FromBase64String(origenBase64)));
                 Rectangle size = reader.GetPageSize(1);
                 float height = size.Height;
@@ -598,7 +598,7 @@ namespace MerchantBLLWPF.Modelos
 
                 doc.Close();
 
-                return Convert.ToBase64String(File.ReadAllBytes(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf"));
+                return Convert.ToBase64String(File.ReadAllBytes(clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf")));
             }
             catch (Exception ex)
             {
@@ -626,7 +626,7 @@ namespace MerchantBLLWPF.Modelos
                     images[i].ResetPage();
                 }
 
-                string dest = @"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf";
+                string dest = clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf");
                 using (FileStream output = new FileStream(dest, FileMode.Create))
                 {
                     images.Write(output, MagickFormat.Pdf);
@@ -659,7 +659,7 @@ namespace MerchantBLLWPF.Modelos
         {
             try
             {
-                var savePath = @"C:\MerchantExportCH\guias";
+                var savePath = clsRutas.Local(@"C:\MerchantExportCH\guias");
                 var filename_pdf = sale_order_id + ".pdf";
                 var filename_zpl = sale_order_id + ".zip";
 
@@ -700,7 +700,7 @@ namespace MerchantBLLWPF.Modelos
         {
             try
             {
-                string dest = @"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf";
+                string dest = clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf");
                 PdfReader reader = new PdfReader(new MemoryStream(Convert.FromBase64String(origenBase64)));
                 Rectangle size = reader.GetPageSize(1);
                 float height = size.Height;
@@ -734,7 +734,7 @@ namespace MerchantBLLWPF.Modelos
 
                 doc.Close();
 
-                return Convert.ToBase64String(File.ReadAllBytes(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf"));
+                return Convert.ToBase64String(File.ReadAllBytes(clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf")));
             }
             catch (Exception ex)
             {
@@ -750,7 +750,7 @@ namespace MerchantBLLWPF.Modelos
         {
             try
             {
-                string dest = @"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf";
+                string dest = clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf");
                 PdfReader reader = new PdfReader(new MemoryStream(Convert.FromBase64String(origenBase64)));
                 Rectangle size = reader.GetPageSize(1);
                 float height = size.Height;
@@ -784,7 +784,7 @@ namespace MerchantBLLWPF.Modelos
 
                 doc.Close();
 
-                return Convert.ToBase64String(File.ReadAllBytes(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf"));
+                return Convert.ToBase64String(File.ReadAllBytes(clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf")));
             }
             catch (Exception ex)
             {
@@ -800,7 +800,7 @@ namespace MerchantBLLWPF.Modelos
         {
             try
             {
-                string dest = @"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf";
+                string dest = clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf");
                 PdfReader reader = new PdfReader(new MemoryStream(Convert.FromBase64String(origenBase64)));
                 Rectangle size = reader.GetPageSize(1);
                 float height = size.Height;
@@ -834,7 +834,7 @@ namespace MerchantBLLWPF.Modelos
 
                 doc.Close();
 
-                return Convert.ToBase64String(File.ReadAllBytes(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf"));
+                return Convert.ToBase64String(File.ReadAllBytes(clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf")));
             }
             catch (Exception ex)
             {
@@ -1136,7 +1136,7 @@ namespace MerchantBLLWPF.Modelos
         {
             try
             {
-                string dest = @"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf";
+                string dest = clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf");
                 PdfReader reader = new PdfReader(new MemoryStream(Convert.FromBase64String(origenBase64)));
                 Rectangle size = reader.GetPageSize(1);
                 float height = size.Height;
@@ -1171,7 +1171,7 @@ namespace MerchantBLLWPF.Modelos
                 
                 doc.Close();
 
-                return Convert.ToBase64String(File.ReadAllBytes(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf"));
+                return Convert.ToBase64String(File.ReadAllBytes(clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf")));
             }
             catch (Exception ex)
             {
@@ -1196,7 +1196,7 @@ namespace MerchantBLLWPF.Modelos
         {
             try
             {
-                string dest = @"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf";
+                string dest = clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf");
                 PdfReader reader = new PdfReader(new MemoryStream(Convert.FromBase64String(origenBase64)));
                 Rectangle size = reader.GetPageSize(1);
                 float height = size.Height;
@@ -1230,7 +1230,7 @@ namespace MerchantBLLWPF.Modelos
 
                 doc.Close();
 
-                return Convert.ToBase64String(File.ReadAllBytes(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf"));
+                return Convert.ToBase64String(File.ReadAllBytes(clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf")));
             }
             catch (Exception ex)
             {
@@ -1246,7 +1246,7 @@ namespace MerchantBLLWPF.Modelos
         {
             try
             {
-                string dest = @"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf";
+                string dest = clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf");
                 PdfReader reader = new PdfReader(new MemoryStream(Convert.FromBase64String(origenBase64)));
                 Rectangle size = reader.GetPageSize(1);
                 float height = size.Height;
@@ -1279,7 +1279,7 @@ namespace MerchantBLLWPF.Modelos
 
                 doc.Close();
 
-                return Convert.ToBase64String(File.ReadAllBytes(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf"));
+                return Convert.ToBase64String(File.ReadAllBytes(clsRutas.Local(@"C:\MerchantExportCH\guias\" + sale_order_id + ".pdf")));
             }
             catch (Exception ex)
             {

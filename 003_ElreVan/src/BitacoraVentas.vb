@@ -800,7 +800,7 @@ Public Class BitacoraVentas
 
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
         Dim _now As DateTime = DateTime.Now
-        Dim _directory As String = "C:\MerchantExportCH"
+        Dim _directory As String = clsRutas.Local("C:\MerchantExportCH")
 
         If Not System.IO.Directory.Exists(_directory) Then
             System.IO.Directory.CreateDirectory(_directory)
@@ -809,7 +809,7 @@ Public Class BitacoraVentas
         ' Month, day and minute are not zero-padded and the hour is not used. An export in the
         ' same minute of another hour gets the same name, and CreateText replaces that file. For
         ' example, 5 March at 14:07 gives bitacora_ventas_357.txt.
-        file = System.IO.File.CreateText(_directory + "\bitacora_ventas_" & _now.Month & _now.Day & _now.Minute & ".txt")
+        file = System.IO.File.CreateText(clsRutas.Local(_directory + "\bitacora_ventas_" & _now.Month & _now.Day & _now.Minute & ".txt"))
 
         Dim columnSeparator As String = ";"
         Dim lineChars As String
@@ -864,7 +864,7 @@ Public Class BitacoraVentas
         file.Close()
         MsgBox("Se exporto correctamente")
         ' This opens the export folder so the new file can be found.
-        Process.Start("C:\MerchantExportCH")
+        Process.Start(clsRutas.Local("C:\MerchantExportCH"))
     End Sub
 
     Private Sub DataGridView1_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick

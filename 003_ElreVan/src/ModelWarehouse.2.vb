@@ -12,7 +12,7 @@ Partial Module ModelWarehouse
     Public Function _downloadB64_CoppelLabel_BETA(ByVal sale_order_id, ByVal reference_order_number, ByVal product_id, ByVal seller_sku, ByVal quantity, ByVal carrier_name) As String
         Dim base64 As String
         Dim Command As New MySqlCommand
-        Dim dir_label_mixed As String = "C:\MerchantExportCH\guias"
+        Dim dir_label_mixed As String = clsRutas.Local("C:\MerchantExportCH\guias")
         Dim file_label_mixed As String = sale_order_id & ".pdf"
         If Not IO.Directory.Exists(dir_label_mixed) Then IO.Directory.CreateDirectory(dir_label_mixed)
         Try
@@ -67,12 +67,12 @@ Partial Module ModelWarehouse
     ''' </summary>
     Public Function _getMLLabelZPL(ByVal sale_order_id, ByVal sale_order_detail_id, ByVal shipment_id, ByVal rename, ByVal customer_id, ByVal product_id, ByVal seller_sku, ByVal quantity) As String
         Dim Command As New MySqlCommand
-        Dim DestinationPath As String = "C:\MerchantExportCH\guias"
+        Dim DestinationPath As String = clsRutas.Local("C:\MerchantExportCH\guias")
         Dim file_name_zip As String = sale_order_id & ".zip"
         If Not IO.Directory.Exists(DestinationPath) Then IO.Directory.CreateDirectory(DestinationPath)
         Try
             Dim FolderLabel As String
-            FolderLabel = "C:\MerchantExportCH\guias\" & sale_order_id
+            FolderLabel = clsRutas.Local("C:\MerchantExportCH\guias\" & sale_order_id)
             ' The extracted folder acts as a cache, so each order downloads only once. If the
             ' folder exists but the text file is missing, opening the file throws and the function
             ' returns "0" without downloading again.
@@ -84,15 +84,15 @@ Partial Module ModelWarehouse
                 Dim tokenML = _execScalar(Command)
                 Dim queryString As String = "https://api.mercadolibre.com/shipment_labels?shipment_ids=" & shipment_id & "&response_type=zpl2&access_token=" & tokenML
                 Dim myWebClient As New System.Net.WebClient()
-                myWebClient.DownloadFile(queryString, DestinationPath & "\" & file_name_zip)
+                myWebClient.DownloadFile(queryString, clsRutas.Local(DestinationPath & "\" & file_name_zip))
                 System.IO.Directory.CreateDirectory(FolderLabel)
                 ' The zip stays in the guias folder next to the extracted folder.
-                System.IO.Compression.ZipFile.ExtractToDirectory(DestinationPath & "\" & file_name_zip, FolderLabel)
+                System.IO.Compression.ZipFile.ExtractToDirectory(clsRutas.Local(DestinationPath & "\" & file_name_zip), FolderLabel)
             End If
 
 
             ' The zip must contain an entry with exactly this name.
-            Using sr As New StreamReader(FolderLabel & "\Etiqueta de envio.txt")
+            Using sr As New StreamReader(clsRutas.Local(FolderLabel & "\Etiqueta de envio.txt"))
                 Dim Txtline As String, TxtEdit
 
                 Txtline = sr.ReadLine()

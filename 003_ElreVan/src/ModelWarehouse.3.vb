@@ -14,7 +14,7 @@ Partial Module ModelWarehouse
 
     Public Function _getMLLabelZPLNew(sale_order_id, sale_order_detail_id, shipment_id, rename, customer_id, product_id, seller_sku, quantity, ByRef carrier_name, tracking_number) As String
         Dim _SQL As New MySqlConnector.MySqlCommand
-        Dim _path As String = "C:\MerchantExportCH\guias"
+        Dim _path As String = clsRutas.Local("C:\MerchantExportCH\guias")
         Dim _fileName As String = sale_order_id & ".zip"
 
         'Create folder
@@ -24,7 +24,7 @@ Partial Module ModelWarehouse
         End If
 
         Try
-            Dim _unzipUrl As String = "C:\MerchantExportCH\guias\" & sale_order_id
+            Dim _unzipUrl As String = clsRutas.Local("C:\MerchantExportCH\guias\" & sale_order_id)
             ' The extracted folder acts as a cache. The label is downloaded and unzipped only the
             ' first time for a given order.
             If Not System.IO.Directory.Exists(_unzipUrl) Then
@@ -33,14 +33,14 @@ Partial Module ModelWarehouse
                 Dim _accessToken As String = _execScalar(_SQL)
                 Dim _url As String = "https://api.mercadolibre.com/shipment_labels?shipment_ids=" & shipment_id & "&response_type=zpl2" & "&access_token=" & _accessToken
                 Dim client2 As WebClient = New WebClient()
-                client2.DownloadFile(_url, _path & "\" & _fileName)
+                client2.DownloadFile(_url, clsRutas.Local(_path & "\" & _fileName))
                 System.IO.Directory.CreateDirectory(_unzipUrl)
-                System.IO.Compression.ZipFile.ExtractToDirectory(_path & "\" & _fileName, _unzipUrl)
+                System.IO.Compression.ZipFile.ExtractToDirectory(clsRutas.Local(_path & "\" & _fileName), _unzipUrl)
             End If
 
             ' The download is expected to contain a file with this exact name. A missing file ends
             ' up in the outer handler and returns "0".
-            Using sr As StreamReader = New StreamReader(_unzipUrl & "\" & "Etiqueta de envio.txt")
+            Using sr As StreamReader = New StreamReader(clsRutas.Local(_unzipUrl & "\" & "Etiqueta de envio.txt"))
                 Dim line As String
                 Dim _break = False
                 ' Read and display the lines from the file until the end 
@@ -101,12 +101,12 @@ Partial Module ModelWarehouse
     Public Function _getLPLabelZPL(path, sale_order_id, reference, product_id, seller_sku, quantity) As String
         Dim _SQL As New MySqlConnector.MySqlCommand
         ' The path argument is always replaced by this folder.
-        path = "C:\MerchantExportCH\guias"
+        path = clsRutas.Local("C:\MerchantExportCH\guias")
         Dim fileName As String = sale_order_id & ".zpl"
         Dim fileNameTxt As String = sale_order_id & ".txt"
         ' The label is read from <sale_order_id>.txt in the folder above. This function stores
         ' nothing in the database.
-        fileNameTxt = path & "\" & fileNameTxt
+        fileNameTxt = clsRutas.Local(path & "\" & fileNameTxt)
 
         If Not System.IO.Directory.Exists(path) Then
             System.IO.Directory.CreateDirectory(path)
@@ -178,7 +178,7 @@ Partial Module ModelWarehouse
             Try
                 ' Overwrites any earlier PDF for this order. Text that is not valid Base64 throws
                 ' and returns "0".
-                File.WriteAllBytes("C:\MerchantExportCH\guias\" & sale_order_id & ".pdf", Convert.FromBase64String(_base64))
+                File.WriteAllBytes(clsRutas.Local("C:\MerchantExportCH\guias\" & sale_order_id & ".pdf"), Convert.FromBase64String(_base64))
                 'Se creo clase para imprimir sin abrir un proceso
                 Dim imp As New MerchantBLLWPF.Modelos.clsPDF
                 ' The caller gets the Base64 text, not the path of the written PDF.
@@ -200,7 +200,7 @@ Partial Module ModelWarehouse
         Dim _sonderPrinter2 As Integer = 0
 
         For c = 0 To _perPage
-            Dim _path As String = "C:\MerchantExportCH\"
+            Dim _path As String = clsRutas.Local("C:\MerchantExportCH\")
             ' One file per page, named by carrier, batch and page index. A later run with the same
             ' batch overwrites it.
             Dim _pdfName As String = "_" & carrier_name & "_" & batch & "_" & c & ".pdf"
@@ -268,10 +268,10 @@ Partial Module ModelWarehouse
 
             gfx.Dispose() 'Release ALL used resource
             pdfDoc.SetLicenseInfo("companyName", ("licenseKey"))
-            pdfDoc.Save(_path & "\" & _pdfName)
+            pdfDoc.Save(clsRutas.Local(_path & "\" & _pdfName))
 
             Dim pdfPrint As New PdfPrint("demoCompany", ("demoKey"))
-            Dim path2 As String = _path & "\" & _pdfName
+            Dim path2 As String = clsRutas.Local(_path & "\" & _pdfName)
             'Shall I print this PDF with landscape orientation?
             'If False pdf file will be printed with portrait orientation
             pdfPrint.Copies = CShort(1)

@@ -25,7 +25,7 @@ Partial Module ModelWarehouse
 
         For page = 0 To total_pages
 
-            Dim diDestino = "C:\MerchantExportCH\"
+            Dim diDestino = clsRutas.Local("C:\MerchantExportCH\")
 
             ' The page index is part of the name, so each page is its own PDF. Running the same
             ' carrier and batch again writes to the same names.
@@ -103,10 +103,10 @@ Partial Module ModelWarehouse
             xgr.Dispose()
 
             pdf_doc.SetLicenseInfo("companyName", "licenseKey")
-            pdf_doc.Save(diDestino & "\" & filename)
+            pdf_doc.Save(clsRutas.Local(diDestino & "\" & filename))
 
             Dim objPrint As PdfPrint = New PdfPrint("demoCompany", "demoKey")
-            Dim outputFilePath As String = diDestino & "\" & filename
+            Dim outputFilePath As String = clsRutas.Local(diDestino & "\" & filename)
 
             objPrint.Copies = 1
             objPrint.IsLandscape = False
@@ -159,7 +159,7 @@ Partial Module ModelWarehouse
 
         For page = 0 To total_pages
 
-            Dim diDestino = "C:\MerchantExportCH\"
+            Dim diDestino = clsRutas.Local("C:\MerchantExportCH\")
 
             Dim filename As String = "picking_list_" & batch & "_" & page & ".pdf"
 
@@ -235,11 +235,11 @@ Partial Module ModelWarehouse
             xgr.Dispose()
 
             pdf_doc.SetLicenseInfo("companyName", "licenseKey")
-            pdf_doc.Save(diDestino & "\" & filename)
+            pdf_doc.Save(clsRutas.Local(diDestino & "\" & filename))
 
 
             Dim objPrint As PdfPrint = New PdfPrint("demoCompany", "demoKey")
-            Dim outputFilePath As String = diDestino & "\" & filename
+            Dim outputFilePath As String = clsRutas.Local(diDestino & "\" & filename)
 
             objPrint.Copies = 1
             objPrint.IsLandscape = False
@@ -267,7 +267,7 @@ Partial Module ModelWarehouse
     ''' </summary>
     Public Sub _printSeparatorPickingList(ByVal product_id, ByVal seller_sku, ByVal cont, ByVal batch)
 
-        Dim diDestino = "C:\MerchantExportCH\"
+        Dim diDestino = clsRutas.Local("C:\MerchantExportCH\")
 
         ' There is one file per product and batch, so reprinting a separator writes to the same
         ' name.
@@ -312,10 +312,10 @@ Partial Module ModelWarehouse
         xgr.Dispose()
 
         pdf_doc.SetLicenseInfo("companyName", "licenseKey")
-        pdf_doc.Save(diDestino & "\" & filename)
+        pdf_doc.Save(clsRutas.Local(diDestino & "\" & filename))
 
         Dim objPrint As PdfPrint = New PdfPrint("demoCompany", "demoKey")
-        Dim outputFilePath As String = diDestino & "\" & filename
+        Dim outputFilePath As String = clsRutas.Local(diDestino & "\" & filename)
 
         objPrint.Copies = 1
         objPrint.IsLandscape = False

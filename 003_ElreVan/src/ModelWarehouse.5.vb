@@ -13,7 +13,7 @@ Partial Module ModelWarehouse
         Dim item_counter = 0
 
         For indexPage = 0 To num_pages
-            Dim fic_export As String = "C:\MerchantExportCH\"
+            Dim fic_export As String = clsRutas.Local("C:\MerchantExportCH\")
             ' The page index is part of the name, so each page is saved and printed as its own
             ' file.
             Dim archivo As String = "_" & carrier_name & "_" & batch & "_" & indexPage & ".pdf"
@@ -84,10 +84,10 @@ Partial Module ModelWarehouse
             gfx.Dispose()
 
             doc.SetLicenseInfo("companyName", "licenseKey")
-            doc.Save(fic_export + "\" + archivo)
+            doc.Save(clsRutas.Local(fic_export + "\" + archivo))
 
             Dim pdfPrint As New PdfPrintingNet.PdfPrint("demoCompany", "demoKey")
-            Dim pdfFilePath = fic_export + "\" + archivo
+            Dim pdfFilePath = clsRutas.Local(fic_export + "\" + archivo)
             pdfPrint.Copies = 1
             pdfPrint.IsLandscape = False
             pdfPrint.Scale = PdfPrintingNet.PdfPrint.ScaleTypes.NoScale

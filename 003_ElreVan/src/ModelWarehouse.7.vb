@@ -54,7 +54,7 @@ Partial Module ModelWarehouse
 
             Dim output_pdf As PdfEdit.Pdf.PdfDocument = New PdfEdit.Pdf.PdfDocument
             Dim in_pdf As PdfEdit.Pdf.PdfDocument = New PdfEdit.Pdf.PdfDocument
-            Dim foldername As Object = "C:\MerchantExportCH\guias"
+            Dim foldername As Object = clsRutas.Local("C:\MerchantExportCH\guias")
             Dim cont As Integer
             Dim listPdf = New List(Of String)
             ' Rows arrive newest first, so the merged PDF starts with the newest label.
@@ -97,12 +97,12 @@ Partial Module ModelWarehouse
                 If String.Compare(carrier_name, "Estafeta", StringComparison.CurrentCultureIgnoreCase) <> 0 Then
                     ' File _0 is opened in Modify mode as the base document. Each later file is
                     ' opened in Import mode and its pages are appended.
-                    output_pdf = PdfEdit.Pdf.IO.PdfReader.Open(foldername & "\" & filename_b, PdfEdit.Pdf.IO.PdfDocumentOpenMode.Modify)
+                    output_pdf = PdfEdit.Pdf.IO.PdfReader.Open(clsRutas.Local(foldername & "\" & filename_b), PdfEdit.Pdf.IO.PdfDocumentOpenMode.Modify)
 
                     For i As Integer = 1 To dst_tk_info.Tables(0).Rows.Count - 1
                         filename_b = sale_order_id & "_" & i & ".pdf"
 
-                        in_pdf = PdfEdit.Pdf.IO.PdfReader.Open(foldername & "\" & filename_b, PdfEdit.Pdf.IO.PdfDocumentOpenMode.Import)
+                        in_pdf = PdfEdit.Pdf.IO.PdfReader.Open(clsRutas.Local(foldername & "\" & filename_b), PdfEdit.Pdf.IO.PdfDocumentOpenMode.Import)
                         For Each page As PdfEdit.Pdf.PdfPage In in_pdf.Pages
                             output_pdf.AddPage(page)
                         Next
@@ -112,14 +112,14 @@ Partial Module ModelWarehouse
 
                     output_pdf.SetLicenseInfo("companyName", "licenseKey")
                     ' The merged file <order>.pdf overwrites any earlier merge for the same order.
-                    output_pdf.Save(foldername & "\" & sale_order_id & ".pdf")
+                    output_pdf.Save(clsRutas.Local(foldername & "\" & sale_order_id & ".pdf"))
                 Else
-                    mdl.CreateMergedPDF(foldername & "\" & sale_order_id & ".pdf", listPdf.ToArray, carrier_name)
+                    mdl.CreateMergedPDF(clsRutas.Local(foldername & "\" & sale_order_id & ".pdf"), listPdf.ToArray, carrier_name)
                 End If
 
                 ' Both branches leave their result at <order>.pdf, so the return value is read
                 ' back from disk.
-                Dim pdfBase64_2 = Convert.ToBase64String(System.IO.File.ReadAllBytes(foldername & "\" & sale_order_id & ".pdf"))
+                Dim pdfBase64_2 = Convert.ToBase64String(System.IO.File.ReadAllBytes(clsRutas.Local(foldername & "\" & sale_order_id & ".pdf")))
 
                 mdl.LeeCodigoBarrasDePDF(pdfBase64_2, sale_order_id, MDIParent1.UserID_lbl.Text)
 
@@ -150,7 +150,7 @@ Partial Module ModelWarehouse
             Dim output_pdf As PdfEdit.Pdf.PdfDocument = New PdfEdit.Pdf.PdfDocument
             Dim in_pdf As PdfEdit.Pdf.PdfDocument = New PdfEdit.Pdf.PdfDocument
             Dim out_pdf As PdfEdit.Pdf.PdfDocument = New PdfEdit.Pdf.PdfDocument
-            Dim foldername As Object = "C:\MerchantExportCH\guias"
+            Dim foldername As Object = clsRutas.Local("C:\MerchantExportCH\guias")
             Dim cont As Integer
 
             For i As Integer = 0 To dst_tk_info.Tables(0).Rows.Count - 1
@@ -162,7 +162,7 @@ Partial Module ModelWarehouse
                 If Not System.IO.Directory.Exists(foldername) Then
                     System.IO.Directory.CreateDirectory(foldername)
                 End If
-                Dim FileStream As New System.IO.FileStream(foldername & "\" & filename, System.IO.FileMode.Create)
+                Dim FileStream As New System.IO.FileStream(clsRutas.Local(foldername & "\" & filename), System.IO.FileMode.Create)
                 FileStream.Write(bytes, 0, bytes.Length)
                 FileStream.Close()
 
@@ -174,12 +174,12 @@ Partial Module ModelWarehouse
                 Dim filename_b As Object
                 filename_b = sale_order_id & "_0.pdf"
 
-                output_pdf = PdfEdit.Pdf.IO.PdfReader.Open(foldername & "\" & filename_b, PdfEdit.Pdf.IO.PdfDocumentOpenMode.Modify)
+                output_pdf = PdfEdit.Pdf.IO.PdfReader.Open(clsRutas.Local(foldername & "\" & filename_b), PdfEdit.Pdf.IO.PdfDocumentOpenMode.Modify)
 
                 For i As Integer = 1 To dst_tk_info.Tables(0).Rows.Count - 1
                     filename_b = sale_order_id & "_" & i & ".pdf"
 
-                    in_pdf = PdfEdit.Pdf.IO.PdfReader.Open(foldername & "\" & filename_b, PdfEdit.Pdf.IO.PdfDocumentOpenMode.Import)
+                    in_pdf = PdfEdit.Pdf.IO.PdfReader.Open(clsRutas.Local(foldername & "\" & filename_b), PdfEdit.Pdf.IO.PdfDocumentOpenMode.Import)
 
                     ' Only the first page of each later file is appended, while
                     ' _mergeTrackingLabelBase4 appends every page.
@@ -188,9 +188,9 @@ Partial Module ModelWarehouse
                 Next
 
                 output_pdf.SetLicenseInfo("companyName", "licenseKey")
-                output_pdf.Save(foldername & "\" & sale_order_id & ".pdf")
+                output_pdf.Save(clsRutas.Local(foldername & "\" & sale_order_id & ".pdf"))
 
-                Dim FileStream As New System.IO.FileStream(foldername & "\" & sale_order_id & ".pdf", System.IO.FileMode.Open)
+                Dim FileStream As New System.IO.FileStream(clsRutas.Local(foldername & "\" & sale_order_id & ".pdf"), System.IO.FileMode.Open)
                 Dim bytes2((FileStream.Length)) As Byte
                 FileStream.Read(bytes2, 0, FileStream.Length)
                 FileStream.Close()
@@ -213,7 +213,7 @@ Partial Module ModelWarehouse
                                  ByVal carrier_name, ByRef service_type, ByRef warehouse_id, ByRef tracking_number, ByRef ID_PROCESO, ByRef BARRA, ByRef IDENTIFICADOR, ByRef BOLETA,
                                  ByRef GUIA, ByRef product_name, ByRef nombre, ByRef direccion, ByRef destino, ByRef amount) As String
         Dim cmd As New MySqlConnector.MySqlCommand
-        Dim foldername As String = "C:\MerchantExportCH\guias"
+        Dim foldername As String = clsRutas.Local("C:\MerchantExportCH\guias")
         Dim filename As String = sale_order_id & ".zpl"
         If Not System.IO.Directory.Exists(foldername) Then
             System.IO.Directory.CreateDirectory(foldername)
@@ -246,7 +246,7 @@ Partial Module ModelWarehouse
                                  ByVal carrier_name, ByRef service_type, ByRef warehouse_id, ByRef tracking_number, ByRef ID_PROCESO, ByRef BARRA, ByRef IDENTIFICADOR, ByRef BOLETA,
                                  ByRef GUIA, ByRef product_name, ByRef nombre, ByRef direccion, ByRef destino, ByRef respuesta, ByRef amount) As String
         Dim cmd As New MySqlConnector.MySqlCommand
-        Dim foldername As String = "C:\MerchantExportCH\guias"
+        Dim foldername As String = clsRutas.Local("C:\MerchantExportCH\guias")
         Dim filename As String = sale_order_id & ".zpl"
         If Not System.IO.Directory.Exists(foldername) Then
             System.IO.Directory.CreateDirectory(foldername)
@@ -280,7 +280,7 @@ Partial Module ModelWarehouse
                                      ByRef GUIA, ByRef product_name, ByRef nombre, ByRef direccion, ByRef destino, ByRef amount) As String
 
         Dim cmd_ins As New MySqlConnector.MySqlCommand
-        Dim foldername As String = "C:\MerchantExportCH\guias"
+        Dim foldername As String = clsRutas.Local("C:\MerchantExportCH\guias")
         Dim filename As String = sale_order_id & ".zpl"
         If Not System.IO.Directory.Exists(foldername) Then
             System.IO.Directory.CreateDirectory(foldername)

@@ -16,7 +16,7 @@ Partial Module ModelWarehouse
     Private Function _CreateMultiLabelWSP(sale_order_id, reference_order_number, product_id, seller_sku, quantity, carrier_name, ByRef service_type, ByRef warehouse_id, ByRef tracking_number, ByRef ID_PROCESO, ByRef BARRA, ByRef IDENTIFICADOR, ByRef BOLETA, ByRef GUIA, ByRef product_name, ByRef nombre, ByRef direccion, ByRef destino, ByRef respuesta, ByRef amount) As String
         Dim lbl As String = ""
         Dim command As New MySqlCommand
-        Dim path_multiguia As String = "C:\MerchantExportCH\guias"
+        Dim path_multiguia As String = clsRutas.Local("C:\MerchantExportCH\guias")
         ' WriteAllText replaces this file on each call, so it holds only the latest run's labels.
         Dim multi_file As String = sale_order_id & ".zpl"
         If Not Directory.Exists(path_multiguia) Then
@@ -150,7 +150,7 @@ Partial Module ModelWarehouse
         Dim multi_file As String = ""
         Dim base64 As String = ""
         Dim arrow As String()
-        path_multiguia = "C:\MerchantExportCH\guias"
+        path_multiguia = clsRutas.Local("C:\MerchantExportCH\guias")
         multi_file = sale_order_id & ".zpl"
         If Not Directory.Exists(path_multiguia) Then
             Directory.CreateDirectory(path_multiguia)

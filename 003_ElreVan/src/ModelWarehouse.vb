@@ -19,7 +19,7 @@ Partial Module ModelWarehouse
             cmd1.Parameters.AddWithValue("@sale_order_id", sale_order_id)
             Dim _endpoint = _execScalar(cmd1)
 
-            Dim SaveDirectory As String = "C:\MerchantExportCH\guias"
+            Dim SaveDirectory As String = clsRutas.Local("C:\MerchantExportCH\guias")
             Dim pdf_name = sale_order_id & ".pdf"
             Dim label_url = _endpoint
 
@@ -27,10 +27,10 @@ Partial Module ModelWarehouse
             Dim client As New System.Net.WebClient
 
 
-            client.DownloadFile(label_url, SaveDirectory & "\" & pdf_name)
+            client.DownloadFile(label_url, clsRutas.Local(SaveDirectory & "\" & pdf_name))
 
             Dim docp = New PdfEdit.Pdf.PdfDocument
-            docp = PdfEdit.Pdf.IO.PdfReader.Open(SaveDirectory & "\" & pdf_name, PdfEdit.Pdf.IO.PdfDocumentOpenMode.Modify)
+            docp = PdfEdit.Pdf.IO.PdfReader.Open(clsRutas.Local(SaveDirectory & "\" & pdf_name), PdfEdit.Pdf.IO.PdfDocumentOpenMode.Modify)
 
             Dim font = New PdfEdit.Drawing.XFont("Arial", 9)
 
@@ -66,11 +66,11 @@ Partial Module ModelWarehouse
             docp.SetLicenseInfo("companyName", "licenseKey")
             ' Saving over the downloaded file means the base64 read back below includes the
             ' stamped text.
-            docp.Save(SaveDirectory & "\" & pdf_name)
+            docp.Save(clsRutas.Local(SaveDirectory & "\" & pdf_name))
 
             Dim tracking_base64 As String
 
-            tracking_base64 = Convert.ToBase64String(File.ReadAllBytes(SaveDirectory & "\" & pdf_name))
+            tracking_base64 = Convert.ToBase64String(File.ReadAllBytes(clsRutas.Local(SaveDirectory & "\" & pdf_name)))
 
 
             ' cmd1 still holds the @sale_order_id added for the SELECT. Clearing keeps that
@@ -99,7 +99,7 @@ Partial Module ModelWarehouse
         cmd1.CommandText = "SELECT value FROM m_configuration WHERE name = 'ENDPOINT_LN_GETLABEL';"
         Dim _endpoint = _execScalar(cmd1)
 
-        Dim SaveDirectory As String = "C:\MerchantExportCH\guias"
+        Dim SaveDirectory As String = clsRutas.Local("C:\MerchantExportCH\guias")
         Dim pdf_name = sale_order_id & ".pdf"
 
         If Not System.IO.Directory.Exists(SaveDirectory) Then System.IO.Directory.CreateDirectory(SaveDirectory)
@@ -108,10 +108,10 @@ Partial Module ModelWarehouse
 
             label_url = _endpoint & "?shippment_id=" & shippment_id & "&reference_order_number=" & reference_order_number
             Dim client As New System.Net.WebClient
-            client.DownloadFile(label_url, SaveDirectory & "\" & pdf_name)
+            client.DownloadFile(label_url, clsRutas.Local(SaveDirectory & "\" & pdf_name))
 
             Dim docp = New PdfEdit.Pdf.PdfDocument
-            docp = PdfEdit.Pdf.IO.PdfReader.Open(SaveDirectory & "\" & pdf_name, PdfEdit.Pdf.IO.PdfDocumentOpenMode.Modify)
+            docp = PdfEdit.Pdf.IO.PdfReader.Open(clsRutas.Local(SaveDirectory & "\" & pdf_name), PdfEdit.Pdf.IO.PdfDocumentOpenMode.Modify)
 
             Dim font = New PdfEdit.Drawing.XFont("Arial", 9)
             Dim XG As PdfEdit.Drawing.XGraphics
@@ -139,12 +139,12 @@ Partial Module ModelWarehouse
             Next
 
             docp.SetLicenseInfo("companyName", "licenseKey")
-            docp.Save(SaveDirectory & "\" & pdf_name)
+            docp.Save(clsRutas.Local(SaveDirectory & "\" & pdf_name))
 
 
             Dim tracking_base64 As String
 
-            tracking_base64 = Convert.ToBase64String(File.ReadAllBytes(SaveDirectory & "\" & pdf_name))
+            tracking_base64 = Convert.ToBase64String(File.ReadAllBytes(clsRutas.Local(SaveDirectory & "\" & pdf_name)))
             cmd1.Parameters.Clear()
             cmd1.CommandText = "INSERT INTO sale_order_tracking_number (sale_order_id,tracking_base64,date_created) VALUES(@sale_order_id, @tracking_base64,NOW());"
             cmd1.Parameters.AddWithValue("@sale_order_id", sale_order_id)
@@ -155,7 +155,7 @@ Partial Module ModelWarehouse
         Catch ex As Exception
 
 
-            Dim fs1 As New FileStream(SaveDirectory & "\" & pdf_name, FileMode.Open)
+            Dim fs1 As New FileStream(clsRutas.Local(SaveDirectory & "\" & pdf_name), FileMode.Open)
             ' VB array bounds are inclusive, so this allocates Length + 1 bytes: a 1000-byte file
             ' gives a 1001-byte array, and the stored base64 carries one extra zero byte at the
             ' end.
@@ -194,7 +194,7 @@ Partial Module ModelWarehouse
 
         Dim cmd As New MySqlCommand
 
-        Dim SaveDirectory As String = "C:\MerchantExportCH\guias"
+        Dim SaveDirectory As String = clsRutas.Local("C:\MerchantExportCH\guias")
         Dim pdf_name = sale_order_id & ".pdf"
 
         If Not System.IO.Directory.Exists(SaveDirectory) Then System.IO.Directory.CreateDirectory(SaveDirectory)
@@ -211,7 +211,7 @@ Partial Module ModelWarehouse
             Dim label_url = _endpoint & "?order_id=" & reference_order_number & "-A"
 
             Dim client As New System.Net.WebClient
-            client.DownloadFile(label_url, SaveDirectory & "\" & pdf_name)
+            client.DownloadFile(label_url, clsRutas.Local(SaveDirectory & "\" & pdf_name))
 
 
             cmd.CommandText = "SELECT value FROM m_configuration WHERE name = 'ENDPOINT_WM_CONFIRMSHIPPING';"
@@ -221,11 +221,11 @@ Partial Module ModelWarehouse
             ' The confirm-shipping response goes to "<order>.pdf.xx" so it cannot overwrite the
             ' label just downloaded. It runs after the label download, so if only this call fails,
             ' the order is still logged and "0" is returned.
-            client.DownloadFile(label_url, SaveDirectory & "\" & pdf_name & ".xx")
+            client.DownloadFile(label_url, clsRutas.Local(SaveDirectory & "\" & pdf_name & ".xx"))
 
 
             Dim docp = New PdfEdit.Pdf.PdfDocument
-            docp = PdfEdit.Pdf.IO.PdfReader.Open(SaveDirectory & "\" & pdf_name, PdfEdit.Pdf.IO.PdfDocumentOpenMode.Modify)
+            docp = PdfEdit.Pdf.IO.PdfReader.Open(clsRutas.Local(SaveDirectory & "\" & pdf_name), PdfEdit.Pdf.IO.PdfDocumentOpenMode.Modify)
 
             Dim font = New PdfEdit.Drawing.XFont("Arial", 9)
             Dim XG As PdfEdit.Drawing.XGraphics
@@ -252,13 +252,13 @@ Partial Module ModelWarehouse
             Next
 
             docp.SetLicenseInfo("companyName", "licenseKey")
-            docp.Save(SaveDirectory & "\" & pdf_name)
+            docp.Save(clsRutas.Local(SaveDirectory & "\" & pdf_name))
 
 
             Dim tracking_base64 As String
             ' The same inclusive-bound sizing as in the LN fetcher applies here, so the encoded
             ' label ends with one extra zero byte.
-            Dim fs As New FileStream(SaveDirectory & "\" & pdf_name, FileMode.Open)
+            Dim fs As New FileStream(clsRutas.Local(SaveDirectory & "\" & pdf_name), FileMode.Open)
             Dim byte1(fs.Length) As Byte
             fs.Read(byte1, 0, CInt(fs.Length))
             fs.Close()
@@ -296,7 +296,7 @@ Partial Module ModelWarehouse
 
         Dim cmd As New MySqlCommand
 
-        Dim SaveDirectory As String = "C:\MerchantExportCH\guias"
+        Dim SaveDirectory As String = clsRutas.Local("C:\MerchantExportCH\guias")
         Dim pdf_name = sale_order_id & ".pdf"
 
         If Not System.IO.Directory.Exists(SaveDirectory) Then System.IO.Directory.CreateDirectory(SaveDirectory)
@@ -308,9 +308,9 @@ Partial Module ModelWarehouse
             Dim label_url = _endpoint & "?tracking_number=" & tracking_number
 
             Dim client As New System.Net.WebClient
-            client.DownloadFile(label_url, SaveDirectory & "\" & pdf_name)
+            client.DownloadFile(label_url, clsRutas.Local(SaveDirectory & "\" & pdf_name))
             Dim tracking_base64 As String
-            tracking_base64 = System.Convert.ToBase64String(File.ReadAllBytes(SaveDirectory & "\" & pdf_name))
+            tracking_base64 = System.Convert.ToBase64String(File.ReadAllBytes(clsRutas.Local(SaveDirectory & "\" & pdf_name)))
             If Len(tracking_base64) < 200 Then
                 Dim row As String() = New String() {sale_order_id, "ERROR", "Base64 corrupto"}
                 WarehouseDeliveryOrderListLog.DataGridView1.Rows.Add(row)
@@ -340,7 +340,7 @@ Partial Module ModelWarehouse
         ' SaveDirectory is not created in this method, so a missing folder makes WriteAllBytes
         ' throw, and the result is "0".
         Try
-            Dim SaveDirectory As String = "C:\MerchantExportCH\guias"
+            Dim SaveDirectory As String = clsRutas.Local("C:\MerchantExportCH\guias")
             Dim pdf_name = sale_order_id & ".pdf"
 
 
@@ -390,7 +390,7 @@ Partial Module ModelWarehouse
         Dim tracking_base64_response As String
         Dim cmd As New MySqlCommand
 
-        Dim SaveDirectory As String = "C:\MerchantExportCH\guias"
+        Dim SaveDirectory As String = clsRutas.Local("C:\MerchantExportCH\guias")
         Dim pdf_name As String = sale_order_id & ".pdf"
         If Not System.IO.Directory.Exists(SaveDirectory) Then System.IO.Directory.CreateDirectory(SaveDirectory)
 
@@ -452,7 +452,7 @@ Partial Module ModelWarehouse
         Dim tracking_base64_response As String
         Dim cmd As New MySqlCommand
 
-        Dim SaveDirectory As String = "C:\MerchantExportCH\guias"
+        Dim SaveDirectory As String = clsRutas.Local("C:\MerchantExportCH\guias")
         Dim pdf_name As String = sale_order_id & ".pdf"
 
 

@@ -768,7 +768,7 @@ Partial Public Class WarehouseDeliveryOrderList
                                 ' Invalid base64 throws, which ends the run through the outer
                                 ' handler.
                                 Dim fileContents As Byte() = System.Convert.FromBase64String(ret_base64)
-                                Dim myLabelPDFDirectory = "C:\MerchantExportCH\guias"
+                                Dim myLabelPDFDirectory = clsRutas.Local("C:\MerchantExportCH\guias")
                                 Dim filename As String = sale_order_id & ".pdf"
 
                                 ' Create directory for pdf
@@ -778,7 +778,7 @@ Partial Public Class WarehouseDeliveryOrderList
 
                                 ' FileMode.Create overwrites an earlier file for the same order
                                 ' id, so downloading again replaces the PDF.
-                                Dim pdf_file As New FileStream(myLabelPDFDirectory & "\" & filename, FileMode.Create)
+                                Dim pdf_file As New FileStream(clsRutas.Local(myLabelPDFDirectory & "\" & filename), FileMode.Create)
                                 pdf_file.Write(fileContents, 0, fileContents.Length)
                                 pdf_file.Close()
                             Else
@@ -822,7 +822,7 @@ Partial Public Class WarehouseDeliveryOrderList
                                 MsgBox("El pedido: " & sale_order_id & " no tiene guia  o ya fue archivada, favor de crear una antes de asignarlo." & vbNewLine & "El proceso continuará con el resto de los pedidos seleccionados", 0 Or 64, "Aviso")
                             Else
                                 Dim fileContents As Byte() = System.Convert.FromBase64String(ret_base64)
-                                Dim myLabelPDFDirectory = "C:\MerchantExportCH\guias"
+                                Dim myLabelPDFDirectory = clsRutas.Local("C:\MerchantExportCH\guias")
                                 Dim filename As String = sale_order_id & ".pdf"
 
                                 ' Create directory for pdf
@@ -830,7 +830,7 @@ Partial Public Class WarehouseDeliveryOrderList
                                     System.IO.Directory.CreateDirectory(myLabelPDFDirectory)
                                 End If
 
-                                Dim pdf_file As New FileStream(myLabelPDFDirectory & "\" & filename, FileMode.Create)
+                                Dim pdf_file As New FileStream(clsRutas.Local(myLabelPDFDirectory & "\" & filename), FileMode.Create)
                                 pdf_file.Write(fileContents, 0, fileContents.Length)
                                 pdf_file.Close()
                             End If
@@ -842,7 +842,7 @@ Partial Public Class WarehouseDeliveryOrderList
                 Next
                 MsgBox("El proceso termino con exito", 0 Or 64, "Aviso")
                 ' Opens the label folder once all rows are done.
-                Process.Start("C:\MerchantExportCH\guias")
+                Process.Start(clsRutas.Local("C:\MerchantExportCH\guias"))
 
             ElseIf whereis = "-------" Then
                 MsgBox("Seleccione una accion valida", 0 Or 64, "Aviso")

@@ -1128,7 +1128,7 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
                                     ' the results are joined with "|" again.
                                     Dim arrB64() As String = imprimirB64.Split("|")
                                     Dim ZplFinal As String = ""
-                                    Dim rutaGuia As String = "C:\MerchantExportCH\guias"
+                                    Dim rutaGuia As String = clsRutas.Local("C:\MerchantExportCH\guias")
                                     Dim fileName As String = saleId & ".zpl"
                                     For Each line As String In arrB64
 
@@ -1777,7 +1777,7 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
                                     ' merged text is not valid base64. Only the "0" sentinel is
                                     ' checked before this.
                                     Dim oByte() As Byte = Convert.FromBase64String(imprimirB64)
-                                    Dim hdpath As String = "C:\MerchantExportCH\guias"
+                                    Dim hdpath As String = clsRutas.Local("C:\MerchantExportCH\guias")
                                     Dim fileName As String = saleId & ".pdf"
 
                                     If (IO.Directory.Exists(hdpath) = False) Then
@@ -1789,7 +1789,7 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
                                     Dim oFileStream As System.IO.FileStream
                                     ' FileMode.Create overwrites an existing <saleId>.pdf.
                                     ' Downloading again replaces the earlier file.
-                                    oFileStream = New System.IO.FileStream(hdpath & "\" & fileName, System.IO.FileMode.Create)
+                                    oFileStream = New System.IO.FileStream(clsRutas.Local(hdpath & "\" & fileName), System.IO.FileMode.Create)
                                     oFileStream.Write(oByte, 0, oByte.Length)
                                     oFileStream.Close()
 
@@ -1847,7 +1847,7 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
                                 MsgBox("El pedido: " & saleId & " no tiene guia  o ya fue archivada, favor de crear una antes de asignarlo." & vbNewLine & "El proceso continuará con el resto de los pedidos seleccionados", MsgBoxStyle.Information, "Aviso")
                             Else
                                 Dim oByte() As Byte = Convert.FromBase64String(tracking)
-                                Dim hdpath As String = "C:\MerchantExportCH\guias"
+                                Dim hdpath As String = clsRutas.Local("C:\MerchantExportCH\guias")
                                 Dim fileName As String = saleId & ".pdf"
 
                                 If (IO.Directory.Exists(hdpath) = False) Then
@@ -1855,7 +1855,7 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
                                 End If
 
                                 Dim oFileStream As System.IO.FileStream
-                                oFileStream = New System.IO.FileStream(hdpath & "\" & fileName, System.IO.FileMode.Create)
+                                oFileStream = New System.IO.FileStream(clsRutas.Local(hdpath & "\" & fileName), System.IO.FileMode.Create)
                                 oFileStream.Write(oByte, 0, oByte.Length)
                                 oFileStream.Close()
                             End If
@@ -1869,7 +1869,7 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
             Next
             MsgBox("El proceso termino con exito", MsgBoxStyle.Information, "Aviso")
             ' Opens the labels folder in the shell once every row has been handled.
-            System.Diagnostics.Process.Start("C:\MerchantExportCH\guias")
+            System.Diagnostics.Process.Start(clsRutas.Local("C:\MerchantExportCH\guias"))
 
         ElseIf actionType = "-------" Then
             ' The placeholder entry in the action list. Nothing is done, but the confirmation
