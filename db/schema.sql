@@ -31,6 +31,15 @@ CREATE TABLE m_configuration (
 CREATE TABLE supplier (
   supplier_id INT AUTO_INCREMENT PRIMARY KEY,
   supplier_name VARCHAR(150) NOT NULL,
+  supplier_fiscal_name VARCHAR(150),
+  supplier_address1 VARCHAR(255),
+  supplier_address2 VARCHAR(255),
+  supplier_address3 VARCHAR(255),
+  supplier_zipcode VARCHAR(20),
+  supplier_phone VARCHAR(50),
+  supplier_tax_id VARCHAR(50),
+  contact_name VARCHAR(150),
+  contact_email VARCHAR(150),
   active TINYINT NOT NULL DEFAULT 1
 );
 
@@ -73,6 +82,7 @@ CREATE TABLE product (
   reference VARCHAR(100),
   product_name VARCHAR(255),
   supplier_id INT,
+  category_id INT,
   codebar VARCHAR(100),
   cost DECIMAL(12,2) NOT NULL DEFAULT 0,
   cost_tax_inc DECIMAL(12,2) NOT NULL DEFAULT 0,
@@ -82,7 +92,8 @@ CREATE TABLE product (
   weight DECIMAL(10,2) NOT NULL DEFAULT 0,
   height DECIMAL(10,2) NOT NULL DEFAULT 0,
   width DECIMAL(10,2) NOT NULL DEFAULT 0,
-  length DECIMAL(10,2) NOT NULL DEFAULT 0
+  length DECIMAL(10,2) NOT NULL DEFAULT 0,
+  active TINYINT NOT NULL DEFAULT 1
 );
 
 CREATE TABLE product_location (
@@ -140,8 +151,11 @@ CREATE TABLE sale_order_header (
   shipping_phone VARCHAR(50),
   shipping_zipcode VARCHAR(20),
   shipping_id_number VARCHAR(100),
+  shipping_cost DECIMAL(12,2) NOT NULL DEFAULT 0,
+  payment_id INT,
   comments TEXT,
-  mediation_status VARCHAR(50),
+  canceled_comments TEXT,
+  mediation_status VARCHAR(50) NOT NULL DEFAULT '',
   location_id_kit VARCHAR(100),
   shipment_provider VARCHAR(100),
   pack_id VARCHAR(100),
@@ -156,6 +170,9 @@ CREATE TABLE sale_order_detail (
   quantity INT NOT NULL DEFAULT 1,
   flag VARCHAR(50),
   unit_price_tax_inc DECIMAL(12,2) NOT NULL DEFAULT 0,
+  unit_price_tax_exc DECIMAL(12,2) NOT NULL DEFAULT 0,
+  quantity_shipped INT NOT NULL DEFAULT 0,
+  item_id VARCHAR(100),
   sale_order_status_id INT NOT NULL DEFAULT 1,
   product_avg_cost DECIMAL(12,2) NOT NULL DEFAULT 0,
   combination VARCHAR(255),
@@ -190,11 +207,43 @@ CREATE TABLE purchase_order_status (
   status_name VARCHAR(100) NOT NULL
 );
 
+CREATE TABLE purchase_order_header (
+  purchase_order_id INT AUTO_INCREMENT PRIMARY KEY,
+  reference VARCHAR(100),
+  date_add DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
+);
+
 CREATE TABLE purchase_order_detail (
   purchase_order_detail_id INT AUTO_INCREMENT PRIMARY KEY,
   purchase_order_id INT NOT NULL,
   product_id INT NOT NULL,
-  purchase_order_status_id INT NOT NULL DEFAULT 1
+  purchase_order_status_id INT NOT NULL DEFAULT 1,
+  c1 DECIMAL(12,2), c2 DECIMAL(12,2), c3 DECIMAL(12,2), c4 DECIMAL(12,2), c5 DECIMAL(12,2),
+  c6 DECIMAL(12,2), c7 DECIMAL(12,2), c8 DECIMAL(12,2), c9 DECIMAL(12,2), c10 DECIMAL(12,2),
+  exchange_type DECIMAL(12,4),
+  zoho_quote_id VARCHAR(100),
+  zoho_quote_number VARCHAR(100)
+);
+
+CREATE TABLE stock_move (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  user_id INT,
+  product_id INT NOT NULL,
+  source_location_id INT,
+  destination_location_id INT,
+  status_id INT,
+  move_type_id INT NOT NULL,
+  source VARCHAR(100),
+  quantity INT NOT NULL DEFAULT 0,
+  balance VARCHAR(50),
+  c1 DECIMAL(12,2), c2 DECIMAL(12,2), c3 DECIMAL(12,2), c4 DECIMAL(12,2), c5 DECIMAL(12,2), c6 DECIMAL(12,2),
+  comments TEXT,
+  date_created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
+);
+
+CREATE TABLE sale_order_payment_list (
+  payment_id INT PRIMARY KEY,
+  payment_name VARCHAR(100) NOT NULL
 );
 
 CREATE TABLE sale_order_refunds (

@@ -23,7 +23,10 @@ INSERT INTO carrier (carrier_id, carrier_name, active) VALUES
 INSERT INTO warehouse (warehouse_id, warehouse_name, reference, warehouse_type_id, active)
 VALUES (1, 'Almacen Elnoren', 'ELNOREN', 1, 1);
 
-INSERT INTO supplier (supplier_id, supplier_name, active) VALUES (1, 'Proveedor General', 1);
+INSERT INTO supplier (supplier_id, supplier_name, supplier_fiscal_name, supplier_address1, supplier_zipcode, supplier_phone,
+  supplier_tax_id, contact_name, contact_email, active)
+VALUES (1, 'Proveedor General', 'Proveedor General SpA', 'Av. Ejemplo 123', '8320000', '+56 2 2000 0000',
+  '76.000.000-0', 'Ana Perez', 'ana@proveedor.example', 1);
 
 -- Marketplaces the code names (MKP list of SaleOrderMasiveLoad).
 INSERT INTO channel (channel_name) VALUES
@@ -70,3 +73,63 @@ INSERT INTO merchant_action (action_name, action_form, action_active, action_ord
   ('Boletear Pedido/Con Datos', 'BitacoraFacturacion', 1, 13),
   ('Boletear Pedido/Aut./Carrito', 'BitacoraFacturacion', 1, 14),
   ('DESCARGAR PDF', 'BitacoraFacturacion', 1, 15);
+
+-- Sales channels as customers, with the ids the code branches on.
+INSERT INTO customer (customer_id, customer_name) VALUES
+  (23, 'Linio'), (27, 'Mercadolibre'), (80, 'Claroshop'), (81, 'Walmart'), (86, 'Mercadolibre Full'),
+  (87, 'Mercadolibre Flex'), (96, 'Elektra'), (100, 'Liverpool'), (102, 'Coppel'), (103, 'Sears'),
+  (111, 'Falabella'), (112, 'Paris'), (113, 'Ripley');
+
+INSERT INTO sale_order_payment_list (payment_id, payment_name) VALUES
+  (1, 'Efectivo'), (2, 'Transferencia'), (3, 'Tarjeta de credito'), (4, 'MercadoPago');
+
+INSERT INTO location (location_id, warehouse_id, location_name, location_type_id, barcode) VALUES
+  (1, 1, 'A-01-01', 1, 'A0101'), (2, 1, 'OC-100', 1, 'OC100');
+
+INSERT INTO product (product_id, seller_sku, reference, product_name, supplier_id, category_id, codebar, cost, cost_tax_inc,
+  cost_tax_exc, is_kit, weight, height, width, length) VALUES
+  (1, 'AUD-001', 'REF-AUD', 'Audifonos Bluetooth', 1, 1, '7800000000011', 5000, 5950, 5000, 0, 0.3, 10, 15, 5),
+  (2, 'CAR-002', 'REF-CAR', 'Cargador USB-C', 1, 1, '7800000000028', 2000, 2380, 2000, 0, 0.2, 5, 8, 3),
+  (3, 'KIT-003', 'REF-KIT', 'Kit Audifonos + Cargador', 1, 1, '7800000000035', 7000, 8330, 7000, 1, 0.5, 12, 18, 8);
+
+INSERT INTO product_location (product_id, location_id, quantity) VALUES (1, 1, 20), (2, 1, 15), (3, 1, 5);
+
+-- Base orders (ids below 1000): one line (101), several lines (102), a kit (103), a cart of two orders sharing
+-- shipping_id_number (104, 105), a spare-parts order (106); FedEx, Estafeta, DHL, Sendex and RedPack.
+INSERT INTO sale_order_header (sale_order_id, customer_id, user_id, channel_id, sale_order_type_id, sale_order_status_id,
+  carrier_id, warehouse_id, count_items, reference_order_number, shipping_status, shipping_substatus, tracking_number,
+  shipment_provider, shipping_recipient, shipping_state, shipping_address1, shipping_address2, shipping_city,
+  shipping_phone, shipping_zipcode, shipping_id_number, shipping_cost, payment_id, mediation_status, date_add) VALUES
+  (101, 27, 1, 1, 1, 1, 1, 1, 1, '2000001234', 'ready_to_ship', 'printed', 'FX100000101', 'Fedex', 'Juan Soto',
+   'Region Metropolitana', 'Los Leones 100', 'Depto 12', 'Providencia', '+56911111111', '7500000', '45000101', 3000, 4,
+   'claim_opened', NOW() - INTERVAL 3 DAY),
+  (102, 112, 1, NULL, 1, 1, 15, 1, 1, 'PA-5550102', 'pending', NULL, '8055241528464720115088', NULL, 'Maria Rojas',
+   'Valparaiso', 'Av. Brasil 200', NULL, 'Valparaiso', '+56922222222', '2340000', NULL, 0, 1, '', NOW() - INTERVAL 2 DAY),
+  (103, 27, 1, 1, 1, 6, 6, 1, 1, '2000001235', 'ready_to_ship', NULL, 'DHL0000103', 'DHL', 'Pedro Diaz',
+   'Biobio', 'Colo Colo 300', NULL, 'Concepcion', '+56933333333', '4030000', '45000103', 4500, 4, '', NOW() - INTERVAL 1 DAY),
+  (104, 27, 1, 1, 1, 1, 18, 1, 2, '2000001236', 'ready_to_ship', NULL, 'SX0000104', 'Sendex', 'Carla Mena',
+   'Region Metropolitana', 'Irarrazaval 400', NULL, 'Nunoa', '+56944444444', '7750000', 'CART-104', 3000, 4, '', NOW()),
+  (105, 27, 1, 1, 1, 1, 18, 1, 2, '2000001237', 'ready_to_ship', NULL, 'SX0000104', 'Sendex', 'Carla Mena',
+   'Region Metropolitana', 'Irarrazaval 400', NULL, 'Nunoa', '+56944444444', '7750000', 'CART-104', 0, 4, '', NOW()),
+  (106, 111, 1, NULL, 2, 1, 13, 1, 1, 'CONT-2024-01', 'pending', NULL, 'RP0000106', NULL, 'Luis Vera',
+   'Maule', 'Uno Sur 500', NULL, 'Talca', '+56955555555', '3460000', NULL, 0, 2, '', NOW());
+
+INSERT INTO sale_order_detail (sale_order_detail_id, sale_order_id, product_id, quantity, flag, unit_price_tax_inc,
+  unit_price_tax_exc, sale_order_status_id, item_id, date_add) VALUES
+  (201, 101, 1, 1, 'MLC100101', 19990, 16798, 1, 'MLC100101', NOW() - INTERVAL 3 DAY),
+  (202, 102, 1, 1, NULL, 19990, 16798, 1, NULL, NOW() - INTERVAL 2 DAY),
+  (203, 102, 2, 2, NULL, 0, 6714, 1, NULL, NOW() - INTERVAL 2 DAY),
+  (204, 103, 3, 1, 'MLC100103', 27990, 23521, 6, 'MLC100103', NOW() - INTERVAL 1 DAY),
+  (205, 104, 1, 1, 'MLC100104', 19990, 16798, 1, 'MLC100104', NOW()),
+  (206, 105, 2, 1, 'MLC100105', 7990, 6714, 1, 'MLC100105', NOW()),
+  (207, 106, 2, 3, NULL, 7990, 6714, 1, NULL, NOW());
+
+INSERT INTO sale_order_tracking (sale_order_id, sale_order_detail_id, sale_order_status_id, date_created) VALUES
+  (103, 204, 6, NOW() - INTERVAL 1 DAY);
+
+-- The purchase order behind order 101's stock: its location is named after the purchase order's reference.
+INSERT INTO purchase_order_header (purchase_order_id, reference) VALUES (100, 'OC-100');
+INSERT INTO purchase_order_detail (purchase_order_id, product_id, purchase_order_status_id, c1, c2, c3, exchange_type)
+VALUES (100, 1, 2, 4500, 300, 200, 1);
+INSERT INTO stock_move (user_id, product_id, source_location_id, destination_location_id, status_id, move_type_id, source, quantity)
+VALUES (1, 1, 2, 1, 1, 3, '101', 1);

@@ -1,5 +1,6 @@
 using System;
 using System.Configuration;
+using System.Diagnostics;
 using System.IO;
 
 namespace MerchantBLLWPF.Modelos
@@ -20,6 +21,19 @@ namespace MerchantBLLWPF.Modelos
             if (ruta.StartsWith(Origen, StringComparison.OrdinalIgnoreCase))
                 ruta = carpeta + ruta.Substring(Origen.Length);
             return ruta.Replace('\\', Path.DirectorySeparatorChar);
+        }
+
+        /// <summary>
+        /// Opens a file, folder or address (through Local) as the desktop does: the shell on Windows,
+        /// xdg-open elsewhere, since Mono's shell execute doesn't hand paths and addresses on to it.
+        /// </summary>
+        public static void Abre(string ruta)
+        {
+            ruta = Local(ruta);
+            if (Path.DirectorySeparatorChar == '\\')
+                Process.Start(ruta);
+            else
+                Process.Start(new ProcessStartInfo("xdg-open", "\"" + ruta + "\"") { UseShellExecute = false });
         }
     }
 }

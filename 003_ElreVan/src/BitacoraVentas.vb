@@ -190,6 +190,7 @@ Public Class BitacoraVentas
             "	z.exchange_type," & vbCrLf &
             "    z.zoho_quote_id," & vbCrLf &
             "	z.zoho_quote_number," & vbCrLf &
+            "	z.purchase_order_id," & vbCrLf &
             "	`p`.`codebar` AS `codebar`," & vbCrLf &
             "	`p`.`seller_sku` AS `seller_sku`," & vbCrLf &
             "	`p`.`is_kit` AS `is_kit`," & vbCrLf &
@@ -864,7 +865,7 @@ Public Class BitacoraVentas
         file.Close()
         MsgBox("Se exporto correctamente")
         ' This opens the export folder so the new file can be found.
-        Process.Start(clsRutas.Local("C:\MerchantExportCH"))
+        clsRutas.Abre("C:\MerchantExportCH")
     End Sub
 
     Private Sub DataGridView1_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
@@ -961,11 +962,11 @@ Public Class BitacoraVentas
             SaleOrderDetailForm.SaleOrderIdTxt.Text = _SaleOrderId
             SaleOrderDetailForm.ShowDialog()
         ElseIf e.ColumnIndex = 11 Then
-            If IsDBNull(DataGridView1.CurrentRow.Cells("purchase_order_id").Value) Then
+            If IsDBNull(DataGridView1.CurrentRow.DataBoundItem("purchase_order_id")) Then
             Else
                 Dim _purchase_order_id As Integer
-                _purchase_order_id = DataGridView1.CurrentRow.Cells("purchase_order_id").Value
-                Process.Start("https://www.dashboard.example/_dashboard/go/print_purchase_order.html?poid=" & _purchase_order_id)
+                _purchase_order_id = DataGridView1.CurrentRow.DataBoundItem("purchase_order_id")
+                clsRutas.Abre("https://www.dashboard.example/_dashboard/go/print_purchase_order.html?poid=" & _purchase_order_id)
             End If
         ElseIf e.ColumnIndex = 10 Then
             Dim current_stock As String = DataGridView1.CurrentRow.Cells("product_id").Value

@@ -193,12 +193,12 @@ Public Class BitacoraVentas_ListaDocumentos
         Dim URL
         If e.ColumnIndex = 16 Then
             URL = dgvFacturas.CurrentRow.Cells("Url_PDF").Value
-            ' Process.Start hands the link to the Windows shell, which opens it in the associated
+            ' clsRutas.Abre hands the link to the desktop, which opens it in the associated
             ' program without waiting for it.
-            Process.Start(URL)
+            clsRutas.Abre(URL)
         ElseIf e.ColumnIndex = 17 Then
             URL = dgvFacturas.CurrentRow.Cells("URL_Xmlx").Value
-            Process.Start(URL)
+            clsRutas.Abre(URL)
         End If
 
     End Sub

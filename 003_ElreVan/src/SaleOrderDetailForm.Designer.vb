@@ -42,6 +42,7 @@ Partial Class SaleOrderDetailForm
         Me.isKitLBL = New Telerik.WinControls.UI.RadLabel()
         Me.isCartLBL = New Telerik.WinControls.UI.RadLabel()
         Me.MainTab = New System.Windows.Forms.TabControl()
+        Me.ChangePaymentBtn = New Telerik.WinControls.UI.RadButton()
         Me.TabPage2 = New System.Windows.Forms.TabPage()
         Me.TabPage3 = New System.Windows.Forms.TabPage()
         Me.MainTab.SuspendLayout()
@@ -93,8 +94,16 @@ Partial Class SaleOrderDetailForm
         '
         Me.PaymentNameTxt.Location = New System.Drawing.Point(12, 168)
         Me.PaymentNameTxt.Name = "PaymentNameTxt"
-        Me.PaymentNameTxt.Size = New System.Drawing.Size(250, 20)
+        Me.PaymentNameTxt.Size = New System.Drawing.Size(170, 20)
         Me.PaymentNameTxt.TabIndex = 6
+        '
+        'ChangePaymentBtn
+        '
+        Me.ChangePaymentBtn.Location = New System.Drawing.Point(186, 166)
+        Me.ChangePaymentBtn.Name = "ChangePaymentBtn"
+        Me.ChangePaymentBtn.Size = New System.Drawing.Size(76, 22)
+        Me.ChangePaymentBtn.TabIndex = 19
+        Me.ChangePaymentBtn.Text = "Cambiar"
         '
         'ShippingIdNumberTxt
         '
@@ -230,6 +239,7 @@ Partial Class SaleOrderDetailForm
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(540, 470)
         Me.Controls.Add(Me.MainTab)
+        Me.Controls.Add(Me.ChangePaymentBtn)
         Me.Controls.Add(Me.isCartLBL)
         Me.Controls.Add(Me.isKitLBL)
         Me.Controls.Add(Me.CustomerIdLBL)
@@ -286,4 +296,5 @@ Partial Class SaleOrderDetailForm
     Friend WithEvents MainTab As System.Windows.Forms.TabControl
     Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents ChangePaymentBtn As Telerik.WinControls.UI.RadButton
 End Class

@@ -842,7 +842,7 @@ Partial Public Class WarehouseDeliveryOrderList
                 Next
                 MsgBox("El proceso termino con exito", 0 Or 64, "Aviso")
                 ' Opens the label folder once all rows are done.
-                Process.Start(clsRutas.Local("C:\MerchantExportCH\guias"))
+                clsRutas.Abre("C:\MerchantExportCH\guias")
 
             ElseIf whereis = "-------" Then
                 MsgBox("Seleccione una accion valida", 0 Or 64, "Aviso")

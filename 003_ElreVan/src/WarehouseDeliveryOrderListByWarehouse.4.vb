@@ -1869,7 +1869,7 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
             Next
             MsgBox("El proceso termino con exito", MsgBoxStyle.Information, "Aviso")
             ' Opens the labels folder in the shell once every row has been handled.
-            System.Diagnostics.Process.Start(clsRutas.Local("C:\MerchantExportCH\guias"))
+            clsRutas.Abre("C:\MerchantExportCH\guias")
 
         ElseIf actionType = "-------" Then
             ' The placeholder entry in the action list. Nothing is done, but the confirmation

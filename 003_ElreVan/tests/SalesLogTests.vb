@@ -1,0 +1,112 @@
+Imports System.IO
+Imports System.Windows.Forms
+
+' Bitacoras > Bitacora Ventas (BitacoraVentas) as the menu opens it, against the seeded orders.
+Public Class SalesLogTests
+
+    Private Shared Function OpenLog() As BitacoraVentas
+        Ui.SignIn()
+        Ui.Main.BitacoraDeVentasToolStripMenuItem.PerformClick()
+        Return ElreVan.My.MyProject.Forms.BitacoraVentas
+    End Function
+
+    Private Shared Function Search(log As BitacoraVentas, Optional text As String = "") As List(Of String)
+        log.SearchTxt.Text = text
+        Return Ui.WithDialogs(Sub() log.Button3.PerformClick())
+    End Function
+
+    Private Shared Function Ids(log As BitacoraVentas) As List(Of Integer)
+        Return log.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CInt(r.Cells("sale_order_id").Value)).ToList()
+    End Function
+
+    <Fact>
+    Public Sub SearchListsTheSeededOrderLinesAndTotals()
+        Dim log = OpenLog()
+        Search(log)
+        Assert.Equal({106, 105, 104, 103, 102, 102, 101}, Ids(log).Take(7))
+        Assert.Equal("Resultado: 7 registros", log.GroupBox2.Text)
+        ' 19990 + 19990 + 2 x 6714 (no tax-inclusive price) + 27990 + 19990 + 7990 + 3 x 7990
+        Assert.Equal((19990D + 19990D + 13428D + 27990D + 19990D + 7990D + 23970D).ToString("0,0.00"), log.TXTTotalAmount.Text)
+    End Sub
+
+    <Fact>
+    Public Sub ExportWritesTheTickedRowsIntoTheExportFolder()
+        Dim log = OpenLog()
+        Search(log, "2000001234,PA-5550102")
+        Assert.Equal({102, 102, 101}, Ids(log))
+        log.DataGridView1.Rows(2).Cells("chk").Value = True
+        Dim folder = Directory.CreateDirectory(Configuration.ConfigurationManager.AppSettings("ExportFolder")).FullName
+        Dim before = Directory.GetFiles(folder, "bitacora_ventas_*.txt").ToDictionary(Function(f) f, Function(f) File.GetLastWriteTimeUtc(f))
+        Dim opened = DesktopUi.Opened(Sub() Ui.WithDialogs(Sub() log.Button5.PerformClick()))
+        Assert.Equal({folder}, opened)
+        Dim written = Directory.GetFiles(folder, "bitacora_ventas_*.txt").Single(Function(f) Not before.ContainsKey(f) OrElse before(f) <> File.GetLastWriteTimeUtc(f))
+        Dim lines = File.ReadAllLines(written)
+        Assert.Equal(2, lines.Length)
+        Assert.StartsWith("chk;count_items;sale_order_id;status_name;", lines(0))
+        Assert.StartsWith("True;1;101;Pendiente;ready_to_ship;2000001234;1;AUD-001;", lines(1))
+    End Sub
+End Class
+
+Public Class SalesLogOrderWindowTests
+
+    Private Shared Function SearchedLog() As BitacoraVentas
+        Ui.SignIn()
+        Ui.Main.BitacoraDeVentasToolStripMenuItem.PerformClick()
+        Dim log = ElreVan.My.MyProject.Forms.BitacoraVentas
+        log.SearchTxt.Text = ""
+        Ui.WithDialogs(Sub() log.Button3.PerformClick())
+        Return log
+    End Function
+
+    Private Shared Function TabsShownFor(log As BitacoraVentas, saleOrderId As Integer) As String
+        Dim tabs As String = Nothing
+        Ui.WithDialogs(Sub() GridUi.DoubleClickCell(log.DataGridView1, GridUi.RowOf(log.DataGridView1, "sale_order_id", saleOrderId), "sale_order_id"),
+                       Sub(f)
+                           Dim detail = DirectCast(f, SaleOrderDetailForm)
+                           Assert.Equal(saleOrderId.ToString(), detail.SaleOrderIdTxt.Text)
+                           tabs = String.Join(",", detail.MainTab.TabPages.Cast(Of TabPage)().Select(Function(p) p.Name))
+                       End Sub)
+        Return tabs
+    End Function
+
+    <Fact>
+    Public Sub DoubleClickOnTheOrderOpensItsDetailWithOnlyItsTabs()
+        Dim log = SearchedLog()
+        Assert.Equal("TabPage2", TabsShownFor(log, 103))
+        Assert.Equal("TabPage3", TabsShownFor(log, 104))
+        Assert.Equal("", TabsShownFor(log, 101))
+    End Sub
+
+    <Fact>
+    Public Sub DetailWindowChangesThePaymentForm()
+        Dim log = SearchedLog()
+        Ui.WithDialogs(Sub() GridUi.DoubleClickCell(log.DataGridView1, GridUi.RowOf(log.DataGridView1, "sale_order_id", 106), "sale_order_id"),
+                       Sub(f)
+                           Dim detail = DirectCast(f, SaleOrderDetailForm)
+                           detail.ChangePaymentBtn.PerformClick()
+                           Dim pay = ElreVan.My.MyProject.Forms.SaleOrderDetailChangePayForm
+                           Assert.Equal("106", pay.SaleOrderIDTxt.Text)
+                           pay.NewPaymentForm.SelectedValue = 4
+                           pay.Button1.PerformClick()
+                           Assert.Equal("4", detail.PaymentNameTxt.Text)
+                       End Sub)
+        Assert.Equal("4", Ui.Scalar("SELECT payment_id FROM sale_order_header WHERE sale_order_id = 106"))
+    End Sub
+
+    <Fact>
+    Public Sub QuantityProductAndUserOpenTheirWindowsAndPage()
+        Dim log = SearchedLog()
+        Dim row = GridUi.RowOf(log.DataGridView1, "sale_order_id", 101)
+        Dim stock As DataTable = Nothing
+        Ui.WithDialogs(Sub() GridUi.DoubleClickCell(log.DataGridView1, row, "quantity"),
+                       Sub(f) stock = DirectCast(DirectCast(f, WarehouseInventoryListStockLocation).DataGridView1.DataSource, DataTable))
+        Assert.Equal("A-01-01", stock.Rows(0)("location_name"))
+        Assert.Equal(20, CInt(stock.Rows(0)("quantity")))
+        Dim product As String = Nothing
+        Ui.WithDialogs(Sub() GridUi.DoubleClickCell(log.DataGridView1, row, "product_id"),
+                       Sub(f) product = DirectCast(f, ProductFormfrm).TXTProductID.Text)
+        Assert.Equal("1", product)
+        Assert.Equal({"https://www.dashboard.example/_dashboard/go/print_purchase_order.html?poid=100"},
+                     DesktopUi.Opened(Sub() GridUi.DoubleClickCell(log.DataGridView1, row, "user_name")))
+    End Sub
+End Class
