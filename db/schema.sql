@@ -229,6 +229,10 @@ CREATE TABLE return_manifest (
   id_return INT
 );
 
+-- Closes a reception batch (RecepcionPaquete, Cerrar): its rows are stamped as synchronised.
+CREATE PROCEDURE SP_ReturnManifest(IN in_batch VARCHAR(50))
+  UPDATE return_manifest SET date_sync = NOW() WHERE batch = in_batch AND date_sync IS NULL;
+
 CREATE TABLE tblResults (
   id INT AUTO_INCREMENT PRIMARY KEY,
   channel_name VARCHAR(100),
