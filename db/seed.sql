@@ -77,5 +77,5 @@ INSERT INTO product (product_id, seller_sku, product_name) VALUES
   (9000, 'SKU-9000', 'Audifonos Bluetooth'), (9001, 'SKU-9001', 'Parlante Portatil');
 INSERT INTO sale_order_header (sale_order_id, customer_id, user_id, shipping_recipient, date_add) VALUES
   (9000, 9000, 1, 'Maria Nuñez', '2024-03-01 10:00:00'), (9001, 9000, 1, 'Jose Perez', '2024-03-02 11:30:00');
-INSERT INTO sale_order_detail (sale_order_id, product_id, quantity, unit_price_tax_inc) VALUES
-  (9000, 9000, 1, 19990), (9001, 9001, 3, 1500);
+INSERT INTO sale_order_detail (sale_order_detail_id, sale_order_id, product_id, quantity, unit_price_tax_inc) VALUES
+  (9000, 9000, 9000, 1, 19990), (9001, 9001, 9001, 3, 1500);
