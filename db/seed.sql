@@ -133,3 +133,12 @@ INSERT INTO purchase_order_detail (purchase_order_id, product_id, purchase_order
 VALUES (100, 1, 2, 4500, 300, 200, 1);
 INSERT INTO stock_move (user_id, product_id, source_location_id, destination_location_id, status_id, move_type_id, source, quantity)
 VALUES (1, 1, 2, 1, 1, 3, '101', 1);
+
+-- Orders a refund (Refund_Invoice, Buscar) looks up: one piece and three pieces.
+INSERT INTO customer (customer_id, customer_name) VALUES (9000, 'Paris');
+INSERT INTO product (product_id, seller_sku, product_name) VALUES
+  (9000, 'SKU-9000', 'Audifonos Bluetooth'), (9001, 'SKU-9001', 'Parlante Portatil');
+INSERT INTO sale_order_header (sale_order_id, customer_id, user_id, shipping_recipient, date_add) VALUES
+  (9000, 9000, 1, 'Maria Nuñez', '2024-03-01 10:00:00'), (9001, 9000, 1, 'Jose Perez', '2024-03-02 11:30:00');
+INSERT INTO sale_order_detail (sale_order_detail_id, sale_order_id, product_id, quantity, unit_price_tax_inc) VALUES
+  (9000, 9000, 9000, 1, 19990), (9001, 9001, 9001, 3, 1500);
