@@ -6,6 +6,7 @@ Public Class SalesLogTests
 
     Private Shared Function OpenLog() As BitacoraVentas
         Ui.SignIn()
+        ElreVan.My.MyProject.Forms.BitacoraVentas.Dispose()
         Ui.Main.BitacoraDeVentasToolStripMenuItem.PerformClick()
         Return ElreVan.My.MyProject.Forms.BitacoraVentas
     End Function
@@ -19,14 +20,59 @@ Public Class SalesLogTests
         Return log.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CInt(r.Cells("sale_order_id").Value)).ToList()
     End Function
 
+    ' The base orders' channel order numbers: other seeded orders don't use them.
+    Private Const BaseOrders = "2000001234,PA-5550102,2000001235,2000001236,2000001237,CONT-2024-01"
+
     <Fact>
-    Public Sub SearchListsTheSeededOrderLinesAndTotals()
+    Public Sub SearchListsTheOrderLinesAndTotals()
         Dim log = OpenLog()
-        Search(log)
-        Assert.Equal({106, 105, 104, 103, 102, 102, 101}, Ids(log).Take(7))
+        Search(log, BaseOrders)
+        Assert.Equal({106, 105, 104, 103, 102, 102, 101}, Ids(log))
         Assert.Equal("Resultado: 7 registros", log.GroupBox2.Text)
         ' 19990 + 19990 + 2 x 6714 (no tax-inclusive price) + 27990 + 19990 + 7990 + 3 x 7990
         Assert.Equal((19990D + 19990D + 13428D + 27990D + 19990D + 7990D + 23970D).ToString("0,0.00"), log.TXTTotalAmount.Text)
+    End Sub
+
+    Private Shared Sub SelectOnly(list As Telerik.WinControls.UI.RadListControl, value As Object)
+        list.ClearSelected()
+        list.SelectedValue = value
+    End Sub
+
+    <Fact>
+    Public Sub EachFilterNarrowsTheSearch()
+        Dim log = OpenLog()
+        SelectOnly(log.CustomerIdLB, 112)
+        Search(log, BaseOrders)
+        Assert.Equal({102, 102}, Ids(log))
+        SelectOnly(log.CustomerIdLB, 0)
+
+        SelectOnly(log.StatusIdLB, 6)
+        Search(log, BaseOrders)
+        Assert.Equal({103}, Ids(log))
+        SelectOnly(log.StatusIdLB, 0)
+
+        SelectOnly(log.ChannelStatusLB, "pending")
+        Search(log, BaseOrders)
+        Assert.Equal({106, 102, 102}, Ids(log))
+        SelectOnly(log.ChannelStatusLB, "--Todos--")
+
+        log.OrderTypeCB.SelectedValue = 2
+        Search(log, BaseOrders)
+        Assert.Equal({106}, Ids(log))
+        log.OrderTypeCB.SelectedValue = 0
+
+        log.chb_FilterByDate.Checked = True
+        log.DateTimePicker1.Value = Today.AddDays(-3)
+        log.DateTimePicker2.Value = Today.AddDays(-3)
+        Search(log, BaseOrders)
+        Assert.Equal({101}, Ids(log))
+        log.DateTimePicker2.Value = Today.AddDays(-4)
+        Dim said = Search(log, BaseOrders)
+        Assert.Contains(said, Function(t) t.Contains("La fecha final debe ser posterior a la inicial."))
+        log.chb_FilterByDate.Checked = False
+
+        said = Search(log, "no-such-order")
+        Assert.Contains(said, Function(t) t.Contains("Sin resultados en la busqueda"))
     End Sub
 
     <Fact>
@@ -51,6 +97,7 @@ Public Class SalesLogOrderWindowTests
 
     Private Shared Function SearchedLog() As BitacoraVentas
         Ui.SignIn()
+        ElreVan.My.MyProject.Forms.BitacoraVentas.Dispose()
         Ui.Main.BitacoraDeVentasToolStripMenuItem.PerformClick()
         Dim log = ElreVan.My.MyProject.Forms.BitacoraVentas
         log.SearchTxt.Text = ""

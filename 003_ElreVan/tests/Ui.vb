@@ -31,7 +31,7 @@ Friend Module Ui
         AddHandler closer.Tick, Sub()
                                     For Each f In Application.OpenForms.OfType(Of Form)().Where(Function(x) x.Modal AndAlso Not handled.Contains(x)).ToList()
                                         handled.Add(f)
-                                        seen.Add(f.Text & ": " & String.Join(" ", AllControls(f).OfType(Of Label)().Select(Function(l) l.Text)))
+                                        seen.Add(f.Text & ": " & MessageOf(f) & String.Join(" ", AllControls(f).OfType(Of Label)().Select(Function(l) l.Text)))
                                         If answer IsNot Nothing Then answer(f)
                                         If f.Visible Then f.Close()
                                     Next
@@ -44,6 +44,12 @@ Friend Module Ui
             closer.Stop()
         End Try
         Return seen
+    End Function
+
+    ''' <summary>The text of a message box (Mono draws it, with no label).</summary>
+    Private Function MessageOf(f As Form) As String
+        Dim field = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Return If(field Is Nothing, "", CStr(field.GetValue(f)))
     End Function
 
     ''' <summary>Clicks the button of a message box whose text is given (as "Yes", "No").</summary>
