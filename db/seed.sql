@@ -142,3 +142,39 @@ INSERT INTO sale_order_header (sale_order_id, customer_id, user_id, shipping_rec
   (9000, 9000, 1, 'Maria Nuñez', '2024-03-01 10:00:00'), (9001, 9000, 1, 'Jose Perez', '2024-03-02 11:30:00');
 INSERT INTO sale_order_detail (sale_order_detail_id, sale_order_id, product_id, quantity, unit_price_tax_inc) VALUES
   (9000, 9000, 9000, 1, 19990), (9001, 9001, 9001, 3, 1500);
+
+-- Carrier tracking and Zoho: addresses and keys of the services the sales log asks (the service stand-in here).
+INSERT INTO m_configuration (name, value) VALUES
+  ('ENDPOINT_FEDEXTRACKING', 'http://127.0.0.1:8085/fedex/track/v1/trackingnumbers'),
+  ('ENDPOINT_FEDEXTRACKING_KEY', 'fedex-track-key'),
+  ('ENDPOINT_ESTAFETACONSULTAENVIOS', 'http://127.0.0.1:8085/estafeta/consulta/Service.asmx'),
+  ('ENDPOINT_SRENVIOS', 'http://127.0.0.1:8085/srenvios/v1/tracking'),
+  ('ENDPOINT_SRENVIOS_APIKEY', 'srenvios-key'),
+  ('ENDPOINT_ZOHO', 'http://127.0.0.1:8085/zoho/'),
+  ('ENDPOINT_ZOHO_TOKEN', 'zoho-token');
+
+-- Orders whose carrier status and Zoho record the sales log's actions update (7000-7999): FedEx, Estafeta, DHL
+-- (through SrEnvios), a FedEx number FedEx doesn't know, and a spare-parts order for Zoho.
+INSERT INTO sale_order_header (sale_order_id, customer_id, user_id, sale_order_type_id, carrier_id, warehouse_id,
+  reference_order_number, shipping_status, tracking_number, shipping_recipient, date_add) VALUES
+  (7001, 112, 1, 1, 1, 1, 'T7-FEDEX', 'shipped', 'FX100007001', 'Ana Fuentes', NOW()),
+  (7002, 112, 1, 1, 15, 1, 'T7-ESTAFETA', 'shipped', '8055241528464727002000', 'Ana Fuentes', NOW()),
+  (7003, 112, 1, 1, 6, 1, 'T7-DHL', 'shipped', 'DHL0007003', 'Ana Fuentes', NOW()),
+  (7004, 112, 1, 1, 1, 1, 'T7-UNKNOWN', 'shipped', 'FX999999999', 'Ana Fuentes', NOW()),
+  (7005, 111, 1, 2, 13, 1, 'CONT-7005', 'pending', 'RP0007005', 'Luis Vera', NOW());
+INSERT INTO sale_order_detail (sale_order_detail_id, sale_order_id, product_id, quantity, unit_price_tax_inc, sale_order_status_id) VALUES
+  (7001, 7001, 1, 1, 19990, 11), (7002, 7002, 1, 1, 19990, 11), (7003, 7003, 1, 1, 19990, 11),
+  (7004, 7004, 1, 1, 19990, 11), (7005, 7005, 2, 2, 7990, 1);
+-- Order 7005's spare parts came in purchase order 7005 (its costs c1..c3), received into location 'OC-7005'.
+INSERT INTO location (location_id, warehouse_id, location_name, location_type_id) VALUES (7005, 1, 'OC-7005', 1);
+INSERT INTO purchase_order_header (purchase_order_id, reference) VALUES (7005, 'OC-7005');
+INSERT INTO purchase_order_detail (purchase_order_id, product_id, purchase_order_status_id, c1, c2, c3, exchange_type)
+VALUES (7005, 2, 2, 1800, 150, 50, 1);
+INSERT INTO stock_move (user_id, product_id, source_location_id, destination_location_id, status_id, move_type_id, source, quantity)
+VALUES (1, 2, 7005, 1, 1, 3, '7005', 2);
+
+-- Results of the marketplace order import that Catalogo > Pedidos Pendientes lists.
+INSERT INTO tblResults (channel_name, meli_oid, sale_order_id, product, result, date_created) VALUES
+  ('Mercadolibre', '2000001299', NULL, 'MLC-SIN-SKU', 'ITEM NOT FOUND', NOW() - INTERVAL 1 HOUR),
+  ('Mercadolibre', '2000001234', 101, 'AUD-001', 'CREATED', NOW() - INTERVAL 3 DAY),
+  ('Mercadolibre', '2000001234', 101, 'AUD-001', 'DUPLICATED', NOW() - INTERVAL 2 DAY);

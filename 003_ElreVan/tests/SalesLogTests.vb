@@ -157,3 +157,66 @@ Public Class SalesLogOrderWindowTests
                      DesktopUi.Opened(Sub() GridUi.DoubleClickCell(log.DataGridView1, row, "user_name")))
     End Sub
 End Class
+
+' Aplicar of the sales log: the carriers' tracking and the Zoho sync, against the service stand-in.
+Public Class SalesLogActionTests
+
+    Private Shared Function Apply(search As String, action As String) As List(Of String)
+        Ui.SignIn()
+        ElreVan.My.MyProject.Forms.BitacoraVentas.Dispose()
+        Ui.Main.BitacoraDeVentasToolStripMenuItem.PerformClick()
+        Dim log = ElreVan.My.MyProject.Forms.BitacoraVentas
+        log.SearchTxt.Text = search
+        Ui.WithDialogs(Sub() log.Button3.PerformClick())
+        log.LinkSelectAll.Links(0).Enabled = True
+        GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(log.LinkSelectAll, {New LinkLabelLinkClickedEventArgs(log.LinkSelectAll.Links(0))})
+        log.ActionMerchantCB.SelectedIndex = log.ActionMerchantCB.Items.ToList().FindIndex(Function(i) i.Text = action)
+        Return Ui.WithDialogs(Sub() log.Button2.PerformClick(), Sub(f) If f.Text = "Aviso" AndAlso f.Controls.OfType(Of Button)().Any(Function(b) b.Text.Replace("&", "") = "Yes") Then Ui.Click(f, "Yes"))
+    End Function
+
+    Private Shared Function CarrierStatus(saleOrderId As Integer) As String
+        Return Ui.Scalar("SELECT IFNULL(carrier_shipping_status, 'NULL') FROM sale_order_header WHERE sale_order_id = @p0", saleOrderId)
+    End Function
+
+    <Fact>
+    Public Sub CarrierStatusIsReadFromEachCarrier()
+        Dim said = Apply("T7-FEDEX,T7-ESTAFETA,T7-DHL", "EstatusPaqueteria")
+        Assert.Contains(said, Function(t) t.Contains("El proceso termino con exito"))
+        Assert.Equal("Delivered", CarrierStatus(7001))
+        Assert.Equal("ENTREGADO", CarrierStatus(7002))
+        Assert.Equal("En reparto", CarrierStatus(7003))
+    End Sub
+
+    <Fact>
+    Public Sub ANumberTheCarrierDoesntKnowLeavesTheStatus()
+        Apply("T7-UNKNOWN", "EstatusPaqueteria")
+        Assert.Equal("NULL", CarrierStatus(7004))
+        Assert.Contains("TRACKING.TRACKINGNUMBER.NOTFOUND", Ui.Scalar("SELECT response_str FROM pcg_request WHERE source = 'FedexTracking' AND request_str LIKE '%FX999999999%' ORDER BY id DESC LIMIT 1"))
+    End Sub
+
+    <Fact>
+    Public Sub SyncZohoUpdatesTheSparePartsRecord()
+        Apply("CONT-7005", "SyncZoho")
+        Dim record = Newtonsoft.Json.Linq.JObject.Parse(ModelZoho._SearchInZohoForms("order-management-cross-border", "Facturacion_MT_ELT_Report", "Numero_contenedor=CONT-7005"))
+        Assert.Equal("Nueva API v2-UPD-", CStr(record.SelectToken("included[0].attributes.product_name")))
+    End Sub
+End Class
+
+Public Class PendingOrdersTests
+
+    <Fact>
+    Public Sub PendingOrdersListsTheImportResultsByStatus()
+        Ui.SignIn()
+        ElreVan.My.MyProject.Forms.CatPendingOrders.Dispose()
+        Ui.Main.PedidosPendientesToolStripMenuItem.PerformClick()
+        Dim pending = ElreVan.My.MyProject.Forms.CatPendingOrders
+        Ui.WithDialogs(Sub() pending.Button3.PerformClick())
+        Assert.True(pending.DataGridView1.Rows.Count >= 3)
+        pending.StatusCB.SelectedIndex = 1
+        Ui.WithDialogs(Sub() pending.Button3.PerformClick())
+        Assert.Equal("ITEM NOT FOUND", pending.StatusCB.SelectedItem.Text)
+        Assert.All(pending.DataGridView1.Rows.Cast(Of DataGridViewRow)(), Sub(r) Assert.Equal("ITEM NOT FOUND", r.Cells(4).Value))
+        Assert.Contains(pending.DataGridView1.Rows.Cast(Of DataGridViewRow)(), Function(r) CStr(r.Cells(1).Value) = "2000001299")
+    End Sub
+End Class
