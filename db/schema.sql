@@ -134,12 +134,19 @@ CREATE TABLE sale_order_header (
   shipping_recipient VARCHAR(150),
   shipping_state VARCHAR(100),
   shipping_neighborhood VARCHAR(150),
+  shipping_country VARCHAR(10),
+  total_price_tax_inc DECIMAL(12,2) NOT NULL DEFAULT 0,
+  total_price_tax_exc DECIMAL(12,2) NOT NULL DEFAULT 0,
+  total_cost_tax_inc DECIMAL(12,2) NOT NULL DEFAULT 0,
+  total_cost_tax_exc DECIMAL(12,2) NOT NULL DEFAULT 0,
   shipping_address1 VARCHAR(255),
   shipping_address2 VARCHAR(255),
   shipping_city VARCHAR(100),
   shipping_phone VARCHAR(50),
   shipping_zipcode VARCHAR(20),
   shipping_id_number VARCHAR(100),
+  shipping_cost DECIMAL(12,2) NOT NULL DEFAULT 0,
+  payment_id INT,
   comments TEXT,
   mediation_status VARCHAR(50),
   location_id_kit VARCHAR(100),
@@ -156,10 +163,14 @@ CREATE TABLE sale_order_detail (
   quantity INT NOT NULL DEFAULT 1,
   flag VARCHAR(50),
   unit_price_tax_inc DECIMAL(12,2) NOT NULL DEFAULT 0,
+  unit_price_tax_exc DECIMAL(12,2) NOT NULL DEFAULT 0,
   sale_order_status_id INT NOT NULL DEFAULT 1,
   product_avg_cost DECIMAL(12,2) NOT NULL DEFAULT 0,
+  cost_tax_inc DECIMAL(12,2) NOT NULL DEFAULT 0,
+  cost_tax_exc DECIMAL(12,2) NOT NULL DEFAULT 0,
   combination VARCHAR(255),
-  date_add DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
+  date_add DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP,
+  FOREIGN KEY (product_id) REFERENCES product (product_id)
 );
 
 CREATE TABLE sale_order_tracking (
@@ -259,3 +270,95 @@ SELECT pl.product_id, pl.location_id, pl.quantity, l.location_name, l.location_t
 FROM product_location pl
   JOIN location l ON l.location_id = pl.location_id
   JOIN warehouse w ON w.warehouse_id = l.warehouse_id;
+
+-- Walmart fulfilment orders (WalmartFulfillmentLoader): one row per order line, each value as the sheet shows it;
+-- sale_order_id is the sale order SP_SyncOrders_FBW made of it.
+CREATE TABLE m_walmartorderfbw (
+  order_id VARCHAR(100),
+  purchase_order_number VARCHAR(100),
+  walmart_order_number VARCHAR(100),
+  order_date VARCHAR(50),
+  shipping_date VARCHAR(50),
+  reception_date VARCHAR(50),
+  shipping_first_name VARCHAR(150),
+  delivery_additional VARCHAR(255),
+  delivery_number VARCHAR(50),
+  delivery_street_1 VARCHAR(255),
+  delivery_street_2 VARCHAR(255),
+  delivery_city VARCHAR(100),
+  delivery_state VARCHAR(100),
+  delivery_zipcode VARCHAR(20),
+  flids VARCHAR(100),
+  line_number VARCHAR(20),
+  shipment_line_no VARCHAR(20),
+  upc VARCHAR(50),
+  state VARCHAR(50),
+  product_name VARCHAR(255),
+  shipping_method VARCHAR(100),
+  quantity VARCHAR(20),
+  seller_sku VARCHAR(100),
+  price VARCHAR(50),
+  shipping_price VARCHAR(50),
+  tax VARCHAR(50),
+  commission_without_taxes VARCHAR(50),
+  discount VARCHAR(50),
+  carrier_id VARCHAR(100),
+  tracking_number VARCHAR(100),
+  link_for_tracking VARCHAR(500),
+  package_number VARCHAR(100),
+  sale_order_id INT,
+  KEY (walmart_order_number)
+);
+
+DELIMITER //
+-- Brings each Walmart order in once: a Fulfillment (type 3) sale order of customer 81 (Walmart) on the Walmart channel,
+-- by user 1, with the carrier named by Portador; then one line (flag = order_id) per sheet line whose SKU is a product.
+CREATE PROCEDURE SP_SyncOrders_FBW()
+BEGIN
+  INSERT INTO sale_order_header (customer_id, user_id, channel_id, sale_order_type_id, carrier_id, count_items,
+    reference_order_number, shipping_id_number, shipment_provider, shipping_status, tracking_number, shipping_recipient,
+    shipping_phone, shipping_address1, shipping_address2, shipping_city, shipping_state, shipping_zipcode, date_add)
+  SELECT 81, 1, ch.channel_id, 3, c.carrier_id, COUNT(*), w.walmart_order_number, w.purchase_order_number, w.carrier_id,
+    w.state, w.tracking_number, w.shipping_first_name, w.delivery_number, w.delivery_street_1, w.delivery_street_2,
+    w.delivery_city, w.delivery_state, w.delivery_zipcode, NOW()
+  FROM m_walmartorderfbw w
+    LEFT JOIN carrier c ON c.carrier_name = w.carrier_id
+    LEFT JOIN channel ch ON ch.channel_name = 'Walmart'
+  WHERE w.sale_order_id IS NULL AND w.walmart_order_number IS NOT NULL
+  GROUP BY w.walmart_order_number;
+
+  UPDATE m_walmartorderfbw w
+    JOIN sale_order_header soh ON soh.reference_order_number = w.walmart_order_number
+      AND soh.customer_id = 81 AND soh.sale_order_type_id = 3
+  SET w.sale_order_id = soh.sale_order_id
+  WHERE w.sale_order_id IS NULL;
+
+  INSERT INTO sale_order_detail (sale_order_id, product_id, quantity, unit_price_tax_inc, flag, date_add)
+  SELECT w.sale_order_id, p.product_id, w.quantity, w.price, w.order_id, NOW()
+  FROM m_walmartorderfbw w
+    JOIN product p ON p.seller_sku = w.seller_sku
+  WHERE w.sale_order_id IS NOT NULL
+    AND NOT EXISTS (SELECT 1 FROM sale_order_detail d WHERE d.sale_order_id = w.sale_order_id AND d.flag = w.order_id);
+END//
+
+-- Marks what Walmart shipped ('Enviado') or delivered ('Entregado'): the sale order line takes Embarcado (11) or
+-- Entregado (12) with its tracking entry, once; the header takes Walmart's state and tracking number.
+CREATE PROCEDURE SP_Fulfilled_ShipmentsUpdate_FBW()
+BEGIN
+  INSERT INTO sale_order_tracking (sale_order_id, sale_order_detail_id, sale_order_status_id, date_created)
+  SELECT sod.sale_order_id, sod.sale_order_detail_id, IF(w.state = 'Entregado', 12, 11), NOW()
+  FROM m_walmartorderfbw w
+    JOIN sale_order_detail sod ON sod.sale_order_id = w.sale_order_id AND sod.flag = w.order_id
+  WHERE w.state IN ('Enviado', 'Entregado') AND sod.sale_order_status_id <> IF(w.state = 'Entregado', 12, 11);
+
+  UPDATE sale_order_detail sod
+    JOIN m_walmartorderfbw w ON sod.sale_order_id = w.sale_order_id AND sod.flag = w.order_id
+  SET sod.sale_order_status_id = IF(w.state = 'Entregado', 12, 11)
+  WHERE w.state IN ('Enviado', 'Entregado');
+
+  UPDATE sale_order_header soh
+    JOIN m_walmartorderfbw w ON w.sale_order_id = soh.sale_order_id
+  SET soh.shipping_status = w.state, soh.tracking_number = w.tracking_number
+  WHERE w.state IN ('Enviado', 'Entregado');
+END//
+DELIMITER ;

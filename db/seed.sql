@@ -70,3 +70,9 @@ INSERT INTO merchant_action (action_name, action_form, action_active, action_ord
   ('Boletear Pedido/Con Datos', 'BitacoraFacturacion', 1, 13),
   ('Boletear Pedido/Aut./Carrito', 'BitacoraFacturacion', 1, 14),
   ('DESCARGAR PDF', 'BitacoraFacturacion', 1, 15);
+
+-- Bulk loads (issue 8, ids 8000-8999): a product that the sale-order workbook names by seller_sku or reference,
+-- and one that the Walmart fulfilment sheet names by SKU.
+INSERT INTO product (product_id, seller_sku, reference, product_name, supplier_id, cost) VALUES
+  (8001, 'CM-8001', 'CM-REF-8001', 'Bocina Portatil', 1, 116),
+  (8002, 'WM-8002', 'WM-REF-8002', 'Lampara LED', 1, 58);

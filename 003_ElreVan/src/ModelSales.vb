@@ -42,16 +42,61 @@ Module ModelSales
         Throw New NotImplementedException("Pending: warranties (Garantia)")
     End Sub
 
-    Public Function _addSaleOrderHeader(p1, sale_order_type_id, p3, p4, p5,
+    ''' <summary>
+    ''' Creates an order header and returns its new sale_order_id (sale_order_id 0 lets the table number it).
+    ''' </summary>
+    Public Function _addSaleOrderHeader(sale_order_id, sale_order_type_id, user_id, payment_id, carrier_id,
                                         total_price_tax_inc, total_price_tax_exc, total_cost_tax_inc, total_cost_tax_exc,
                                         shipping_recipient, shipping_address1, shipping_address2, shipping_city, shipping_zipcode,
-                                        shipping_phone, shipping_cost, comments, reference_order_number, p19, channel_id,
-                                        p21, country, shipping_state, shipping_neighborhood) As String
-        Throw New NotImplementedException("Pending: bulk order load (Carga Masiva de Ordenes)")
+                                        shipping_phone, shipping_cost, comments, reference_order_number, customer_id, channel_id,
+                                        shipping_id_number, shipping_country, shipping_state, shipping_neighborhood) As String
+        Dim cmd As New MySqlCommand
+        cmd.CommandText = "INSERT INTO sale_order_header (sale_order_id, sale_order_type_id, user_id, payment_id, carrier_id, total_price_tax_inc, total_price_tax_exc, total_cost_tax_inc, total_cost_tax_exc, shipping_recipient, shipping_address1, shipping_address2, shipping_city, shipping_zipcode, shipping_phone, shipping_cost, comments, reference_order_number, customer_id, channel_id, shipping_id_number, shipping_country, shipping_state, shipping_neighborhood, date_add) " &
+            "VALUES (@sale_order_id, @sale_order_type_id, @user_id, @payment_id, @carrier_id, @total_price_tax_inc, @total_price_tax_exc, @total_cost_tax_inc, @total_cost_tax_exc, @shipping_recipient, @shipping_address1, @shipping_address2, @shipping_city, @shipping_zipcode, @shipping_phone, @shipping_cost, @comments, @reference_order_number, @customer_id, @channel_id, @shipping_id_number, @shipping_country, @shipping_state, @shipping_neighborhood, NOW()); SELECT LAST_INSERT_ID()"
+        cmd.Parameters.AddWithValue("@sale_order_id", sale_order_id)
+        cmd.Parameters.AddWithValue("@sale_order_type_id", sale_order_type_id)
+        cmd.Parameters.AddWithValue("@user_id", user_id)
+        cmd.Parameters.AddWithValue("@payment_id", payment_id)
+        cmd.Parameters.AddWithValue("@carrier_id", carrier_id)
+        cmd.Parameters.AddWithValue("@total_price_tax_inc", total_price_tax_inc)
+        cmd.Parameters.AddWithValue("@total_price_tax_exc", total_price_tax_exc)
+        cmd.Parameters.AddWithValue("@total_cost_tax_inc", total_cost_tax_inc)
+        cmd.Parameters.AddWithValue("@total_cost_tax_exc", total_cost_tax_exc)
+        cmd.Parameters.AddWithValue("@shipping_recipient", shipping_recipient)
+        cmd.Parameters.AddWithValue("@shipping_address1", shipping_address1)
+        cmd.Parameters.AddWithValue("@shipping_address2", shipping_address2)
+        cmd.Parameters.AddWithValue("@shipping_city", shipping_city)
+        cmd.Parameters.AddWithValue("@shipping_zipcode", shipping_zipcode)
+        cmd.Parameters.AddWithValue("@shipping_phone", shipping_phone)
+        cmd.Parameters.AddWithValue("@shipping_cost", shipping_cost)
+        cmd.Parameters.AddWithValue("@comments", comments)
+        cmd.Parameters.AddWithValue("@reference_order_number", reference_order_number)
+        cmd.Parameters.AddWithValue("@customer_id", customer_id)
+        cmd.Parameters.AddWithValue("@channel_id", channel_id)
+        cmd.Parameters.AddWithValue("@shipping_id_number", shipping_id_number)
+        cmd.Parameters.AddWithValue("@shipping_country", shipping_country)
+        cmd.Parameters.AddWithValue("@shipping_state", shipping_state)
+        cmd.Parameters.AddWithValue("@shipping_neighborhood", shipping_neighborhood)
+        Return _execScalar(cmd)
     End Function
 
+    ''' <summary>
+    ''' Adds one line to an order. The table refuses a product_id that names no product.
+    ''' </summary>
     Public Sub _addSaleOrderDetail(sale_order_id, product_id, quantity, unit_price_tax_inc, unit_price_tax_exc,
-                                   cost_tax_inc, cost_tax_exc, p8, p9)
-        Throw New NotImplementedException("Pending: bulk order load (Carga Masiva de Ordenes)")
+                                   cost_tax_inc, cost_tax_exc, sale_order_status_id, combination)
+        Dim cmd As New MySqlCommand
+        cmd.CommandText = "INSERT INTO sale_order_detail (sale_order_id, product_id, quantity, unit_price_tax_inc, unit_price_tax_exc, cost_tax_inc, cost_tax_exc, sale_order_status_id, combination, date_add) " &
+            "VALUES (@sale_order_id, @product_id, @quantity, @unit_price_tax_inc, @unit_price_tax_exc, @cost_tax_inc, @cost_tax_exc, @sale_order_status_id, @combination, NOW())"
+        cmd.Parameters.AddWithValue("@sale_order_id", sale_order_id)
+        cmd.Parameters.AddWithValue("@product_id", product_id)
+        cmd.Parameters.AddWithValue("@quantity", quantity)
+        cmd.Parameters.AddWithValue("@unit_price_tax_inc", unit_price_tax_inc)
+        cmd.Parameters.AddWithValue("@unit_price_tax_exc", unit_price_tax_exc)
+        cmd.Parameters.AddWithValue("@cost_tax_inc", cost_tax_inc)
+        cmd.Parameters.AddWithValue("@cost_tax_exc", cost_tax_exc)
+        cmd.Parameters.AddWithValue("@sale_order_status_id", sale_order_status_id)
+        cmd.Parameters.AddWithValue("@combination", combination)
+        _InsertUpdateData(cmd)
     End Sub
 End Module

@@ -189,8 +189,8 @@ Public Class SaleOrderMasiveLoad
                 cmdProd.Parameters.AddWithValue("@sku", skuFila)
                 Dim dtProd As DataTable = ModelMain._GetDataTable(cmdProd)
 
-                ' When no product matches, the order is still saved with product id "0" and cost 0
-                ' instead of counting the row as an error.
+                ' When no product matches, the detail gets product id "0", which sale_order_detail
+                ' refuses: the header stays saved and the row counts as an error.
                 Dim idProductoDetalle As String = "0"
                 Dim costoProducto As Double = 0
                 If Not dtProd Is Nothing AndAlso dtProd.Rows.Count > 0 Then

@@ -57,7 +57,8 @@ Public Class WalmartFulfillmentLoader
         ' ExcelPackage.License.SetNonCommercialOrganization("ElreVan")
 
         Using paquete As New ExcelPackage(New FileInfo(ruta))
-            Dim hoja = paquete.Workbook.Worksheets(0)
+            ' EPPlus 4 counts sheets from 1.
+            Dim hoja = paquete.Workbook.Worksheets(1)
 
             ' An empty sheet yields no rows, and the caller then throws.
             If hoja Is Nothing OrElse hoja.Dimension Is Nothing Then Return filas
