@@ -13,7 +13,7 @@ sleep 1
 set +e
 xvfb-run -a mono "$runner" \
   003_ElreVan/tests/bin/Debug/net48/ElreVan.Tests.dll \
-  002_MerchantBLLWPFModelos/tests/bin/Debug/net48/MerchantBLLWPF.Tests.dll | tee /tmp/elrevan-tests.log
+  002_MerchantBLLWPFModelos/tests/bin/Debug/net48/MerchantBLLWPF.Tests.dll "$@" | tee /tmp/elrevan-tests.log
 status=${PIPESTATUS[0]}
 kill $services 2>/dev/null
 set -e

@@ -76,7 +76,7 @@ INSERT INTO merchant_action (action_name, action_form, action_active, action_ord
 
 -- Sales channels as customers, with the ids the code branches on.
 INSERT INTO customer (customer_id, customer_name) VALUES
-  (23, 'Linio'), (27, 'Mercadolibre'), (80, 'Claroshop'), (81, 'Walmart'), (86, 'Mercadolibre Full'),
+  (11, 'Carga Masiva'), (23, 'Linio'), (27, 'Mercadolibre'), (80, 'Claroshop'), (81, 'Walmart'), (86, 'Mercadolibre Full'),
   (87, 'Mercadolibre Flex'), (96, 'Elektra'), (100, 'Liverpool'), (102, 'Coppel'), (103, 'Sears'),
   (111, 'Falabella'), (112, 'Paris'), (113, 'Ripley');
 
@@ -178,3 +178,9 @@ INSERT INTO tblResults (channel_name, meli_oid, sale_order_id, product, result, 
   ('Mercadolibre', '2000001299', NULL, 'MLC-SIN-SKU', 'ITEM NOT FOUND', NOW() - INTERVAL 1 HOUR),
   ('Mercadolibre', '2000001234', 101, 'AUD-001', 'CREATED', NOW() - INTERVAL 3 DAY),
   ('Mercadolibre', '2000001234', 101, 'AUD-001', 'DUPLICATED', NOW() - INTERVAL 2 DAY);
+
+-- Bulk loads (issue 8, ids 8000-8999): a product that the sale-order workbook names by seller_sku or reference,
+-- and one that the Walmart fulfilment sheet names by SKU.
+INSERT INTO product (product_id, seller_sku, reference, product_name, supplier_id, cost) VALUES
+  (8001, 'CM-8001', 'CM-REF-8001', 'Bocina Portatil', 1, 116),
+  (8002, 'WM-8002', 'WM-REF-8002', 'Lampara LED', 1, 58);
