@@ -8,6 +8,7 @@ CREATE TABLE `user` (
   warehouse_id INT NOT NULL DEFAULT 1,
   warehouse_changestock INT NOT NULL DEFAULT 0,
   printer1 VARCHAR(150),
+  user_fullname VARCHAR(150),
   active TINYINT NOT NULL DEFAULT 1
 );
 
@@ -40,6 +41,7 @@ CREATE TABLE supplier (
   supplier_tax_id VARCHAR(50),
   contact_name VARCHAR(150),
   contact_email VARCHAR(150),
+  discount DECIMAL(5,2) NOT NULL DEFAULT 0,
   active TINYINT NOT NULL DEFAULT 1
 );
 
@@ -93,6 +95,13 @@ CREATE TABLE product (
   height DECIMAL(10,2) NOT NULL DEFAULT 0,
   width DECIMAL(10,2) NOT NULL DEFAULT 0,
   length DECIMAL(10,2) NOT NULL DEFAULT 0,
+  `class` VARCHAR(50), partnumber VARCHAR(100), default_price DECIMAL(12,2) NOT NULL DEFAULT 0, product_type_id INT,
+  user_id INT, v_weight DECIMAL(10,2) NOT NULL DEFAULT 0, box_weight DECIMAL(10,2) NOT NULL DEFAULT 0,
+  box_quantity INT NOT NULL DEFAULT 0, box_height DECIMAL(10,2) NOT NULL DEFAULT 0, box_width DECIMAL(10,2) NOT NULL DEFAULT 0,
+  box_length DECIMAL(10,2) NOT NULL DEFAULT 0, upc VARCHAR(50), min_stock INT NOT NULL DEFAULT 0, combination_id INT,
+  discount DECIMAL(5,2) NOT NULL DEFAULT 0, full_cost_tax_inc DECIMAL(12,2) NOT NULL DEFAULT 0,
+  full_cost_tax_exc DECIMAL(12,2) NOT NULL DEFAULT 0, avoid_packing_count TINYINT NOT NULL DEFAULT 0,
+  date_add DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP,
   active TINYINT NOT NULL DEFAULT 1
 );
 
@@ -100,7 +109,39 @@ CREATE TABLE product_location (
   product_location_id INT AUTO_INCREMENT PRIMARY KEY,
   product_id INT NOT NULL,
   location_id INT NOT NULL,
-  quantity INT NOT NULL DEFAULT 0
+  quantity INT NOT NULL DEFAULT 0,
+  c1 DECIMAL(12,2), c2 DECIMAL(12,2), c3 DECIMAL(12,2), c4 DECIMAL(12,2), c5 DECIMAL(12,2), c6 DECIMAL(12,2),
+  date_creation DATETIME,
+  date_updated DATETIME
+);
+
+-- A kit (product_id) and its components (kit_product_id), with the pieces of each per kit.
+CREATE TABLE product_kit (
+  kit_id INT AUTO_INCREMENT PRIMARY KEY,
+  product_id INT NOT NULL,
+  kit_product_id INT NOT NULL,
+  quantity INT NOT NULL DEFAULT 1,
+  date_created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP,
+  user_id INT
+);
+
+CREATE TABLE product_pricing (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  product_id INT NOT NULL,
+  cost DECIMAL(12,2) NOT NULL DEFAULT 0,
+  date_created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
+);
+
+CREATE TABLE product_avg_cost (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  product_id INT NOT NULL,
+  avg_cost DECIMAL(12,2) NOT NULL DEFAULT 0,
+  date_created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
+);
+
+CREATE TABLE category (
+  c_ClaveProdServ INT PRIMARY KEY,
+  Descripcion VARCHAR(255)
 );
 
 CREATE TABLE sale_order_status (
@@ -187,10 +228,28 @@ CREATE TABLE sale_order_tracking (
   date_created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
 );
 
+-- A warranty of an order (sale_order_id): the line and pieces it covers, and the order that replaces them.
 CREATE TABLE sale_order_warranty (
   sale_order_warranty_id INT AUTO_INCREMENT PRIMARY KEY,
   sale_order_id INT NOT NULL,
+  sale_order_detail_id INT,
+  warranty_sale_order_id INT,
+  warranty_type_id INT NOT NULL,
+  quantity INT,
+  kit_product_id INT,
+  comments TEXT,
+  user_id INT,
   tracking_number VARCHAR(100),
+  date_created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
+);
+
+-- Labels of an order: base64 PDF (label_type 1 shipping, 3 warranty) or ZPL text, newest last.
+CREATE TABLE sale_order_tracking_number (
+  sale_order_tracking_number_id INT AUTO_INCREMENT PRIMARY KEY,
+  sale_order_id INT NOT NULL,
+  tracking_number VARCHAR(100),
+  tracking_base64 LONGTEXT,
+  label_type INT NOT NULL DEFAULT 1,
   date_created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
 );
 
@@ -210,6 +269,12 @@ CREATE TABLE purchase_order_status (
 CREATE TABLE purchase_order_header (
   purchase_order_id INT AUTO_INCREMENT PRIMARY KEY,
   reference VARCHAR(100),
+  supplier_id INT,
+  purchase_type INT,
+  cost_tax_inc DECIMAL(12,2) NOT NULL DEFAULT 0,
+  cost_tax_exc DECIMAL(12,2) NOT NULL DEFAULT 0,
+  delivery_date DATETIME,
+  user_id INT,
   date_add DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
 );
 
@@ -218,6 +283,14 @@ CREATE TABLE purchase_order_detail (
   purchase_order_id INT NOT NULL,
   product_id INT NOT NULL,
   purchase_order_status_id INT NOT NULL DEFAULT 1,
+  purchase_type INT,
+  quantity INT NOT NULL DEFAULT 0,
+  unit_cost_tax_inc DECIMAL(12,2) NOT NULL DEFAULT 0,
+  unit_cost_tax_exc DECIMAL(12,2) NOT NULL DEFAULT 0,
+  discount DECIMAL(12,2) NOT NULL DEFAULT 0,
+  invoice_amount DECIMAL(12,2),
+  reference VARCHAR(100),
+  date_add DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP,
   c1 DECIMAL(12,2), c2 DECIMAL(12,2), c3 DECIMAL(12,2), c4 DECIMAL(12,2), c5 DECIMAL(12,2),
   c6 DECIMAL(12,2), c7 DECIMAL(12,2), c8 DECIMAL(12,2), c9 DECIMAL(12,2), c10 DECIMAL(12,2),
   exchange_type DECIMAL(12,4),
@@ -308,7 +381,16 @@ FROM location l
 
 CREATE VIEW mu_v_product_to_location AS
 SELECT pl.product_id, pl.location_id, pl.quantity, l.location_name, l.location_type_id, l.barcode,
-       w.warehouse_id, w.warehouse_name, w.reference, w.warehouse_type_id
+       w.warehouse_id, w.warehouse_name, w.reference, w.warehouse_type_id, pl.c1, pl.c2, pl.c3, pl.c4, pl.c5, pl.c6
 FROM product_location pl
   JOIN location l ON l.location_id = pl.location_id
   JOIN warehouse w ON w.warehouse_id = l.warehouse_id;
+
+-- Where Surtido takes an order line from a warehouse: "|location,quantity|..." over the product's pick locations
+-- (types 1 and 6) in id order until the quantity is covered; NULL when the warehouse doesn't hold that many.
+CREATE PROCEDURE SP_ReturnLocationQuantity(IN in_warehouse_id INT, IN in_product_id INT, IN in_qty_requested INT)
+  SELECT CONCAT('|', GROUP_CONCAT(location_id, ',', LEAST(quantity, in_qty_requested - taken) ORDER BY location_id SEPARATOR '|'))
+  FROM (SELECT location_id, quantity, SUM(quantity) OVER (ORDER BY location_id) - quantity AS taken, SUM(quantity) OVER () AS total
+        FROM mu_v_product_to_location
+        WHERE warehouse_id = in_warehouse_id AND product_id = in_product_id AND location_type_id IN (1, 6) AND quantity > 0) t
+  WHERE taken < in_qty_requested AND total >= in_qty_requested;

@@ -178,3 +178,71 @@ INSERT INTO tblResults (channel_name, meli_oid, sale_order_id, product, result, 
   ('Mercadolibre', '2000001299', NULL, 'MLC-SIN-SKU', 'ITEM NOT FOUND', NOW() - INTERVAL 1 HOUR),
   ('Mercadolibre', '2000001234', 101, 'AUD-001', 'CREATED', NOW() - INTERVAL 3 DAY),
   ('Mercadolibre', '2000001234', 101, 'AUD-001', 'DUPLICATED', NOW() - INTERVAL 2 DAY);
+
+-- Salidas (WarehouseDeliveryOrderList), issue 12 (ids 12000-12999). Its last action, and the statuses of a purchase line.
+INSERT INTO merchant_action (action_name, action_form, action_active, action_order) VALUES
+  ('SyncZoho', 'WarehouseDeliveryOrderList', 1, 16);
+INSERT INTO purchase_order_status (purchase_order_status_id, status_name) VALUES (1, 'Pendiente'), (2, 'Recibido');
+-- A warehouse user without the right to change stock (signs in as bodega12 / bodega12).
+INSERT INTO `user` (user_id, user_name, email, password, warehouse_id, warehouse_changestock, printer1)
+VALUES (12000, 'bodega12', 'bodega12@elrevan.local', SHA2('bodega12', 256), 1, 0, 'ZebraAlmacen');
+-- RedPack's account (its tracking web service is the stand-in, App.config wsRedPack.Url) and iEnvios' address and key.
+INSERT INTO m_configuration (name, value) VALUES
+  ('RedPack_ID', '1207'), ('RedPack_PIN', 'redpack-pin'), ('RedPack_Cliente', '120700'),
+  ('ENDPOINT_IENVIOS', 'http://127.0.0.1:8085/ienvios/api/'), ('ENDPOINT_IENVIOS_TOKEN', 'ienvios-token');
+
+-- Products: a kit (12003) of two components (12005 x2, 12006 x1); 12008 comes one per package.
+INSERT INTO product (product_id, seller_sku, product_name, supplier_id, cost_tax_inc, cost_tax_exc, is_kit, package_quantity, user_id) VALUES
+  (12001, 'S12-AUD', 'Audifonos de surtido', 1, 5950, 5000, 0, 0, 1), (12002, 'S12-CAB', 'Cable de refaccion', 1, 1190, 1000, 0, 0, 1),
+  (12003, 'S12-KIT', 'Kit de garantia', 1, 8330, 7000, 1, 0, 1), (12004, 'S12-PAR', 'Parlante cancelado', 1, 2380, 2000, 0, 0, 1),
+  (12005, 'S12-KA', 'Componente A', 1, 1190, 1000, 0, 0, 1), (12006, 'S12-KB', 'Componente B', 1, 1190, 1000, 0, 0, 1),
+  (12007, 'S12-PEN', 'Teclado pendiente', 1, 3570, 3000, 0, 0, 1), (12008, 'S12-GEN', 'Mouse de salida', 1, 2380, 2000, 0, 1, 1);
+INSERT INTO product_kit (product_id, kit_product_id, quantity, user_id) VALUES (12003, 12005, 2, 1), (12003, 12006, 1, 1);
+-- Locations of warehouse 1; OC-12003 and OC-12004 are named after spare-parts orders' references.
+INSERT INTO location (location_id, warehouse_id, location_name, location_type_id) VALUES
+  (12001, 1, 'A-12-01', 1), (12003, 1, 'OC-12003', 1), (12004, 1, 'OC-12004', 1), (12010, 1, 'A-12-10', 1),
+  (12012, 1, 'A-12-12', 1), (12013, 1, 'A-12-13', 1);
+INSERT INTO product_location (product_id, location_id, quantity, c1) VALUES
+  (12001, 12001, 10, 5000), (12002, 12001, 5, 1000), (12002, 12003, 4, 1000), (12002, 12004, 2, 1000), (12004, 12010, 7, 2000),
+  (12005, 12012, 1, 1000), (12006, 12012, 1, 1000), (12007, 12013, 5, 3000);
+
+-- Orders of channel Paris (112), one per action; warehouse_id is the location their stock was taken from.
+INSERT INTO sale_order_header (sale_order_id, customer_id, user_id, sale_order_type_id, carrier_id, warehouse_id, location_id_kit,
+  reference_order_number, shipping_status, tracking_number, shipping_recipient, shipping_address1, shipping_city, mediation_status, date_add) VALUES
+  (12001, 112, 1, 1, 1, NULL, NULL, 'S12-SURTIDO', 'pending', NULL, 'Rosa Campos', 'Av. Matta 120', 'Santiago', '', NOW()),
+  (12002, 112, 1, 1, 1, NULL, NULL, 'S12-SINSTOCK', 'pending', NULL, 'Rosa Campos', 'Av. Matta 120', 'Santiago', '', NOW()),
+  (12003, 112, 1, 2, 1, NULL, NULL, 'OC-12003', 'pending', NULL, 'Rosa Campos', 'Av. Matta 120', 'Santiago', '', NOW()),
+  (12004, 112, 1, 2, 1, NULL, NULL, 'OC-12004', 'pending', NULL, 'Rosa Campos', 'Av. Matta 120', 'Santiago', '', NOW()),
+  (12005, 112, 1, 1, 1, NULL, NULL, 'S12-GARCOMP', 'delivered', NULL, 'Ivan Paz', 'Los Pinos 45', 'Temuco', '', NOW()),
+  (12006, 112, 1, 1, 1, NULL, NULL, 'S12-GARPAR', 'delivered', NULL, 'Ivan Paz', 'Los Pinos 45', 'Temuco', '', NOW()),
+  (12007, 112, 1, 1, 1, NULL, NULL, 'S12-GARKIT', 'delivered', NULL, 'Ivan Paz', 'Los Pinos 45', 'Temuco', '', NOW()),
+  (12008, 112, 1, 2, 1, NULL, NULL, 'S12-GARREF', 'delivered', NULL, 'Ivan Paz', 'Los Pinos 45', 'Temuco', '', NOW()),
+  (12009, 112, 1, 1, 1, NULL, NULL, 'S12-OC', 'pending', NULL, 'Ivan Paz', 'Los Pinos 45', 'Temuco', 'claim_opened', NOW()),
+  (12010, 112, 1, 1, 1, 12010, NULL, 'S12-CANCEL', 'pending', NULL, 'Eva Lagos', 'Prat 300', 'Iquique', '', NOW()),
+  (12011, 112, 1, 1, 1, NULL, NULL, 'S12-CANCEL-NO', 'pending', NULL, 'Eva Lagos', 'Prat 300', 'Iquique', '', NOW()),
+  (12012, 112, 1, 1, 1, 12012, '12012', 'S12-CANCELKIT', 'pending', NULL, 'Eva Lagos', 'Prat 300', 'Iquique', '', NOW()),
+  (12013, 112, 1, 1, 1, 12013, NULL, 'S12-PENDIENTE', 'pending', NULL, 'Eva Lagos', 'Prat 300', 'Iquique', '', NOW()),
+  (12014, 112, 1, 1, 1, NULL, NULL, 'S12-STATUS', 'shipped', NULL, 'Eva Lagos', 'Prat 300', 'Iquique', '', NOW()),
+  (12015, 112, 1, 1, 1, NULL, NULL, 'S12-DEVOL', 'delivered', NULL, 'Eva Lagos', 'Prat 300', 'Iquique', '', NOW()),
+  (12016, 112, 1, 1, 13, NULL, NULL, 'S12-GUIA', 'pending', 'RP0012016', 'Eva Lagos', 'Prat 300', 'Iquique', '', NOW()),
+  (12017, 112, 1, 1, 13, NULL, NULL, 'S12-REDPACK', 'shipped', NULL, 'Tomas Vidal', 'Colon 900', 'Arica', '', NOW()),
+  (12018, 112, 1, 1, 1, NULL, NULL, 'S12-IENVIOS', 'shipped', NULL, 'Tomas Vidal', 'Colon 900', 'Arica', '', NOW()),
+  (12019, 112, 1, 1, 1, NULL, NULL, 'S12-IENVIOS-X', 'shipped', NULL, 'Tomas Vidal', 'Colon 900', 'Arica', '', NOW()),
+  (12020, 112, 1, 1, 1, NULL, NULL, 'S12-FEDEX', 'shipped', NULL, 'Tomas Vidal', 'Colon 900', 'Arica', '', NOW()),
+  (12021, 112, 1, 1, 15, NULL, NULL, 'S12-ESTAFETA', 'shipped', NULL, 'Tomas Vidal', 'Colon 900', 'Arica', '', NOW()),
+  (12022, 112, 1, 1, 6, NULL, NULL, 'S12-DHL', 'shipped', NULL, 'Tomas Vidal', 'Colon 900', 'Arica', '', NOW());
+INSERT INTO sale_order_detail (sale_order_detail_id, sale_order_id, product_id, quantity, unit_price_tax_inc, sale_order_status_id) VALUES
+  (12001, 12001, 12001, 2, 19990, 1), (12002, 12002, 12002, 50, 1990, 1), (12003, 12003, 12002, 1, 1990, 1),
+  (12004, 12004, 12002, 1, 1990, 1), (12005, 12005, 12008, 1, 7990, 12), (12030, 12005, 12006, 2, 2990, 12),
+  (12006, 12006, 12008, 3, 7990, 12), (12007, 12007, 12003, 2, 27990, 12), (12008, 12008, 12008, 1, 7990, 12),
+  (12009, 12009, 12008, 2, 7990, 1), (12010, 12010, 12004, 3, 9990, 6), (12011, 12011, 12008, 1, 7990, 6),
+  (12012, 12012, 12003, 1, 27990, 6), (12013, 12013, 12007, 2, 12990, 6), (12014, 12014, 12008, 1, 7990, 7),
+  (12015, 12015, 12008, 1, 7990, 12), (12016, 12016, 12008, 1, 7990, 1), (12017, 12017, 12008, 1, 7990, 11),
+  (12018, 12018, 12008, 1, 7990, 11), (12019, 12019, 12008, 1, 7990, 11), (12020, 12020, 12008, 1, 7990, 11),
+  (12021, 12021, 12008, 1, 7990, 11), (12022, 12022, 12008, 1, 7990, 11);
+-- Labels the carriers gave: a stored PDF (DescargarGuia) and the shipments whose status EstatusPaqueteria asks.
+INSERT INTO sale_order_tracking_number (sale_order_id, tracking_number, tracking_base64, label_type) VALUES
+  (12016, 'RP0012016', 'JVBERi0xLjQKMSAwIG9iago8PCAvVHlwZSAvQ2F0YWxvZyAvUGFnZXMgMiAwIFIgPj4KZW5kb2JqCjIgMCBvYmoKPDwgL1R5cGUgL1BhZ2VzIC9LaWRzIFszIDAgUl0gL0NvdW50IDEgPj4KZW5kb2JqCjMgMCBvYmoKPDwgL1R5cGUgL1BhZ2UgL1BhcmVudCAyIDAgUiAvTWVkaWFCb3ggWzAgMCAyODggNDMyXSAvQ29udGVudHMgNCAwIFIgL1Jlc291cmNlcyA8PCAvRm9udCA8PCAvRjEgNSAwIFIgPj4gPj4gPj4KZW5kb2JqCjQgMCBvYmoKPDwgL0xlbmd0aCA0NSA+PgpzdHJlYW0KQlQgL0YxIDE4IFRmIDMwIDM4MCBUZCAoR3VpYSBSUDAwMTIwMTYpIFRqIEVUCmVuZHN0cmVhbQplbmRvYmoKNSAwIG9iago8PCAvVHlwZSAvRm9udCAvU3VidHlwZSAvVHlwZTEgL0Jhc2VGb250IC9IZWx2ZXRpY2EgPj4KZW5kb2JqCnhyZWYKMCA2CjAwMDAwMDAwMDAgNjU1MzUgZiAKMDAwMDAwMDAwOSAwMDAwMCBuIAowMDAwMDAwMDU4IDAwMDAwIG4gCjAwMDAwMDAxMTUgMDAwMDAgbiAKMDAwMDAwMDI0MSAwMDAwMCBuIAowMDAwMDAwMzM2IDAwMDAwIG4gCnRyYWlsZXIKPDwgL1NpemUgNiAvUm9vdCAxIDAgUiA+PgpzdGFydHhyZWYKNDA2CiUlRU9GCg==', 1);
+INSERT INTO shipping_label_info (sale_order_id, tracking_number, carrier_name) VALUES
+  (12016, 'RP0012016', 'REDPACK'), (12017, 'RP0012017', 'REDPACK'), (12018, 'IE0012018', 'iEnvios'), (12019, 'IE0012019', 'iEnvios'),
+  (12020, 'FX100012020', 'FEDEX'), (12021, '8055241528464712021000', 'ESTAFETA'), (12022, 'DHL0012022', 'DHL');

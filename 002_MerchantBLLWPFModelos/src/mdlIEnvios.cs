@@ -1,4 +1,6 @@
 using System;
+using Newtonsoft.Json;
+using RestSharp;
 
 namespace MerchantBLLWPF.Modelos
 {
@@ -10,9 +12,26 @@ namespace MerchantBLLWPF.Modelos
             throw new NotImplementedException("Pending: carriers (iEnvios)");
         }
 
+        /// <summary>
+        /// Status of an order (its folio) at iEnvios: GET ordenes/{folio}/estatus under m_configuration ENDPOINT_IENVIOS,
+        /// with the bearer key ENDPOINT_IENVIOS_TOKEN. A reply that can't be read is an error.
+        /// </summary>
         public clsRespuestaEstatusIEnvios Estatus(string tracking_number)
         {
-            throw new NotImplementedException("Pending: carriers (iEnvios)");
+            var db = new clsConexion();
+            string url = db.TraeDataTable("SELECT value FROM m_configuration WHERE name = 'ENDPOINT_IENVIOS'").Rows[0][0].ToString();
+            string token = db.TraeDataTable("SELECT value FROM m_configuration WHERE name = 'ENDPOINT_IENVIOS_TOKEN'").Rows[0][0].ToString();
+            var request = new RestRequest("ordenes/" + Uri.EscapeDataString(tracking_number) + "/estatus", Method.GET);
+            request.AddHeader("Authorization", "Bearer " + token);
+            IRestResponse response = new RestClient(url).Execute(request);
+            try
+            {
+                return JsonConvert.DeserializeObject<clsRespuestaEstatusIEnvios>(response.Content) ?? new clsRespuestaEstatusIEnvios { error = true };
+            }
+            catch (JsonException)
+            {
+                return new clsRespuestaEstatusIEnvios { error = true };
+            }
         }
     }
 

@@ -88,16 +88,47 @@ Partial Module ModelWarehouse
         Throw New NotImplementedException("Pending: Almex warehouse web service (Asignar ==> ALMEX)")
     End Function
 
-    Public Function _addPurchaseOderHeader(p1, cost_tax_inc, cost_tax_exc, supplier_id, p5, p6, p7, p8, p9, p10, delivery_date, p12) As Integer
-        Throw New NotImplementedException("Pending: purchase orders (CrearOC)")
+    ''' <summary>
+    ''' New purchase order to a supplier, for its cost and delivery date; returns its id.
+    ''' </summary>
+    Public Function _addPurchaseOderHeader(p1, cost_tax_inc, cost_tax_exc, supplier_id, p5, p6, p7, p8, purchase_type, p10, delivery_date, p12) As Integer
+        Dim cmd As New MySqlCommand
+        cmd.CommandText = "INSERT INTO purchase_order_header (supplier_id, purchase_type, cost_tax_inc, cost_tax_exc, delivery_date, user_id) VALUES (@supplier_id, @purchase_type, @cost_tax_inc, @cost_tax_exc, @delivery_date, @user_id); SELECT LAST_INSERT_ID();"
+        cmd.Parameters.AddWithValue("@supplier_id", supplier_id)
+        cmd.Parameters.AddWithValue("@purchase_type", purchase_type)
+        cmd.Parameters.AddWithValue("@cost_tax_inc", cost_tax_inc)
+        cmd.Parameters.AddWithValue("@cost_tax_exc", cost_tax_exc)
+        cmd.Parameters.AddWithValue("@delivery_date", delivery_date)
+        cmd.Parameters.AddWithValue("@user_id", MDIParent1.UserID_lbl.Text)
+        Return CInt(_execScalar(cmd))
     End Function
 
-    Public Sub _addPurchaseOrderRow(quantity, cost_tax_inc, cost_tax_exc, p4, purchase_order_id, product_id, p7, reference, p9, p10, p11)
-        Throw New NotImplementedException("Pending: purchase orders (CrearOC)")
+    ''' <summary>
+    ''' A line of a purchase order: the product, pieces and unit cost, with the reference it is bought for.
+    ''' </summary>
+    Public Sub _addPurchaseOrderRow(quantity, cost_tax_inc, cost_tax_exc, purchase_type, purchase_order_id, product_id, p7, reference, p9, p10, purchase_order_status_id)
+        Dim cmd As New MySqlCommand
+        cmd.CommandText = "INSERT INTO purchase_order_detail (purchase_order_id, product_id, purchase_order_status_id, purchase_type, quantity, unit_cost_tax_inc, unit_cost_tax_exc, reference) VALUES (@purchase_order_id, @product_id, @purchase_order_status_id, @purchase_type, @quantity, @cost_tax_inc, @cost_tax_exc, @reference)"
+        cmd.Parameters.AddWithValue("@purchase_order_id", purchase_order_id)
+        cmd.Parameters.AddWithValue("@product_id", product_id)
+        cmd.Parameters.AddWithValue("@purchase_order_status_id", purchase_order_status_id)
+        cmd.Parameters.AddWithValue("@purchase_type", purchase_type)
+        cmd.Parameters.AddWithValue("@quantity", quantity)
+        cmd.Parameters.AddWithValue("@cost_tax_inc", cost_tax_inc)
+        cmd.Parameters.AddWithValue("@cost_tax_exc", cost_tax_exc)
+        cmd.Parameters.AddWithValue("@reference", reference)
+        _InsertUpdateData(cmd)
     End Sub
 
+    ''' <summary>
+    ''' Marks an order line as bought in a purchase order (sale_order_detail.flag holds the purchase order's id).
+    ''' </summary>
     Public Sub _updSaleRowtoPurchase(purchase_order_id, sale_order_detail_id, p3)
-        Throw New NotImplementedException("Pending: purchase orders (CrearOC)")
+        Dim cmd As New MySqlCommand
+        cmd.CommandText = "UPDATE sale_order_detail SET flag = @purchase_order_id WHERE sale_order_detail_id = @sale_order_detail_id"
+        cmd.Parameters.AddWithValue("@purchase_order_id", purchase_order_id)
+        cmd.Parameters.AddWithValue("@sale_order_detail_id", sale_order_detail_id)
+        _InsertUpdateData(cmd)
     End Sub
 
     Public Sub _printLabel_Laser(sale_order_id, pages, page_range, crop)

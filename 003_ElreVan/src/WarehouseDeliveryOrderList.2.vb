@@ -75,7 +75,7 @@ Partial Public Class WarehouseDeliveryOrderList
 
         Dim _dtT As New DataTable
         With _cmdC
-            .CommandText = "SELECT 1 AS 'sale_order_type_id', '--Todos--' AS 'order_sale_name' UNION " &
+            .CommandText = "SELECT 0 AS 'sale_order_type_id', '--Todos--' AS 'order_sale_name' UNION " &
                         "SELECT sale_order_type_id,order_sale_name FROM sale_order_type " &
                         "ORDER BY 2;"
         End With
@@ -127,5 +127,15 @@ Partial Public Class WarehouseDeliveryOrderList
 
         _SearchWarehouseDeliveryOrderList()
 
+    End Sub
+
+    ''' <summary>
+    ''' Enter in the search box searches, as Buscar does.
+    ''' </summary>
+    Private Sub SearchTxt_KeyPress(sender As Object, e As KeyPressEventArgs) Handles SearchTxt.KeyPress
+        If e.KeyChar = ChrW(Keys.Enter) Then
+            e.Handled = True
+            _SearchWarehouseDeliveryOrderList()
+        End If
     End Sub
 End Class

@@ -4,6 +4,13 @@
 ''' </summary>
 Public Class WarehouseWarrantyTypeList
 
+    ''' <summary>
+    ''' The default instance is shown again for each run: the last run's answer (Mono keeps DialogResult) is not reused.
+    ''' </summary>
+    Private Sub WarehouseWarrantyTypeList_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
+        If Visible Then Me.DialogResult = System.Windows.Forms.DialogResult.None
+    End Sub
+
     Private Sub WarehouseWarrantyTypeList_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         If Me.DialogResult = System.Windows.Forms.DialogResult.OK AndAlso WarrantyTypeCB.SelectedIndex >= 0 Then
             WarehouseDeliveryOrderList.warranty_type_id = WarrantyTypeCB.SelectedIndex + 1

@@ -10,11 +10,11 @@ Friend Module Ui
         End Get
     End Property
 
-    Friend Sub SignIn()
+    Friend Sub SignIn(Optional user As String = "admin", Optional password As String = "admin")
         Main.UserID_lbl.Text = "0"
         Dim login As New Loginfrm
-        login.UserTxt.Text = "admin"
-        login.PasswordTxt.Text = "admin"
+        login.UserTxt.Text = user
+        login.PasswordTxt.Text = password
         login.Show()
         login.EntrarBtn.PerformClick()
         Main.Show()
