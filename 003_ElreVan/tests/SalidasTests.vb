@@ -218,6 +218,8 @@ Public Class SalidasTests
         Assert.Equal(18, Status(12008))
         Search(list, "S12-GARREF")
         Assert.Equal("RP-REF-12008", list.DataGridView1.Rows(0).DataBoundItem("warranty_tracking_number"))
+        ' Closing the dialog without a choice doesn't take the last one again.
+        Assert.Contains(Apply(list, "S12-GARREF", "Garantia"), Function(t) t.Contains("No se selecciono ningun valor"))
     End Sub
 
     <Fact>
