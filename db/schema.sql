@@ -64,7 +64,19 @@ CREATE TABLE warehouse (
   warehouse_name VARCHAR(100) NOT NULL,
   reference VARCHAR(100) NOT NULL,
   warehouse_type_id INT NOT NULL DEFAULT 1,
-  active TINYINT NOT NULL DEFAULT 1
+  active TINYINT NOT NULL DEFAULT 1,
+  address_1 VARCHAR(255),
+  address_2 VARCHAR(255),
+  company VARCHAR(150),
+  contact_name VARCHAR(150),
+  contact_phone VARCHAR(50),
+  contact_email VARCHAR(150),
+  country VARCHAR(50),
+  city VARCHAR(100),
+  state VARCHAR(100),
+  statecode VARCHAR(10),
+  zipcode VARCHAR(20),
+  comments_reference VARCHAR(255)
 );
 
 CREATE TABLE location (
@@ -93,6 +105,7 @@ CREATE TABLE product (
   height DECIMAL(10,2) NOT NULL DEFAULT 0,
   width DECIMAL(10,2) NOT NULL DEFAULT 0,
   length DECIMAL(10,2) NOT NULL DEFAULT 0,
+  product_real_cost DECIMAL(12,2) NOT NULL DEFAULT 0,
   active TINYINT NOT NULL DEFAULT 1
 );
 
@@ -150,8 +163,13 @@ CREATE TABLE sale_order_header (
   shipping_city VARCHAR(100),
   shipping_phone VARCHAR(50),
   shipping_zipcode VARCHAR(20),
+  shippinig_statecode VARCHAR(10),
+  shipping_municipality VARCHAR(100),
   shipping_id_number VARCHAR(100),
   shipping_cost DECIMAL(12,2) NOT NULL DEFAULT 0,
+  total_cost_tax_inc DECIMAL(12,2) NOT NULL DEFAULT 0,
+  total_price_tax_inc DECIMAL(12,2) NOT NULL DEFAULT 0,
+  status_create_shipping_label TINYINT NOT NULL DEFAULT 0,
   payment_id INT,
   comments TEXT,
   canceled_comments TEXT,
@@ -199,7 +217,154 @@ CREATE TABLE shipping_label_info (
   sale_order_id INT NOT NULL,
   tracking_number VARCHAR(100),
   carrier_name VARCHAR(100),
+  service_type VARCHAR(100),
+  shipment_cost VARCHAR(50),
+  shipment_type INT NOT NULL DEFAULT 1,
+  user_id INT,
   date_created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
+);
+
+-- Each label a carrier made for an order: its tracking number and document (base64 PDF, or ZPL text).
+CREATE TABLE sale_order_tracking_number (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  sale_order_id INT NOT NULL,
+  tracking_number VARCHAR(100),
+  tracking_base64 LONGTEXT,
+  date_created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
+);
+
+-- The carriers' status events of a tracking number (Tracking window; the 6th column sorts it).
+CREATE TABLE sale_order_tracking_history (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  sale_order_id INT NOT NULL,
+  carrier_name VARCHAR(100),
+  tracking_number VARCHAR(100) NOT NULL,
+  status_name VARCHAR(150),
+  date_tracking DATETIME NOT NULL
+);
+
+-- RedPack guide numbers bought in advance: estatus 1 free, 0 used.
+CREATE TABLE sale_order_folio (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  folio INT NOT NULL,
+  estatus TINYINT NOT NULL DEFAULT 1,
+  carrier_id INT NOT NULL
+);
+
+CREATE TABLE zipcode_state (
+  zipcode VARCHAR(20) PRIMARY KEY,
+  state VARCHAR(100) NOT NULL
+);
+
+-- 99Minutos delivery types offered when their serviceType_status is 1.
+CREATE TABLE `99Minutos_deliveryType` (
+  DeliveryType_code VARCHAR(50) PRIMARY KEY,
+  serviceType_status TINYINT NOT NULL DEFAULT 1
+);
+
+-- WSP prices (CLP) by comuna and weight band, plus the price of each kg above 70.
+CREATE TABLE tarifas_wsp (
+  comuna VARCHAR(100) PRIMARY KEY,
+  via VARCHAR(20) NOT NULL,
+  kg_adicional DECIMAL(12,2) NOT NULL,
+  CLP_1_a_5_kgs DECIMAL(12,2), CLP_5_a_10_kgs DECIMAL(12,2), CLP_10_a_15_kgs DECIMAL(12,2),
+  CLP_15_a_20_kgs DECIMAL(12,2), CLP_20_a_25_kgs DECIMAL(12,2), CLP_25_a_30_kgs DECIMAL(12,2),
+  CLP_30_a_35_kgs DECIMAL(12,2), CLP_35_a_40_kgs DECIMAL(12,2), CLP_40_a_50_kgs DECIMAL(12,2),
+  CLP_50_a_60_kgs DECIMAL(12,2), CLP_60_a_70_kgs DECIMAL(12,2)
+);
+
+-- Headers and parameters of each outside endpoint: pipe-separated keys and values, paired by position.
+CREATE TABLE m_configuration_apis (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  nombreEndpoint VARCHAR(100) NOT NULL UNIQUE,
+  url VARCHAR(255),
+  header_key TEXT,
+  header_values TEXT,
+  params_key TEXT,
+  params_values TEXT
+);
+
+-- Enviame's carriers whose quotes are offered (status 1).
+CREATE TABLE enviame_providers (
+  provider VARCHAR(100) PRIMARY KEY,
+  status TINYINT NOT NULL DEFAULT 1
+);
+
+-- Each carrier's credentials and addresses, one (title, value) row each.
+CREATE TABLE carrier_credentials (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  carrier_name VARCHAR(100) NOT NULL,
+  title VARCHAR(100) NOT NULL,
+  value VARCHAR(255)
+);
+
+CREATE PROCEDURE SP_Carriers_GetCredentials(IN in_carrier_name VARCHAR(100))
+  SELECT title, value FROM carrier_credentials WHERE carrier_name = in_carrier_name;
+
+-- The order the carrier classes quote and label: header, first line and its product.
+CREATE PROCEDURE SP_Merch_Get_Shippment_Info(IN in_sale_order_id INT)
+  SELECT h.sale_order_id, d.product_id, p.product_name, p.seller_sku, d.quantity, p.weight, p.length, p.height, p.width,
+         h.shipping_recipient, h.shipping_phone, h.shipping_address1, h.shipping_address2, h.shipping_neighborhood,
+         h.shipping_city, h.shipping_state, h.shipping_zipcode, h.comments
+  FROM sale_order_header h
+    JOIN sale_order_detail d ON d.sale_order_id = h.sale_order_id
+    JOIN product p ON p.product_id = d.product_id
+  WHERE h.sale_order_id = in_sale_order_id
+  ORDER BY d.sale_order_detail_id
+  LIMIT 1;
+
+-- Records a label the label creator made: its document, its cost line (a return label's record is the
+-- return itself) and, when asked, the order header's tracking number and carrier.
+DELIMITER //
+CREATE PROCEDURE SP_Creator_RegisterGuides(IN in_sale_order_id INT, IN in_tracking_number VARCHAR(100),
+  IN in_carrier VARCHAR(100), IN in_carrier_id INT, IN in_service_type VARCHAR(100), IN in_amount VARCHAR(50),
+  IN in_label_type INT, IN in_user_id INT, IN in_document LONGTEXT, IN in_update_header INT)
+BEGIN
+  INSERT INTO sale_order_tracking_number (sale_order_id, tracking_number, tracking_base64, date_created)
+  VALUES (in_sale_order_id, in_tracking_number, in_document, NOW());
+  IF in_label_type <> 2 THEN
+    INSERT INTO shipping_label_info (sale_order_id, tracking_number, carrier_name, service_type, shipment_cost, shipment_type, user_id, date_created)
+    VALUES (in_sale_order_id, in_tracking_number, in_carrier, in_service_type, in_amount, in_label_type, in_user_id, NOW());
+  END IF;
+  IF in_update_header = 1 THEN
+    UPDATE sale_order_header SET tracking_number = in_tracking_number, shipment_provider = in_carrier, carrier_id = in_carrier_id
+    WHERE sale_order_id = in_sale_order_id;
+  END IF;
+END //
+DELIMITER ;
+
+CREATE TABLE return_header (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  sale_order_id INT NOT NULL,
+  date_created DATETIME,
+  date_return DATETIME,
+  status_id INT,
+  user_id INT,
+  return_reason_id INT
+);
+
+CREATE TABLE return_detail (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  id_return INT NOT NULL,
+  product_id INT,
+  quantity INT,
+  trackingNumber_forward VARCHAR(100),
+  carrierName_return VARCHAR(100),
+  trackingNumber_return VARCHAR(100),
+  comments TEXT,
+  date_created DATETIME,
+  date_processing DATETIME,
+  location_id INT,
+  carrier_id INT,
+  cancelled_comments TEXT
+);
+
+CREATE TABLE return_tracking (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  id_return INT NOT NULL,
+  status_id INT,
+  date_created DATETIME,
+  user_id INT
 );
 
 CREATE TABLE purchase_order_status (

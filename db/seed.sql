@@ -142,3 +142,79 @@ INSERT INTO sale_order_header (sale_order_id, customer_id, user_id, shipping_rec
   (9000, 9000, 1, 'Maria Nuñez', '2024-03-01 10:00:00'), (9001, 9000, 1, 'Jose Perez', '2024-03-02 11:30:00');
 INSERT INTO sale_order_detail (sale_order_detail_id, sale_order_id, product_id, quantity, unit_price_tax_inc) VALUES
   (9000, 9000, 9000, 1, 19990), (9001, 9001, 9001, 3, 1500);
+
+-- Shipping, warranty and return labels (issue 11). The warehouse that ships and receives returns.
+UPDATE warehouse SET address_1 = 'Av. Matta 1000', address_2 = 'Santiago Centro', company = 'ELNOREN SPA',
+  contact_name = 'Bodega Elnoren', contact_phone = '+56220001000', contact_email = 'bodega@elrevan.local', country = 'CL',
+  city = 'Santiago', state = 'Region Metropolitana', statecode = 'RM', zipcode = '8320000',
+  comments_reference = 'Porton azul' WHERE warehouse_id = 1;
+
+-- Carriers' addresses on the service stand-in, and their keys.
+INSERT INTO m_configuration (name, value) VALUES
+  ('ENDPOINT_ENVIAMESELLER', 'http://127.0.0.1:8085/enviame/shipments'),
+  ('ENPOINT _ENVIAME_APIKEY', 'elrevan-enviame'),
+  ('ENPOINT_ENIAMELABELS', 'http://127.0.0.1:8085/enviame/labels'),
+  ('ENDPOINT_HANDU_USER', 'elrevan'), ('ENDPOINT_HANDU_PASS', 'handu-pass'),
+  ('ENDPOINT_HANDU_NAL_LABEL', 'http://127.0.0.1:8085/handu/guias'),
+  ('RedPack_ID', '1101'), ('RedPack_PIN', 'redpack-pin'), ('RedPack_Cliente', '11001'),
+  ('ENDPOINT_99MINUTOS', 'http://127.0.0.1:8085/99minutos/'), ('ENDPOINT_99MINUTOS_APIKEY', 'elrevan-99min'),
+  ('ENDPOINT_WSP', 'http://127.0.0.1:8085/wsp/'), ('ENDPOINT_WSP_APIKEY', 'elrevan-wsp'),
+  ('ENDPOINT_ESTAFETACREATELABEL', 'http://127.0.0.1:8085/estafeta/label/');
+INSERT INTO carrier_credentials (carrier_name, title, value) VALUES
+  ('IENVIAME', 'UrlQuotes', 'http://127.0.0.1:8085/enviame/rates'),
+  ('IENVIAME', 'UrlShipments', 'http://127.0.0.1:8085/enviame/shipments'),
+  ('FEDEX', 'Url', 'http://127.0.0.1:8085/fedex/ship/'), ('FEDEX', 'Key', 'elrevan-fedex'),
+  ('FEDEX', 'Password', 'fedex-pass'), ('FEDEX', 'AccountNumber', '510087000'), ('FEDEX', 'MeterNumber', '119000000'),
+  ('IENVIOS', 'Url', 'http://127.0.0.1:8085/ienvios/'), ('IENVIOS', 'Token', 'elrevan-ienvios');
+INSERT INTO m_configuration_apis (nombreEndpoint, header_key, header_values, params_key, params_values) VALUES
+  ('ENDPOINT_QUOTE_IENVIAME', 'api-key|Accept', 'elrevan-enviame|application/json', 'country', 'CL'),
+  ('ENDPOINT_SHIPMENT_IENVIAME', 'api-key|Accept', 'elrevan-enviame|application/json', 'country', 'CL');
+INSERT INTO enviame_providers (provider, status) VALUES
+  ('CHILEXPRESS', 1), ('FEDEX', 1), ('ESTAFETA', 1), ('HANDU', 1), ('IENVIOS', 1), ('WSP', 1);
+INSERT INTO carrier (carrier_id, carrier_name, active) VALUES
+  (11001, 'CHILEXPRESS', 1), (11002, 'HANDU', 1), (11003, 'IENVIOS', 1), (11004, 'WSP', 1);
+INSERT INTO sale_order_folio (folio, estatus, carrier_id) VALUES
+  (11000101, 1, 6), (11000102, 1, 6), (11000103, 1, 6), (11000104, 1, 6), (11000105, 1, 6), (11000106, 1, 6);
+INSERT INTO `99Minutos_deliveryType` (DeliveryType_code, serviceType_status) VALUES
+  ('next_day', 1), ('same_day', 1), ('co2_free', 0);
+INSERT INTO tarifas_wsp VALUES
+  ('PROVIDENCIA', 'TERRESTRE', 350, 2990, 3990, 4990, 5990, 6990, 7990, 8990, 9990, 11990, 13990, 15990),
+  ('VALPARAISO', 'TERRESTRE', 450, 3990, 4990, 5990, 6990, 7990, 8990, 9990, 10990, 12990, 14990, 16990);
+INSERT INTO zipcode_state (zipcode, state) VALUES ('7500000', 'Region Metropolitana'), ('8320000', 'Region Metropolitana');
+
+-- Orders that get labels: one per carrier (11001-11008), quoting (11010), warranty (11011), return (11012),
+-- tracking history (11013), no address (11020), a zipcode FedEx refuses (11021), a label already made (11022).
+INSERT INTO sale_order_header (sale_order_id, customer_id, user_id, sale_order_type_id, sale_order_status_id, carrier_id,
+  warehouse_id, reference_order_number, tracking_number, shipping_recipient, shipping_state, shippinig_statecode,
+  shipping_neighborhood, shipping_municipality, shipping_address1, shipping_address2, shipping_city, shipping_phone,
+  shipping_zipcode, comments, total_price_tax_inc, status_create_shipping_label, payment_id) VALUES
+  (11001, 112, 1, 1, 1, 1, 1, 'SHIP-11001', NULL, 'Ana Fuentes', 'Region Metropolitana', 'RM', 'Providencia', 'Providencia', 'Los Leones 1001', 'Depto 1', 'Providencia', '+56911001001', '7500000', 'Timbre 1', 19990, 0, 1),
+  (11002, 112, 1, 1, 1, 1, 1, 'SHIP-11002', NULL, 'Beto Gomez', 'Region Metropolitana', 'RM', 'Providencia', 'Providencia', 'Los Leones 1002', 'Depto 2', 'Providencia', '+56911001002', '7500000', 'Timbre 2', 19990, 0, 1),
+  (11003, 112, 1, 1, 1, 1, 1, 'SHIP-11003', NULL, 'Carla Herrera', 'Region Metropolitana', 'RM', 'Providencia', 'Providencia', 'Los Leones 1003', 'Depto 3', 'Providencia', '+56911001003', '7500000', 'Timbre 3', 19990, 0, 1),
+  (11004, 112, 1, 1, 1, 1, 1, 'SHIP-11004', NULL, 'Diego Ibarra', 'Region Metropolitana', 'RM', 'Providencia', 'Providencia', 'Los Leones 1004', 'Depto 4', 'Providencia', '+56911001004', '7500000', 'Timbre 4', 19990, 0, 1),
+  (11005, 112, 1, 1, 1, 1, 1, 'SHIP-11005', NULL, 'Elena Jara', 'Region Metropolitana', 'RM', 'Providencia', 'Providencia', 'Los Leones 1005', 'Depto 5', 'Providencia', '+56911001005', '7500000', 'Timbre 5', 19990, 0, 1),
+  (11006, 112, 1, 1, 1, 1, 1, 'SHIP-11006', NULL, 'Felipe Lagos', 'Region Metropolitana', 'RM', 'Providencia', 'Providencia', 'Los Leones 1006', 'Depto 6', 'Providencia', '+56911001006', '7500000', 'Timbre 6', 19990, 0, 1),
+  (11007, 112, 1, 1, 1, 1, 1, 'SHIP-11007', NULL, 'Gloria Mena', 'Region Metropolitana', 'RM', 'Providencia', 'Providencia', 'Los Leones 1007', 'Depto 7', 'Providencia', '+56911001007', '7500000', 'Timbre 7', 19990, 0, 1),
+  (11008, 112, 1, 1, 1, 1, 1, 'SHIP-11008', NULL, 'Hugo Nunez', 'Region Metropolitana', 'RM', 'Providencia', 'Providencia', 'Los Leones 1008', 'Depto 8', 'Providencia', '+56911001008', '7500000', 'Timbre 8', 19990, 0, 1),
+  (11010, 112, 1, 1, 1, 1, 1, 'SHIP-11010', NULL, 'Ines Ortiz', 'Region Metropolitana', 'RM', 'Providencia', 'Providencia', 'Los Leones 1010', 'Depto 10', 'Providencia', '+56911001010', '7500000', 'Timbre 10', 19990, 0, 1),
+  (11011, 112, 1, 1, 18, 1, 1, 'SHIP-11011', 'FWD11011', 'Jorge Pinto', 'Region Metropolitana', 'RM', 'Providencia', 'Providencia', 'Los Leones 1011', 'Depto 11', 'Providencia', '+56911001011', '7500000', 'Timbre 11', 19990, 0, 1),
+  (11012, 112, 1, 1, 23, 1, 1, 'SHIP-11012', 'FWD11012', 'Karen Quiroz', 'Region Metropolitana', 'RM', 'Providencia', 'Providencia', 'Los Leones 1012', 'Depto 12', 'Providencia', '+56911001012', '7500000', 'Timbre 12', 19990, 0, 1),
+  (11013, 112, 1, 1, 11, 1, 1, 'SHIP-11013', 'TRK11013', 'Luis Reyes', 'Region Metropolitana', 'RM', 'Providencia', 'Providencia', 'Los Leones 1013', 'Depto 13', 'Providencia', '+56911001013', '7500000', 'Timbre 13', 19990, 0, 1),
+  (11020, 112, 1, 1, 1, 1, 1, 'SHIP-11020', NULL, 'Marta Soto', 'Region Metropolitana', 'RM', 'Providencia', 'Providencia', NULL, NULL, 'Providencia', '+56911001020', '7500000', 'Sin direccion', 19990, 0, 1),
+  (11021, 112, 1, 1, 1, 1, 1, 'SHIP-11021', NULL, 'Nora Toro', 'Region Metropolitana', 'RM', 'Providencia', 'Providencia', 'Los Leones 1021', 'Depto 21', 'Providencia', '+56911001021', NULL, 'Sin codigo postal', 19990, 0, 1),
+  (11022, 112, 1, 1, 1, 1, 1, 'SHIP-11022', 'DONE11022', 'Oscar Ulloa', 'Region Metropolitana', 'RM', 'Providencia', 'Providencia', 'Los Leones 1022', 'Depto 22', 'Providencia', '+56911001022', '7500000', 'Ya etiquetado', 19990, 1, 1);
+INSERT INTO sale_order_detail (sale_order_detail_id, sale_order_id, product_id, quantity, unit_price_tax_inc, unit_price_tax_exc,
+  sale_order_status_id) VALUES
+  (11001, 11001, 1, 1, 19990, 16798, 1), (11002, 11002, 1, 1, 19990, 16798, 1), (11003, 11003, 1, 1, 19990, 16798, 1),
+  (11004, 11004, 1, 1, 19990, 16798, 1), (11005, 11005, 1, 1, 19990, 16798, 1), (11006, 11006, 1, 1, 19990, 16798, 1),
+  (11007, 11007, 1, 1, 19990, 16798, 1), (11008, 11008, 1, 1, 19990, 16798, 1), (11010, 11010, 1, 1, 19990, 16798, 1),
+  (11011, 11011, 1, 1, 19990, 16798, 18), (11012, 11012, 1, 1, 19990, 16798, 23), (11013, 11013, 1, 1, 19990, 16798, 11),
+  (11020, 11020, 1, 1, 19990, 16798, 1), (11021, 11021, 1, 1, 19990, 16798, 1), (11022, 11022, 1, 1, 19990, 16798, 1);
+INSERT INTO sale_order_warranty (sale_order_warranty_id, sale_order_id) VALUES (11011, 11011);
+INSERT INTO shipping_label_info (sale_order_id, tracking_number, carrier_name, service_type, shipment_cost, shipment_type, user_id, date_created) VALUES
+  (11011, 'FWD11011', 'FEDEX', 'express', '5990', 1, 1, NOW() - INTERVAL 5 DAY),
+  (11012, 'FWD11012', 'FEDEX', 'express', '5990', 1, 1, NOW() - INTERVAL 5 DAY);
+INSERT INTO sale_order_tracking_history (sale_order_id, carrier_name, tracking_number, status_name, date_tracking) VALUES
+  (11013, 'FEDEX', 'TRK11013', 'Recolectado', NOW() - INTERVAL 3 DAY),
+  (11013, 'FEDEX', 'TRK11013', 'Entregado', NOW() - INTERVAL 1 DAY),
+  (11013, 'FEDEX', 'TRK11013', 'En transito', NOW() - INTERVAL 2 DAY);

@@ -1,13 +1,39 @@
 using System;
+using System.IO;
+using System.Net;
+using System.Text;
+using Newtonsoft.Json;
 
 namespace MerchantBLLWPF.Modelos
 {
-    /// <summary>iEnvios carrier calls: label creation and tracking status.</summary>
+    /// <summary>
+    /// iEnvios carrier calls: label creation and tracking status. Its address and token are the carrier's
+    /// credentials (SP_Carriers_GetCredentials 'IENVIOS': Url, Token).
+    /// </summary>
     public class mdlIEnvios
     {
+        /// <summary>Orders the guide of envio; a refusal comes back with error = true and its mensaje.</summary>
         public clsRespuestaIEnvios CreaGuia(clsEnviaIEnvios envio)
         {
-            throw new NotImplementedException("Pending: carriers (iEnvios)");
+            var c = Credenciales.De("IENVIOS");
+            var req = (HttpWebRequest)WebRequest.Create(c["Url"] + "guias");
+            req.Method = "POST";
+            req.ContentType = "application/json";
+            req.Headers["Authorization"] = "Bearer " + c["Token"];
+            var cuerpo = Encoding.UTF8.GetBytes(JsonConvert.SerializeObject(envio));
+            using (var s = req.GetRequestStream()) s.Write(cuerpo, 0, cuerpo.Length);
+            WebResponse resp;
+            try
+            {
+                resp = req.GetResponse();
+            }
+            catch (WebException ex) when (ex.Response != null)
+            {
+                resp = ex.Response;
+            }
+            using (resp)
+            using (var r = new StreamReader(resp.GetResponseStream()))
+                return JsonConvert.DeserializeObject<clsRespuestaIEnvios>(r.ReadToEnd());
         }
 
         public clsRespuestaEstatusIEnvios Estatus(string tracking_number)

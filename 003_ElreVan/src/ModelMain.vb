@@ -12,6 +12,15 @@ Imports iTextSharp.text
 Imports iTextSharp.text.pdf
 
 Module ModelMain
+    ''' <summary>
+    ''' Under Mono, System.Web reads the web configuration the first time it encodes a text (RestSharp does so
+    ''' for query values), and from then on the program's App.config (connection strings, settings) reads as
+    ''' empty. The plain encoder is set before any call, so it is never read.
+    ''' </summary>
+    Sub New()
+        System.Web.Util.HttpEncoder.Current = System.Web.Util.HttpEncoder.Default
+    End Sub
+
     Public Function _execScalar(ByVal cmd As MySqlCommand) As String
         Dim db As New clsConexion
         Dim dt As DataTable = db.TraeDataTable(cmd.CommandText, cmd.Parameters.ToArray, CommandType.Text)

@@ -45,7 +45,14 @@ Partial Class SaleOrderDetailForm
         Me.ChangePaymentBtn = New Telerik.WinControls.UI.RadButton()
         Me.TabPage2 = New System.Windows.Forms.TabPage()
         Me.TabPage3 = New System.Windows.Forms.TabPage()
+        Me.ShippingLabelBtn = New Telerik.WinControls.UI.RadButton()
+        Me.WarrantyLabelBtn = New Telerik.WinControls.UI.RadButton()
+        Me.ReturnLabelBtn = New Telerik.WinControls.UI.RadButton()
+        Me.TrackingBtn = New Telerik.WinControls.UI.RadButton()
+        Me.LabelsBox = New System.Windows.Forms.GroupBox()
+        Me.LabelsGrid = New System.Windows.Forms.DataGridView()
         Me.MainTab.SuspendLayout()
+        Me.LabelsBox.SuspendLayout()
         Me.SuspendLayout()
         '
         'SaleOrderIdTxt
@@ -233,11 +240,67 @@ Partial Class SaleOrderDetailForm
         Me.TabPage3.Text = "Carrito"
         Me.TabPage3.UseVisualStyleBackColor = True
         '
+        'ShippingLabelBtn
+        '
+        Me.ShippingLabelBtn.Location = New System.Drawing.Point(12, 466)
+        Me.ShippingLabelBtn.Name = "ShippingLabelBtn"
+        Me.ShippingLabelBtn.Size = New System.Drawing.Size(120, 24)
+        Me.ShippingLabelBtn.TabIndex = 20
+        Me.ShippingLabelBtn.Text = "Guia de Envio"
+        '
+        'WarrantyLabelBtn
+        '
+        Me.WarrantyLabelBtn.Location = New System.Drawing.Point(144, 466)
+        Me.WarrantyLabelBtn.Name = "WarrantyLabelBtn"
+        Me.WarrantyLabelBtn.Size = New System.Drawing.Size(120, 24)
+        Me.WarrantyLabelBtn.TabIndex = 21
+        Me.WarrantyLabelBtn.Text = "Guia de Garantia"
+        '
+        'ReturnLabelBtn
+        '
+        Me.ReturnLabelBtn.Location = New System.Drawing.Point(276, 466)
+        Me.ReturnLabelBtn.Name = "ReturnLabelBtn"
+        Me.ReturnLabelBtn.Size = New System.Drawing.Size(120, 24)
+        Me.ReturnLabelBtn.TabIndex = 22
+        Me.ReturnLabelBtn.Text = "Guia de Retorno"
+        '
+        'TrackingBtn
+        '
+        Me.TrackingBtn.Location = New System.Drawing.Point(408, 466)
+        Me.TrackingBtn.Name = "TrackingBtn"
+        Me.TrackingBtn.Size = New System.Drawing.Size(120, 24)
+        Me.TrackingBtn.TabIndex = 23
+        Me.TrackingBtn.Text = "Tracking"
+        '
+        'LabelsBox
+        '
+        Me.LabelsBox.Controls.Add(Me.LabelsGrid)
+        Me.LabelsBox.Location = New System.Drawing.Point(12, 496)
+        Me.LabelsBox.Name = "LabelsBox"
+        Me.LabelsBox.Size = New System.Drawing.Size(516, 140)
+        Me.LabelsBox.TabIndex = 24
+        Me.LabelsBox.TabStop = False
+        Me.LabelsBox.Text = "Guias"
+        '
+        'LabelsGrid
+        '
+        Me.LabelsGrid.AllowUserToAddRows = False
+        Me.LabelsGrid.AllowUserToDeleteRows = False
+        Me.LabelsGrid.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.LabelsGrid.Name = "LabelsGrid"
+        Me.LabelsGrid.ReadOnly = True
+        Me.LabelsGrid.TabIndex = 0
+        '
         'SaleOrderDetailForm
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(540, 470)
+        Me.ClientSize = New System.Drawing.Size(540, 648)
+        Me.Controls.Add(Me.LabelsBox)
+        Me.Controls.Add(Me.TrackingBtn)
+        Me.Controls.Add(Me.ReturnLabelBtn)
+        Me.Controls.Add(Me.WarrantyLabelBtn)
+        Me.Controls.Add(Me.ShippingLabelBtn)
         Me.Controls.Add(Me.MainTab)
         Me.Controls.Add(Me.ChangePaymentBtn)
         Me.Controls.Add(Me.isCartLBL)
@@ -267,6 +330,7 @@ Partial Class SaleOrderDetailForm
         Me.Text = "SaleOrderDetailForm"
         Me.ThemeName = "Fluent"
         Me.MainTab.ResumeLayout(False)
+        Me.LabelsBox.ResumeLayout(False)
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -297,4 +361,10 @@ Partial Class SaleOrderDetailForm
     Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
     Friend WithEvents ChangePaymentBtn As Telerik.WinControls.UI.RadButton
+    Friend WithEvents ShippingLabelBtn As Telerik.WinControls.UI.RadButton
+    Friend WithEvents WarrantyLabelBtn As Telerik.WinControls.UI.RadButton
+    Friend WithEvents ReturnLabelBtn As Telerik.WinControls.UI.RadButton
+    Friend WithEvents TrackingBtn As Telerik.WinControls.UI.RadButton
+    Friend WithEvents LabelsBox As System.Windows.Forms.GroupBox
+    Friend WithEvents LabelsGrid As System.Windows.Forms.DataGridView
 End Class

@@ -16,7 +16,7 @@ Public Class ShipmentWarranty
     Dim Folio As Integer
     Dim folioredpack As Integer
     Private guia As wsRedPack.Guia
-    Dim modelofedex As clsFedex
+    Dim modelofedex As New clsFedex
     Dim _idRate As String
     Dim _carrierName As String
     Dim _serviceType As String

@@ -124,6 +124,33 @@ Partial Public Class ShippmentList
         End Try
 
     End Function
+
+    ''' <summary>
+    ''' The 99Minutos guide of the order (its counter is the order id), recorded as the other label
+    ''' functions record theirs: the label, the order's tracking number and the cost line.
+    ''' </summary>
+    Private Function _99Minutos_label(sale_order_id, service_type, amount) As Boolean
+        Dim label As String = _99Minutos_getLabel_Base64(sale_order_id)
+        ' A failure was shown and its text comes back instead of a PDF.
+        If Not label.StartsWith("JVBER") Then Return False
+
+        Dim cmd As New MySqlCommand("INSERT INTO sale_order_tracking_number (sale_order_id,tracking_number,tracking_base64,date_created) VALUES(@sale_order_id, @tracking_number, @tracking_base64,NOW());")
+        cmd.Parameters.AddWithValue("@sale_order_id", sale_order_id)
+        cmd.Parameters.AddWithValue("@tracking_number", CStr(sale_order_id))
+        cmd.Parameters.AddWithValue("@tracking_base64", label)
+        _InsertUpdateData(cmd)
+        cmd.CommandText = "UPDATE sale_order_header SET tracking_number = @tracking_number WHERE sale_order_id = @sale_order_id"
+        _InsertUpdateData(cmd)
+        cmd.CommandText = "INSERT INTO shipping_label_info (sale_order_id,tracking_number,carrier_name,service_type,shipment_cost,shipment_type,user_id,date_created) VALUES(@sale_order_id,@tracking_number,'99Min',@service_type,@amount,1,@user_id, NOW());"
+        cmd.Parameters.AddWithValue("@service_type", CStr(service_type))
+        cmd.Parameters.AddWithValue("@amount", CStr(amount))
+        cmd.Parameters.AddWithValue("@user_id", MDIParent1.UserID_lbl.Text)
+        _InsertUpdateData(cmd)
+
+        SaleOrderDetailForm.TrackingNumberTxt.Text = CStr(sale_order_id)
+        MsgBox("Se creo correctamente la guia para este pedido: " & CStr(sale_order_id), MsgBoxStyle.Information, "Aviso")
+        Return True
+    End Function
 #End Region
 
 

@@ -22,11 +22,12 @@ Friend Module Ui
 
     ''' <summary>
     ''' Runs step. Each modal window it opens is handed to answer, or closed when answer is Nothing
-    ''' or returns; the text of each one (title and labels) is returned in order.
+    ''' or returns; the text of each one (title and labels) is returned in order. Modal windows open
+    ''' before it (a step run from inside another window's answer) are left alone.
     ''' </summary>
     Friend Function WithDialogs(stepToRun As Action, Optional answer As Action(Of Form) = Nothing) As List(Of String)
         Dim seen As New List(Of String)
-        Dim handled As New HashSet(Of Form)
+        Dim handled As New HashSet(Of Form)(Application.OpenForms.OfType(Of Form)().Where(Function(x) x.Modal))
         Dim closer As New Timer With {.Interval = 150}
         AddHandler closer.Tick, Sub()
                                     For Each f In Application.OpenForms.OfType(Of Form)().Where(Function(x) x.Modal AndAlso Not handled.Contains(x)).ToList()
