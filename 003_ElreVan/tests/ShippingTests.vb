@@ -15,6 +15,9 @@ Public Class ShippingTests
         Ui.WithDialogs(Sub() log.Button3.PerformClick())
         Ui.WithDialogs(Sub() GridUi.DoubleClickCell(log.DataGridView1, GridUi.RowOf(log.DataGridView1, "sale_order_id", id), "sale_order_id"),
                        Sub(f) If TypeOf f Is SaleOrderDetailForm Then act(DirectCast(f, SaleOrderDetailForm)))
+        ' Disposed, it lets go of the windows it owns: Mono lays an owner out again when it finalizes an owned
+        ' window, which fails at the end of the run once the owner's fonts are gone.
+        ElreVan.My.MyProject.Forms.SaleOrderDetailForm.Dispose()
     End Sub
 
     ''' <summary>Clicks a label window's button and pumps messages until the window enables it again; returns the dialogs' texts.</summary>
@@ -155,7 +158,7 @@ Public Class ShippingTests
         OnOrder(11011, Sub(detail)
                            detail.WarrantyLabelBtn.PerformClick()
                            Dim warranty = ElreVan.My.MyProject.Forms.ShipmentWarranty
-                           Assert.Equal("0.30", warranty.WarrantyWeightTxt.Text)
+                           Assert.Equal(0.3D, CDec(warranty.WarrantyWeightTxt.Text))
                            ClickAndWait(warranty.Button1)
                            Tick(warranty.DataGridViewSrEnvios, "FEDEX")
                            said = ClickAndWait(warranty.btnCreateLabel)
