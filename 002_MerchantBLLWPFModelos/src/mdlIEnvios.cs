@@ -1,37 +1,64 @@
 using System;
+using System.IO;
+using System.Net;
+using System.Text;
 using Newtonsoft.Json;
-using RestSharp;
 
 namespace MerchantBLLWPF.Modelos
 {
-    /// <summary>iEnvios carrier calls: label creation and tracking status.</summary>
+    /// <summary>
+    /// iEnvios carrier calls: label creation and tracking status. Its address and token are the carrier's
+    /// credentials (SP_Carriers_GetCredentials 'IENVIOS': Url, Token).
+    /// </summary>
     public class mdlIEnvios
     {
+        /// <summary>Orders the guide of envio; a refusal comes back with error = true and its mensaje.</summary>
         public clsRespuestaIEnvios CreaGuia(clsEnviaIEnvios envio)
         {
-            throw new NotImplementedException("Pending: carriers (iEnvios)");
+            return JsonConvert.DeserializeObject<clsRespuestaIEnvios>(Pide("POST", "guias", JsonConvert.SerializeObject(envio)));
         }
 
         /// <summary>
-        /// Status of an order (its folio) at iEnvios: GET ordenes/{folio}/estatus under m_configuration ENDPOINT_IENVIOS,
-        /// with the bearer key ENDPOINT_IENVIOS_TOKEN. A reply that can't be read is an error.
+        /// Status of an order (its folio) at iEnvios: GET ordenes/{folio}/estatus. A reply that can't be read is an error.
         /// </summary>
         public clsRespuestaEstatusIEnvios Estatus(string tracking_number)
         {
-            var db = new clsConexion();
-            string url = db.TraeDataTable("SELECT value FROM m_configuration WHERE name = 'ENDPOINT_IENVIOS'").Rows[0][0].ToString();
-            string token = db.TraeDataTable("SELECT value FROM m_configuration WHERE name = 'ENDPOINT_IENVIOS_TOKEN'").Rows[0][0].ToString();
-            var request = new RestRequest("ordenes/" + Uri.EscapeDataString(tracking_number) + "/estatus", Method.GET);
-            request.AddHeader("Authorization", "Bearer " + token);
-            IRestResponse response = new RestClient(url).Execute(request);
             try
             {
-                return JsonConvert.DeserializeObject<clsRespuestaEstatusIEnvios>(response.Content) ?? new clsRespuestaEstatusIEnvios { error = true };
+                return JsonConvert.DeserializeObject<clsRespuestaEstatusIEnvios>(Pide("GET", "ordenes/" + Uri.EscapeDataString(tracking_number) + "/estatus", null))
+                    ?? new clsRespuestaEstatusIEnvios { error = true };
             }
             catch (JsonException)
             {
                 return new clsRespuestaEstatusIEnvios { error = true };
             }
+        }
+
+        /// <summary>The reply's text to a request under the carrier's address, with its token; a refusal's text too.</summary>
+        private static string Pide(string metodo, string ruta, string json)
+        {
+            var c = Credenciales.De("IENVIOS");
+            var req = (HttpWebRequest)WebRequest.Create(c["Url"] + ruta);
+            req.Method = metodo;
+            req.Headers["Authorization"] = "Bearer " + c["Token"];
+            if (json != null)
+            {
+                req.ContentType = "application/json";
+                var cuerpo = Encoding.UTF8.GetBytes(json);
+                using (var s = req.GetRequestStream()) s.Write(cuerpo, 0, cuerpo.Length);
+            }
+            WebResponse resp;
+            try
+            {
+                resp = req.GetResponse();
+            }
+            catch (WebException ex) when (ex.Response != null)
+            {
+                resp = ex.Response;
+            }
+            using (resp)
+            using (var r = new StreamReader(resp.GetResponseStream()))
+                return r.ReadToEnd();
         }
     }
 
