@@ -8,6 +8,7 @@ CREATE TABLE `user` (
   warehouse_id INT NOT NULL DEFAULT 1,
   warehouse_changestock INT NOT NULL DEFAULT 0,
   printer1 VARCHAR(150),
+  user_fullname VARCHAR(150),
   active TINYINT NOT NULL DEFAULT 1
 );
 
@@ -158,6 +159,7 @@ CREATE TABLE sale_order_header (
   mediation_status VARCHAR(50) NOT NULL DEFAULT '',
   location_id_kit VARCHAR(100),
   shipment_provider VARCHAR(100),
+  linio_order_number VARCHAR(100),
   pack_id VARCHAR(100),
   carrier_date_tracking DATETIME,
   date_add DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
@@ -176,6 +178,8 @@ CREATE TABLE sale_order_detail (
   sale_order_status_id INT NOT NULL DEFAULT 1,
   product_avg_cost DECIMAL(12,2) NOT NULL DEFAULT 0,
   combination VARCHAR(255),
+  shipping_cost DECIMAL(12,2) NOT NULL DEFAULT 0,
+  shipping_amount DECIMAL(12,2) NOT NULL DEFAULT 0,
   date_add DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
 );
 
@@ -265,6 +269,110 @@ CREATE TABLE sale_order_refunds (
   user_created INT,
   status_refund INT
 );
+
+-- Invoicing (Bsale): each document issued for an order (receipts, invoices, credit notes), the document types,
+-- the clients of the "Con Datos" actions, and what each marketplace tells of its buyer's billing.
+CREATE TABLE Bsale_request (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  id_bsale VARCHAR(50),
+  href VARCHAR(255),
+  folio VARCHAR(50),
+  document_type_id INT,
+  subtotal_amount DECIMAL(14,2),
+  tax DECIMAL(14,2),
+  total_amount DECIMAL(14,2),
+  sale_order_id INT,
+  request LONGTEXT,
+  response LONGTEXT,
+  rut VARCHAR(20),
+  client_name VARCHAR(255),
+  client_address VARCHAR(255),
+  client_city VARCHAR(150),
+  pdf_url TEXT,
+  xml_url TEXT,
+  date_stamped DATETIME,
+  date_created DATETIME,
+  user_id INT,
+  plataforma VARCHAR(100),
+  status INT,
+  reference_order_number VARCHAR(100)
+);
+
+CREATE TABLE Bsale_doc_type (
+  doc_type_id INT PRIMARY KEY,
+  doc_type_name VARCHAR(100) NOT NULL
+);
+
+CREATE TABLE Bsale_customer (
+  ID INT AUTO_INCREMENT PRIMARY KEY,
+  RUT VARCHAR(20),
+  name_customer VARCHAR(100),
+  apellido_customer VARCHAR(100),
+  giro VARCHAR(100),
+  razon_social VARCHAR(200),
+  comuna_customer VARCHAR(80),
+  ciudad_customer VARCHAR(80),
+  phone_customer VARCHAR(30),
+  email VARCHAR(150),
+  address_customer VARCHAR(255),
+  payment_method VARCHAR(50)
+);
+
+CREATE TABLE m_melibillinginfo (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  meli_oid VARCHAR(100) NOT NULL,
+  doc_number VARCHAR(20)
+);
+
+CREATE TABLE m_parisorder (
+  shipping_id_number VARCHAR(100) PRIMARY KEY,
+  document_type VARCHAR(20),
+  document_id VARCHAR(20),
+  billingAddress_stateCode VARCHAR(100),
+  billingAddress_city VARCHAR(100)
+);
+
+CREATE TABLE m_ripleyorder (
+  order_line_id VARCHAR(100) PRIMARY KEY,
+  product_name VARCHAR(255),
+  unit_price DECIMAL(12,2) NOT NULL DEFAULT 0,
+  quantity INT NOT NULL DEFAULT 1,
+  shipping_price DECIMAL(12,2) NOT NULL DEFAULT 0,
+  billing_first_name VARCHAR(100),
+  billing_last_name VARCHAR(100),
+  billing_street_address_1 VARCHAR(255) NOT NULL DEFAULT '',
+  billing_state VARCHAR(100),
+  billing_city VARCHAR(100)
+);
+
+CREATE TABLE m_linioorder (
+  OrderNumber VARCHAR(100) PRIMARY KEY,
+  linio_oid VARCHAR(100),
+  NationalRegistrationNumber VARCHAR(20),
+  AddressBilling_FirstName VARCHAR(100),
+  AddressBilling_LastName VARCHAR(100),
+  AddressBilling_Address1 VARCHAR(255),
+  AddressBilling_City VARCHAR(100),
+  AddressBilling_CustomerEmail VARCHAR(150),
+  AddressShipping_Address2 VARCHAR(255)
+);
+
+CREATE TABLE m_linioorderitem (
+  OrderItemId VARCHAR(100) PRIMARY KEY,
+  name VARCHAR(255),
+  PaidPrice DECIMAL(12,2) NOT NULL DEFAULT 0,
+  ShippingAmount DECIMAL(12,2) NOT NULL DEFAULT 0
+);
+
+-- A Paris line to invoice: the order's line and shipping (by shipping_id_number) with the buyer's choice of document.
+CREATE VIEW vw_paris_detail AS
+SELECT soh.shipping_id_number, po.document_type, po.document_id, sod.unit_price_tax_inc AS price, p.product_name,
+       po.billingAddress_stateCode, po.billingAddress_city, soh.shipping_address1 AS shipping_address,
+       soh.shipping_cost AS cost, soh.count_items, soh.shipping_recipient
+FROM m_parisorder po
+  JOIN sale_order_header soh ON soh.shipping_id_number = po.shipping_id_number
+  JOIN sale_order_detail sod ON sod.sale_order_id = soh.sale_order_id
+  JOIN product p ON p.product_id = sod.product_id;
 
 CREATE TABLE return_manifest (
   id INT AUTO_INCREMENT PRIMARY KEY,

@@ -142,3 +142,77 @@ INSERT INTO sale_order_header (sale_order_id, customer_id, user_id, shipping_rec
   (9000, 9000, 1, 'Maria Nuñez', '2024-03-01 10:00:00'), (9001, 9000, 1, 'Jose Perez', '2024-03-02 11:30:00');
 INSERT INTO sale_order_detail (sale_order_detail_id, sale_order_id, product_id, quantity, unit_price_tax_inc) VALUES
   (9000, 9000, 9000, 1, 19990), (9001, 9001, 9001, 3, 1500);
+
+-- Invoicing (Bsale): the service's addresses and token (the service stand-in here), the customers whose documents
+-- may take credit notes, and the document types the documents list names.
+INSERT INTO m_configuration (name, value) VALUES
+  ('ENDPOINT_BSALE_URL', 'http://127.0.0.1:8085/bsale/v1/documents.json'),
+  ('ENDPOINT_BSALE_URL_BASE', 'http://127.0.0.1:8085/bsale/v1/'),
+  ('ENDPOINT_BSALE_TOKE_PROD', 'bsale-token'),
+  ('BSALE_CUST_ID_ACTIVE', '27|112');
+INSERT INTO Bsale_doc_type (doc_type_id, doc_type_name) VALUES (2, 'NOTA DE CREDITO'), (5, 'FACTURA'), (22, 'BOLETA');
+
+-- Orders the invoicing log issues documents for (10000-10999): Mercadolibre (27), Paris (112), Ripley (113) and
+-- Linio (23), each with what its marketplace tells of the buyer's billing; a claim and a kit line to colour; two
+-- documents already issued for 10003, and one Bsale doesn't hold for 10019.
+INSERT INTO sale_order_header (sale_order_id, customer_id, user_id, channel_id, sale_order_type_id, carrier_id, warehouse_id,
+  reference_order_number, shipping_status, tracking_number, shipment_provider, shipping_recipient, shipping_neighborhood,
+  shipping_address1, shipping_address2, shipping_city, shipping_id_number, shipping_cost, linio_order_number, mediation_status, date_add) VALUES
+  (10001, 27, 1, 1, 1, 1, 1, 'B10-0001', 'ready_to_ship', 'FX100010001', 'Fedex', 'Juan Soto', 'Providencia', 'Los Leones 100', NULL, 'Santiago', '4510001', 0, NULL, 'claim_opened', NOW()),
+  (10002, 27, 1, 1, 1, 1, 1, 'B10-0002', 'ready_to_ship', 'FX100010002', 'Fedex', 'Juan Soto', 'Providencia', 'Los Leones 100', NULL, 'Santiago', '4510002', 0, NULL, '', NOW()),
+  (10003, 27, 1, 1, 1, 1, 1, 'B10-0003', 'shipped', 'FX100010003', 'Fedex', 'Ines Mora', 'Nunoa', 'Irarrazaval 300', NULL, 'Santiago', '4510003', 0, NULL, '', NOW()),
+  (10004, 27, 1, 1, 1, 1, 1, 'B10-0004', 'shipped', 'FX100010004', 'Fedex', 'Luis Pino', 'Macul', 'Macul 400', 'Casa 4', 'Santiago', '4510004', 0, NULL, '', NOW()),
+  (10005, 113, 1, NULL, 1, 15, 1, 'B10-0005', 'shipped', 'ES100010005', NULL, 'Rosa Lagos', 'Centro', 'Av. Matta 500', NULL, 'Santiago', 'RP-10005', 0, NULL, '', NOW()),
+  (10006, 27, 1, 1, 1, 1, 1, 'B10-0006', 'shipped', 'FX100010006', 'Fedex', 'Ana Vidal', 'Providencia', 'Suecia 600', 'Depto 6', 'Santiago', '4510006', 0, NULL, '', NOW()),
+  (10007, 112, 1, NULL, 1, 15, 1, 'B10-0007', 'shipped', 'ES100010007', NULL, 'Marta Gil', 'Centro', 'Bandera 700', NULL, 'Santiago', 'PA-10007', 2990, NULL, '', NOW()),
+  (10008, 113, 1, NULL, 1, 15, 1, 'B10-0008', 'shipped', 'ES100010008', NULL, 'Rosa Lagos', 'Centro', 'Av. Matta 800', NULL, 'Santiago', 'RP-10008', 0, NULL, '', NOW()),
+  (10009, 23, 1, 2, 1, 15, 1, 'B10-0009', 'shipped', 'ES100010009', 'Estafeta', 'Pablo Rios', 'Centro', 'Serrano 900', NULL, 'Santiago', 'LNI-10009', 0, 'LN-10009', '', NOW()),
+  (10010, 27, 1, 1, 1, 1, 1, 'B10-0010', 'shipped', 'FX100010010', 'Fedex', 'Jorge Ruiz', 'Las Condes', 'Apoquindo 1000', NULL, 'Santiago', '4510010', 0, NULL, '', NOW()),
+  (10011, 27, 1, 1, 1, 1, 1, 'B10-0011', 'shipped', 'FX100010011', 'Fedex', 'Camila Soto', 'Nunoa', 'Irarrazaval 1100', NULL, 'Santiago', '4510011', 0, NULL, '', NOW()),
+  (10012, 27, 1, 1, 1, 1, 1, 'B10-0012', 'shipped', 'FX100010012', 'Fedex', 'Jorge Ruiz', 'Las Condes', 'Apoquindo 1200', NULL, 'Santiago', '4510012', 0, NULL, '', NOW()),
+  (10013, 27, 1, 1, 1, 1, 1, 'B10-0013', 'shipped', 'FX100010013', 'Fedex', 'Jorge Ruiz', 'Las Condes', 'Apoquindo 1200', NULL, 'Santiago', '4510013', 0, NULL, '', NOW()),
+  (10014, 27, 1, 1, 1, 1, 1, 'B10-0014', 'shipped', 'FX100010014', 'Fedex', 'Camila Soto', 'Nunoa', 'Irarrazaval 1400', NULL, 'Santiago', '4510014', 0, NULL, '', NOW()),
+  (10015, 27, 1, 1, 1, 1, 1, 'B10-0015', 'shipped', 'FX100010015', 'Fedex', 'Camila Soto', 'Nunoa', 'Irarrazaval 1400', NULL, 'Santiago', '4510015', 0, NULL, '', NOW()),
+  (10016, 27, 1, 1, 1, 1, 1, 'B10-0016', 'shipped', 'FX100010016', 'Fedex', 'Diego Paz', 'Macul', 'Macul 1600', NULL, 'Santiago', '4510016', 0, NULL, '', NOW()),
+  (10017, 27, 1, 1, 1, 1, 1, 'B10-0017', 'shipped', 'FX100010017', 'Fedex', 'Elena Rey', 'Maipu', 'Pajaritos 1700', NULL, 'Santiago', '4510017', 0, NULL, '', NOW()),
+  (10018, 27, 1, 1, 1, 1, 1, 'B10-0018', 'shipped', 'FX100010018', 'Fedex', 'Elena Rey', 'Maipu', 'Pajaritos 1800', NULL, 'Santiago', '4510018', 0, NULL, '', NOW()),
+  (10019, 27, 1, 1, 1, 1, 1, 'B10-0019', 'shipped', 'FX100010019', 'Fedex', 'Raul Leon', 'Maipu', 'Pajaritos 1900', NULL, 'Santiago', '4510019', 0, NULL, '', NOW());
+INSERT INTO sale_order_detail (sale_order_detail_id, sale_order_id, product_id, quantity, unit_price_tax_inc, unit_price_tax_exc,
+  shipping_cost, date_add) VALUES
+  (10001, 10001, 1, 1, 19990, 16798, 0, NOW()), (10002, 10002, 3, 1, 27990, 23521, 0, NOW()),
+  (10003, 10003, 1, 1, 19990, 16798, 0, NOW()), (10004, 10004, 1, 1, 19990, 16798, 3000, NOW()),
+  (10005, 10005, 2, 1, 7990, 6714, 0, NOW()), (10006, 10006, 1, 1, 19990, 16798, 0, NOW()),
+  (10007, 10007, 1, 1, 19990, 16798, 0, NOW()), (10008, 10008, 2, 1, 7990, 6714, 0, NOW()),
+  (10009, 10009, 1, 1, 19990, 16798, 0, NOW()), (10010, 10010, 1, 2, 19990, 16798, 0, NOW()),
+  (10011, 10011, 2, 1, 7990, 6714, 0, NOW()), (10012, 10012, 1, 1, 19990, 16798, 0, NOW()),
+  (10013, 10013, 2, 1, 7990, 6714, 0, NOW()), (10014, 10014, 1, 1, 19990, 16798, 0, NOW()),
+  (10015, 10015, 2, 2, 7990, 6714, 0, NOW()), (10016, 10016, 1, 1, 19990, 16798, 3000, NOW()),
+  (10017, 10017, 1, 1, 19990, 16798, 0, NOW()), (10018, 10018, 2, 1, 7990, 6714, 0, NOW()),
+  (10019, 10019, 1, 1, 19990, 16798, 0, NOW());
+INSERT INTO sale_order_tracking (sale_order_id, sale_order_detail_id, sale_order_status_id, date_created) VALUES
+  (10006, 10006, 6, NOW() - INTERVAL 1 DAY);
+INSERT INTO m_melibillinginfo (id, meli_oid, doc_number) VALUES (10004, 'B10-0004', '123456785'), (10006, 'B10-0006', '111111111');
+INSERT INTO m_parisorder (shipping_id_number, document_type, document_id, billingAddress_stateCode, billingAddress_city) VALUES
+  ('PA-10007', 'boleta', '123456785', 'Region Metropolitana', 'Santiago');
+INSERT INTO m_ripleyorder (order_line_id, product_name, unit_price, quantity, shipping_price, billing_first_name, billing_last_name,
+  billing_street_address_1, billing_state, billing_city) VALUES
+  ('RP-10008', 'Cargador USB-C', 7990, 1, 1990, 'Rosa', 'Lagos', 'Av. Matta 800', 'Region Metropolitana', 'Santiago');
+INSERT INTO m_linioorder (OrderNumber, linio_oid, NationalRegistrationNumber, AddressBilling_FirstName, AddressBilling_LastName,
+  AddressBilling_Address1, AddressBilling_City, AddressBilling_CustomerEmail, AddressShipping_Address2) VALUES
+  ('LN-10009', 'L10009', '11.111.111-1', 'Pablo', 'Rios', 'Serrano 900', 'Santiago', 'pablo@example.cl', 'Centro');
+INSERT INTO m_linioorderitem (OrderItemId, name, PaidPrice, ShippingAmount) VALUES ('LNI-10009', 'Audifonos Bluetooth', 19990, 2990);
+INSERT INTO Bsale_customer (ID, RUT, name_customer, apellido_customer, giro, razon_social, comuna_customer, ciudad_customer,
+  phone_customer, email, address_customer, payment_method) VALUES
+  (10001, '15555555-6', 'Camila', 'Soto', 'Particular', 'Camila Soto', 'Nunoa', 'Santiago', '+56966666666', 'camila@example.cl',
+   'Irarrazaval 1100', '  1-CONTADO');
+INSERT INTO Bsale_request (id, id_bsale, href, folio, document_type_id, subtotal_amount, tax, total_amount, sale_order_id, rut,
+  client_name, client_address, client_city, pdf_url, xml_url, date_stamped, date_created, user_id, plataforma, status,
+  reference_order_number) VALUES
+  (10001, '9001', 'http://127.0.0.1:8085/bsale/v1/documents/9001.json', '501', 22, 16798, 3192, 19990, 10003, '66666666-6',
+   'Ines Mora', 'Irarrazaval 300', 'Santiago', 'http://127.0.0.1:8085/bsale/view/b100003.pdf', 'http://127.0.0.1:8085/bsale/view/b100003.xml',
+   NOW(), NOW(), 1, 'Mercadolibre', 1, 'B10-0003'),
+  (10002, '9002', 'http://127.0.0.1:8085/bsale/v1/documents/9002.json', '71', 2, 16798, 3192, 19990, 10003, '66666666-6',
+   'Ines Mora', 'Irarrazaval 300', 'Santiago', 'http://127.0.0.1:8085/bsale/view/n100003.pdf', 'http://127.0.0.1:8085/bsale/view/n100003.xml',
+   NOW(), NOW(), 1, 'Mercadolibre', 1, 'B10-0003'),
+  (10003, '999999', 'http://127.0.0.1:8085/bsale/v1/documents/999999.json', '999', 22, 16798, 3192, 19990, 10019, '66666666-6',
+   'Raul Leon', 'Pajaritos 1900', 'Santiago', NULL, NULL, NOW(), NOW(), 1, 'Mercadolibre', 1, 'B10-0019');

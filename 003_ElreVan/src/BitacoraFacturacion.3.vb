@@ -486,5 +486,69 @@ Partial Public Class BitacoraFacturacion
         Next
     End Sub
 
+    ''' <summary>
+    ''' Writes the ticked rows, with a header line, to a ';'-separated file in the export folder, as the
+    ''' sales log does, and opens that folder.
+    ''' </summary>
+    Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
+        Dim _now As DateTime = DateTime.Now
+        Dim file As System.IO.StreamWriter = System.IO.File.CreateText(clsRutas.Local("C:\MerchantExportCH\bitacora_facturacion_" & _now.Month & _now.Day & _now.Minute & ".txt"))
+        Dim columnSeparator As String = ";"
+        Dim numberOfColumns As Integer = DataGridView1.Columns.Count - 1
+        Dim lineChars As String = ""
+        For indexCol As Integer = 0 To numberOfColumns
+            lineChars += Replace(DataGridView1.Columns(indexCol).Name, columnSeparator, "") & IIf(indexCol < numberOfColumns, columnSeparator, "")
+        Next
+        file.WriteLine(lineChars)
+        For indexRow As Integer = 0 To DataGridView1.Rows.Count - 1
+            If DataGridView1.Rows(indexRow).Cells("chk").Value Then
+                lineChars = ""
+                For indexCol As Integer = 0 To numberOfColumns
+                    Dim cellValue = DataGridView1.Rows(indexRow).Cells(indexCol).Value
+                    ' Empty cells are written as "NA"; CR and LF are removed so each row stays on one line.
+                    cellValue = If(IsDBNull(cellValue) Or IsNothing(cellValue), "NA", cellValue.ToString().Replace(vbCr, "").Replace(vbLf, ""))
+                    lineChars += Replace(cellValue, columnSeparator, "") & IIf(indexCol < numberOfColumns, columnSeparator, "")
+                Next
+                file.WriteLine(lineChars)
+            End If
+        Next
+        file.Close()
+        MsgBox("Se exporto correctamente")
+        clsRutas.Abre("C:\MerchantExportCH")
+    End Sub
+
+    ''' <summary>
+    ''' Colours the cells as the sales log does: the order by its mediation state, and the SKU and name of
+    ''' kit lines.
+    ''' </summary>
+    Private Sub DataGridView1_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles DataGridView1.CellFormatting
+        If e.RowIndex < 0 Then Exit Sub
+        Dim row As DataGridViewRow = DataGridView1.Rows(e.RowIndex)
+        Dim valuemediation As String = row.Cells("mediation_status").Value.ToString
+        If (valuemediation = "claim_opened" Or valuemediation = "dispute_opened") Then
+            row.Cells("sale_order_id").Style.BackColor = Color.IndianRed
+        ElseIf (valuemediation = "claim_closed" Or valuemediation = "dispute_closed") Then
+            row.Cells("sale_order_id").Style.BackColor = Color.LightYellow
+        ElseIf (valuemediation = "return_opened" Or valuemediation = "return_closed") Then
+            row.Cells("sale_order_id").Style.BackColor = Color.LightSkyBlue
+        Else
+            row.Cells("sale_order_id").Style.BackColor = Color.White
+        End If
+        Dim kitColor As Color = If(row.Cells("is_kit").Value = 1, Color.Beige, Color.White)
+        row.Cells("seller_sku").Style.BackColor = kitColor
+        row.Cells("product_name").Style.BackColor = kitColor
+    End Sub
+
+    ''' <summary>
+    ''' A double-click on an order opens the list of its tax documents (BitacoraVentas_ListaDocumentos), which
+    ''' loads the order set before it is shown.
+    ''' </summary>
+    Private Sub DataGridView1_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
+        If e.RowIndex < 0 OrElse DataGridView1.Columns(e.ColumnIndex).Name <> "sale_order_id" Then Exit Sub
+        BitacoraVentas_ListaDocumentos.Dispose()
+        BitacoraVentas_ListaDocumentos.sale_order_id = DataGridView1.Rows(e.RowIndex).Cells("sale_order_id").Value.ToString
+        BitacoraVentas_ListaDocumentos.ShowDialog()
+    End Sub
+
 
 End Class

@@ -1038,6 +1038,26 @@ Partial Public Class BitacoraFacturacion
             '###############################################################################################
             ' RIPLEY
 
+            WarehouseDeliveryOrderListLog.Dispose()
+            Dim bsale_doc_type_id As String = ""
+            Dim bsale_request_status_id As Integer = 22
+
+            For Index = 0 To DataGridView1.Rows.Count - 1
+                If DataGridView1.Rows(Index).Cells("chk").Value Then
+                    Dim timbrado As Boolean = Facturar_All_Ripley(DataGridView1.Rows(Index).Cells("sale_order_id").Value, DataGridView1.Rows(Index).Cells("shipping_id_number").Value,
+                                                                  DataGridView1.Rows(Index).Cells("reference_order_number").Value, DataGridView1.Rows(Index).Cells("quantity").Value,
+                                                                  DataGridView1.Rows(Index).Cells("seller_sku").Value, DataGridView1.Rows(Index).Cells("customer_name").Value,
+                                                                  bsale_doc_type_id, bsale_request_status_id)
+                    Dim Rowitem As String() = {DataGridView1.Rows(Index).Cells("sale_order_id").Value, If(timbrado, "OK", "ERROR"), If(timbrado, "Se solicito Boleta ", "No se tinbro ") & bsale_doc_type_id}
+                    WarehouseDeliveryOrderListLog.DataGridView1.Rows.Add(Rowitem)
+                End If
+            Next
+
+            WarehouseDeliveryOrderListLog.ShowDialog()
+
+            _SearchWarehouseDeliveryOrderList()
+            Return
+
         ElseIf Accion = "TimbrarLinio" Then
 
             Dim answareProcess As New Integer
@@ -1345,9 +1365,8 @@ Partial Public Class BitacoraFacturacion
 
                         If DataGridView1.Rows(Index).Cells("chk").Value Then
 
-                            ' Substring(1, 2) takes the second and third characters of the payment
-                            ' text, so "(30) Credito" gives "30". Text shorter than three
-                            ' characters throws, and the Try below shows that message.
+                            ' Val reads the number that starts the payment text: "  1-CONTADO" gives 1
+                            ' and "13-MERCADO PAGO" gives 13.
                             Select Case ModelBsale_Fact.Facturar_ML_FACTURA(
                                                                         DataGridView1.Rows(Index).Cells("sale_order_id").Value,
                                                                         DataGridView1.Rows(Index).Cells("unit_price_tax_inc").Value,
@@ -1366,7 +1385,7 @@ Partial Public Class BitacoraFacturacion
                                                                         ClienteDatosBsale.TexRazonSocial.Text,
                                                                         ClienteDatosBsale.TexRut.Text,
                                                                         ClienteDatosBsale.TexMail.Text,
-                                                                        ClienteDatosBsale.CmbFormaPago.Text.Substring(1, 2)
+                                                                        Val(ClienteDatosBsale.CmbFormaPago.Text)
                                                                        )
 
 
@@ -1601,7 +1620,7 @@ Partial Public Class BitacoraFacturacion
                                                                 " ",
                                                                 ClienteDatosBsale.TexRut.Text,
                                                                 ClienteDatosBsale.TexMail.Text,
-                                                                ClienteDatosBsale.CmbFormaPago.Text.Substring(1, 2))
+                                                                Val(ClienteDatosBsale.CmbFormaPago.Text))
 
 
                                 Case True

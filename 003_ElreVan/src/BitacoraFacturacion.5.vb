@@ -101,6 +101,7 @@ Partial Public Class BitacoraFacturacion
                 Dim saveDialog As New SaveFileDialog() With {
                 .Title = "Guardar archivo PDF",
                 .Filter = "Archivos PDF (*.pdf)|*.pdf",
+                .InitialDirectory = clsRutas.Local("C:\MerchantExportCH"),
                 .FileName = archivosParaDescargar(0).Item1 & ".pdf"
                 }
 
@@ -134,7 +135,8 @@ Partial Public Class BitacoraFacturacion
             Else
                 ' PASO 4: Varias → descargarlas y comprimirlas
                 Dim folderDialog As New FolderBrowserDialog() With {
-                .Description = "Selecciona una carpeta para guardar el archivo ZIP"
+                .Description = "Selecciona una carpeta para guardar el archivo ZIP",
+                .SelectedPath = clsRutas.Local("C:\MerchantExportCH")
                 }
 
                 If folderDialog.ShowDialog() = DialogResult.OK Then

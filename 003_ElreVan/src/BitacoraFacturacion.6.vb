@@ -13,7 +13,7 @@ Partial Public Class BitacoraFacturacion
         cmd.CommandText = "SELECT DISTINCT sod.sale_order_detail_id, sod.sale_order_id, soh.reference_order_number, soh.customer_id, c.customer_name,
                 IF(ISNULL(soh.tracking_number), 'NA', soh.tracking_number) AS tracking_number,
                 CASE WHEN soh.customer_id IN (23, 27) THEN soh.shipment_provider ELSE carrier.carrier_name END AS carrier_name,
-                soh.sale_order_type_id, sos.status_name, p.seller_sku, sod.product_id, REPLACE(p.product_name, '\r\n', '') AS product_name, sod.quantity,
+                soh.sale_order_type_id, sos.status_name, soh.mediation_status, p.seller_sku, p.is_kit, sod.product_id, REPLACE(p.product_name, '\r\n', '') AS product_name, sod.quantity,
                 CASE WHEN sod.unit_price_tax_inc = 0.00 THEN sod.unit_price_tax_exc ELSE sod.unit_price_tax_inc END AS unit_price_tax_inc,
                 CASE WHEN sod.unit_price_tax_inc = 0.00 THEN sod.unit_price_tax_exc ELSE sod.unit_price_tax_inc END * sod.quantity AS total_price_tax_inc,
                 z.c1, z.c2, z.c3, soh.shipping_id_number, soh.shipping_recipient, soh.shipping_address1, soh.shipping_address2, soh.shipping_city,

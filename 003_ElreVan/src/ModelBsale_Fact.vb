@@ -1134,7 +1134,7 @@ Module ModelBsale_Fact
 
                 Dim request_deta_doc = New RestSharp.RestRequest(RestSharp.Method.GET)
                 request_deta_doc.AddHeader("access_token", token)
-                request_deta_doc.AddParameter("application/json", RestSharp.ParameterType.RequestBody)
+                request_deta_doc.AddHeader("Accept", "application/json")
                 Dim response_deta_doc As RestSharp.IRestResponse = client_deta_doc.Execute(request_deta_doc)
                 Dim resOutput As String = response_deta_doc.Content
                 Dim responseDetaDoc As String = resOutput.ToString
@@ -1272,7 +1272,7 @@ Module ModelBsale_Fact
                         client_deta_doc.Timeout = -1
                         request_deta_doc = New RestSharp.RestRequest(RestSharp.Method.GET)
                         request_deta_doc.AddHeader("access_token", token)
-                        request_deta_doc.AddParameter("application/json", RestSharp.ParameterType.RequestBody)
+                        request_deta_doc.AddHeader("Accept", "application/json")
                         response_deta_doc = client_deta_doc.Execute(request_deta_doc)
                         resOutput = response_deta_doc.Content
                         responseDetaDoc = resOutput.ToString
@@ -1427,7 +1427,7 @@ Module ModelBsale_Fact
 
                 Dim request_deta_doc = New RestSharp.RestRequest(RestSharp.Method.GET)
                 request_deta_doc.AddHeader("access_token", token)
-                request_deta_doc.AddParameter("application/json", RestSharp.ParameterType.RequestBody)
+                request_deta_doc.AddHeader("Accept", "application/json")
                 Dim response_deta_doc As RestSharp.IRestResponse = client_deta_doc.Execute(request_deta_doc)
                 Dim resOutput As String = response_deta_doc.Content
                 Dim responseDetaDoc As String = resOutput.ToString
@@ -1539,7 +1539,7 @@ Module ModelBsale_Fact
                         client_deta_doc.Timeout = -1
                         request_deta_doc = New RestSharp.RestRequest(RestSharp.Method.GET)
                         request_deta_doc.AddHeader("access_token", token)
-                        request_deta_doc.AddParameter("application/json", RestSharp.ParameterType.RequestBody)
+                        request_deta_doc.AddHeader("Accept", "application/json")
                         response_deta_doc = client_deta_doc.Execute(request_deta_doc)
                         resOutput = response_deta_doc.Content
                         responseDetaDoc = resOutput.ToString
