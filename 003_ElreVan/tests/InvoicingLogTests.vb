@@ -251,7 +251,7 @@ Public Class InvoicingLogTests
     Public Sub ActionsRefuseMixedChannelsChannelsWithoutCreditNotesAndNoTickedRow()
         Dim log = OpenLog("10001,10007,10008")
         Dim issued = Ui.Scalar("SELECT COUNT(*) FROM Bsale_request")
-        Assert.Contains(Apply(log, "Boletear Pedido", {10001, 10007}), Function(t) t.Contains("Los items selecionados no pertencen a una misma plataforma"))
+        Assert.Contains(Apply(log, "Boletear Pedido/Aut./Carrito", {10001, 10007}), Function(t) t.Contains("Los items selecionados no pertencen a una misma plataforma"))
         Assert.Contains(Apply(log, "Nota de Credito Total", {10008}), Function(t) t.Contains("no pertencen a las plataformas validas para facturacion"))
         Assert.Contains(Apply(log, "Nota Cred Parcial c2", {}), Function(t) t.Contains("No has selecionado ningun item"))
         Assert.Equal(issued, Ui.Scalar("SELECT COUNT(*) FROM Bsale_request"))

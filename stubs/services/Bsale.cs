@@ -198,6 +198,9 @@ namespace ElreVanServices
 
         private static string Date(JObject d) => DateTimeOffset.FromUnixTimeSeconds((long)d["emissionDate"]).ToString("yyyy-MM-dd");
 
+        private static string Join(string separator, JObject client, params string[] fields) =>
+            string.Join(separator, fields.Select(f => ((string)client[f] ?? "").Trim()).Where(v => v != ""));
+
         private static byte[] Pdf(JObject d)
         {
             var client = d["client"] as JObject ?? new JObject();
@@ -208,8 +211,8 @@ namespace ElreVanServices
                 pdf.Open();
                 pdf.Add(new Paragraph(DocumentTypes[(int)d["documentTypeId"]].Item1 + "  N° " + d["number"], FontFactory.GetFont(FontFactory.HELVETICA_BOLD, 14)));
                 pdf.Add(new Paragraph("Fecha: " + Date(d) + (d["referenceDocumentId"] == null ? "" : "   Referencia: documento " + d["referenceDocumentId"])));
-                pdf.Add(new Paragraph("Cliente: " + client["code"] + "  " + client["firstName"] + " " + client["lastName"] + "  " + client["company"]));
-                pdf.Add(new Paragraph("Direccion: " + client["address"] + ", " + client["municipality"] + ", " + client["city"]));
+                pdf.Add(new Paragraph("Cliente: " + Join("  ", client, "code", "firstName", "lastName", "company")));
+                pdf.Add(new Paragraph("Direccion: " + Join(", ", client, "address", "municipality", "city")));
                 pdf.Add(new Paragraph(" "));
                 foreach (var l in d["details"])
                     pdf.Add(new Paragraph(l["quantity"] + " x " + l["comment"] + "   " + Round((double)l["netUnitValue"] * (double)l["quantity"])));
@@ -226,7 +229,7 @@ namespace ElreVanServices
             return new XElement("DTE", new XElement("Documento",
                 new XElement("Encabezado",
                     new XElement("IdDoc", new XElement("TipoDTE", DocumentTypes[(int)d["documentTypeId"]].Item2), new XElement("Folio", (long)d["number"]), new XElement("FchEmis", Date(d))),
-                    new XElement("Receptor", new XElement("RUTRecep", (string)client["code"]), new XElement("RznSocRecep", ((string)client["company"] + " " + client["firstName"] + " " + client["lastName"]).Trim())),
+                    new XElement("Receptor", new XElement("RUTRecep", (string)client["code"]), new XElement("RznSocRecep", Join(" ", client, "company", "firstName", "lastName"))),
                     new XElement("Totales", new XElement("MntNeto", (long)d["netAmount"]), new XElement("IVA", (long)d["taxAmount"]), new XElement("MntTotal", (long)d["totalAmount"]))),
                 d["details"].Select(l => new XElement("Detalle", new XElement("NroLinDet", (int)l["lineNumber"]), new XElement("NmbItem", (string)l["comment"]),
                     new XElement("QtyItem", (double)l["quantity"]), new XElement("PrcItem", Round((double)l["netUnitValue"])))))).ToString();
