@@ -8,6 +8,7 @@ CREATE TABLE `user` (
   warehouse_id INT NOT NULL DEFAULT 1,
   warehouse_changestock INT NOT NULL DEFAULT 0,
   printer1 VARCHAR(150),
+  user_fullname VARCHAR(150),
   active TINYINT NOT NULL DEFAULT 1
 );
 
@@ -40,6 +41,7 @@ CREATE TABLE supplier (
   supplier_tax_id VARCHAR(50),
   contact_name VARCHAR(150),
   contact_email VARCHAR(150),
+  discount DECIMAL(12,2) NOT NULL DEFAULT 0,
   active TINYINT NOT NULL DEFAULT 1
 );
 
@@ -93,7 +95,42 @@ CREATE TABLE product (
   height DECIMAL(10,2) NOT NULL DEFAULT 0,
   width DECIMAL(10,2) NOT NULL DEFAULT 0,
   length DECIMAL(10,2) NOT NULL DEFAULT 0,
+  class VARCHAR(50), partnumber VARCHAR(100), default_price DECIMAL(12,2) NOT NULL DEFAULT 0,
+  date_add DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP, product_type_id INT, user_id INT NOT NULL DEFAULT 1,
+  v_weight DECIMAL(10,2) NOT NULL DEFAULT 0, box_weight DECIMAL(10,2), box_quantity INT, box_height DECIMAL(10,2),
+  box_width DECIMAL(10,2), box_length DECIMAL(10,2), upc VARCHAR(100), min_stock INT, combination_id INT,
+  discount DECIMAL(12,2) NOT NULL DEFAULT 0, full_cost_tax_inc DECIMAL(12,2), full_cost_tax_exc DECIMAL(12,2),
+  avoid_packing_count TINYINT NOT NULL DEFAULT 0,
   active TINYINT NOT NULL DEFAULT 1
+);
+
+-- Components of a kit product (product_id): kit_product_id times quantity.
+CREATE TABLE product_kit (
+  kit_id INT AUTO_INCREMENT PRIMARY KEY,
+  product_id INT NOT NULL,
+  kit_product_id INT NOT NULL,
+  quantity INT NOT NULL DEFAULT 1,
+  date_created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP,
+  user_id INT
+);
+
+CREATE TABLE category (
+  c_ClaveProdServ INT PRIMARY KEY,
+  Descripcion VARCHAR(255)
+);
+
+CREATE TABLE product_pricing (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  product_id INT NOT NULL,
+  cost DECIMAL(12,2) NOT NULL DEFAULT 0,
+  date_created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
+);
+
+CREATE TABLE product_avg_cost (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  product_id INT NOT NULL,
+  avg_cost DECIMAL(12,2) NOT NULL DEFAULT 0,
+  date_created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
 );
 
 CREATE TABLE product_location (
@@ -199,6 +236,27 @@ CREATE TABLE shipping_label_info (
   sale_order_id INT NOT NULL,
   tracking_number VARCHAR(100),
   carrier_name VARCHAR(100),
+  user_id INT,
+  date_created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
+);
+
+-- Labels stored per order: tracking_base64 holds the label (base64 PDF, or ZPL text); label_type 1 = shipping label.
+CREATE TABLE sale_order_tracking_number (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  sale_order_id INT NOT NULL,
+  tracking_number VARCHAR(100),
+  tracking_base64 LONGTEXT,
+  label_type INT NOT NULL DEFAULT 1,
+  date_created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
+);
+
+-- Orders put on a picking list (batch) when their labels are printed.
+CREATE TABLE picking_list (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  sale_order_id INT NOT NULL,
+  user_id INT,
+  batch VARCHAR(50) NOT NULL,
+  warehouse_id INT,
   date_created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
 );
 
@@ -218,6 +276,8 @@ CREATE TABLE purchase_order_detail (
   purchase_order_id INT NOT NULL,
   product_id INT NOT NULL,
   purchase_order_status_id INT NOT NULL DEFAULT 1,
+  purchase_type INT NOT NULL DEFAULT 1, quantity INT NOT NULL DEFAULT 0, unit_cost_tax_exc DECIMAL(12,2),
+  invoice_amount DECIMAL(12,2), discount DECIMAL(12,2), date_add DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP,
   c1 DECIMAL(12,2), c2 DECIMAL(12,2), c3 DECIMAL(12,2), c4 DECIMAL(12,2), c5 DECIMAL(12,2),
   c6 DECIMAL(12,2), c7 DECIMAL(12,2), c8 DECIMAL(12,2), c9 DECIMAL(12,2), c10 DECIMAL(12,2),
   exchange_type DECIMAL(12,4),
@@ -312,3 +372,20 @@ SELECT pl.product_id, pl.location_id, pl.quantity, l.location_name, l.location_t
 FROM product_location pl
   JOIN location l ON l.location_id = pl.location_id
   JOIN warehouse w ON w.warehouse_id = l.warehouse_id;
+
+-- What a picking list batch takes from the shelves: each order line's product, or a kit's components times the
+-- kit's quantity (kit_qty), with the order's warehouse.
+CREATE VIEW mu_v_picking_list_info AS
+SELECT pl.batch, pl.sale_order_id, p.product_id, p.seller_sku, p.product_name, w.warehouse_name, sod.quantity AS kit_qty
+FROM picking_list pl
+  JOIN sale_order_detail sod ON sod.sale_order_id = pl.sale_order_id
+  JOIN product p ON p.product_id = sod.product_id AND p.is_kit = 0
+  LEFT JOIN warehouse w ON w.warehouse_id = pl.warehouse_id
+UNION ALL
+SELECT pl.batch, pl.sale_order_id, c.product_id, c.seller_sku, c.product_name, w.warehouse_name, sod.quantity * pk.quantity
+FROM picking_list pl
+  JOIN sale_order_detail sod ON sod.sale_order_id = pl.sale_order_id
+  JOIN product k ON k.product_id = sod.product_id AND k.is_kit = 1
+  JOIN product_kit pk ON pk.product_id = k.product_id
+  JOIN product c ON c.product_id = pk.kit_product_id
+  LEFT JOIN warehouse w ON w.warehouse_id = pl.warehouse_id;

@@ -22,10 +22,8 @@ namespace MerchantBLLWPF.Modelos
 
         public string ManipulatePdf(string origenBase64, string sale_order_id) => new mdlMercadoLibre().ManipulatePdf(origenBase64, sale_order_id);
 
-        public string ManipulatePdfSears(string origenBase64, string sale_order_id)
-        {
-            throw new NotImplementedException("Pending: labels");
-        }
+        /// <summary>A FedEx label of Sears, fitted to a 10 x 15 cm label page.</summary>
+        public string ManipulatePdfSears(string origenBase64, string sale_order_id) => clsPDF.AjustaAEtiqueta(origenBase64, sale_order_id, 10, 15);
     }
 
     /// <summary>A label reply; guia_embarque holds the PDF as a data URI ("...base64,&lt;data&gt;").</summary>

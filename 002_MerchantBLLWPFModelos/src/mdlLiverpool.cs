@@ -42,14 +42,10 @@ namespace MerchantBLLWPF.Modelos
 
         public string ManipulatePdfDHL(string origenBase64, string sale_order_id) => new mdlMercadoLibre().ManipulatePdfDHL(origenBase64, sale_order_id);
 
-        public string ManipulatePdfFedex(string origenBase64, string sale_order_id)
-        {
-            throw new NotImplementedException("Pending: labels");
-        }
+        /// <summary>A FedEx label of Liverpool, fitted to a 10 x 15 cm label page (it prints on the label printer).</summary>
+        public string ManipulatePdfFedex(string origenBase64, string sale_order_id) => clsPDF.AjustaAEtiqueta(origenBase64, sale_order_id, 10, 15);
 
-        public string ManipulatePdfFedexCoppel(string origenBase64, string sale_order_id)
-        {
-            throw new NotImplementedException("Pending: labels");
-        }
+        /// <summary>Coppel's FedEx labels come as Liverpool's do.</summary>
+        public string ManipulatePdfFedexCoppel(string origenBase64, string sale_order_id) => ManipulatePdfFedex(origenBase64, sale_order_id);
     }
 }

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Configuration;
 using System.Data;
 using System.IO;
 using MySqlConnector;
@@ -21,6 +22,9 @@ namespace MerchantBLLWPF.Modelos
     public class mdlMercadoLibre
     {
         public string Token { get; set; }
+
+        /// <summary>Mercado Libre's API address: appSettings "mdlMercadoLibre.Url", by default its public host.</summary>
+        private static readonly string Api = ConfigurationManager.AppSettings["mdlMercadoLibre.Url"] ?? "https://api.mercadolibre.com";
 
         /// <summary>
         /// Loads the access token from m_configuration into Token. On any failure, including a
@@ -53,7 +57,7 @@ namespace MerchantBLLWPF.Modelos
         {
             try
             {
-                var client = new RestClient("https://api.mercadolibre.com/orders/" + pedido + "/shipments");
+                var client = new RestClient(Api + "/orders/" + pedido + "/shipments");
                 var request = new RestRequest(Method.GET);
                 request.AddHeader("Authorization", "Bearer " + this.Token);
                 IRestResponse response = client.Execute(request);
@@ -74,7 +78,7 @@ namespace MerchantBLLWPF.Modelos
         {
             try
             {
-                var client = new RestClient("https://api.mercadolibre.com/orders/" + pedido + "?access_token=" + this.Token + "");
+                var client = new RestClient(Api + "/orders/" + pedido + "?access_token=" + this.Token + "");
                 var request = new RestRequest(Method.GET);
                 request.AddHeader("Authorization", "Bearer " + this.Token + "");
                 IRestResponse response = client.Execute(request);
@@ -95,7 +99,7 @@ namespace MerchantBLLWPF.Modelos
         {
             try
             {
-                var client = new RestClient("https://api.mercadolibre.com/shipments/" + id.ToString());
+                var client = new RestClient(Api + "/shipments/" + id.ToString());
                 var request = new RestRequest(Method.GET);
                 request.AddHeader("Authorization", "Bearer " + this.Token);
                 IRestResponse response = client.Execute(request);
@@ -666,8 +670,8 @@ namespace MerchantBLLWPF.Modelos
                 if (!Directory.Exists(savePath))
                     Directory.CreateDirectory(savePath);
 
-                var client = new RestClient("https://api.mercadolibre.com/shipment_labels?shipment_ids=" + shipmentId.ToString() + "&savePdf=Y");
-                var clientZPL = new RestClient("https://api.mercadolibre.com/shipment_labels?shipment_ids=" + shipmentId.ToString() + "&response_type=zpl");
+                var client = new RestClient(Api + "/shipment_labels?shipment_ids=" + shipmentId.ToString() + "&savePdf=Y");
+                var clientZPL = new RestClient(Api + "/shipment_labels?shipment_ids=" + shipmentId.ToString() + "&response_type=zpl");
 
                 var request = new RestRequest(Method.GET);
                 var requestZPL = new RestRequest(Method.GET);
@@ -850,7 +854,7 @@ namespace MerchantBLLWPF.Modelos
         {
             try
             {
-                var clientMsg = new RestClient("https://api.mercadolibre.com/messages/action_guide/packs/" + pedido + "/option");
+                var clientMsg = new RestClient(Api + "/messages/action_guide/packs/" + pedido + "/option");
                 var requestMsg = new RestRequest(Method.POST);
                 requestMsg.AddHeader("Authorization", "Bearer " + this.Token);
 
@@ -903,7 +907,7 @@ namespace MerchantBLLWPF.Modelos
 
                 using (var httpClient = new HttpClient())
                 {
-                    using (var request = new HttpRequestMessage(new HttpMethod("PUT"), "https://api.mercadolibre.com/marketplace/shipments/" + shipping_id_number))
+                    using (var request = new HttpRequestMessage(new HttpMethod("PUT"), Api + "/marketplace/shipments/" + shipping_id_number))
                     {
                         request.Headers.TryAddWithoutValidation("Authorization", "Bearer " + this.Token);
                         request.Headers.TryAddWithoutValidation("Accept", "application/json");
@@ -1008,7 +1012,7 @@ namespace MerchantBLLWPF.Modelos
                         URLlink = "http://www.wspexpress.cl";
                     }
 
-                    using (var request = new HttpRequestMessage(new HttpMethod("PUT"), "https://api.mercadolibre.com/shipments/" + shipping_id_number))
+                    using (var request = new HttpRequestMessage(new HttpMethod("PUT"), Api + "/shipments/" + shipping_id_number))
                     {
                         
                         request.Headers.TryAddWithoutValidation("Authorization", "Bearer " + Token);
@@ -1038,7 +1042,7 @@ namespace MerchantBLLWPF.Modelos
                 // still returns normally, so this second PUT is sent anyway.
                 using (var httpClient = new HttpClient())
                 {
-                    using (var request = new HttpRequestMessage(new HttpMethod("PUT"), "https://api.mercadolibre.com/shipments/" + shipping_id_number))
+                    using (var request = new HttpRequestMessage(new HttpMethod("PUT"), Api + "/shipments/" + shipping_id_number))
                     {
                         request.Headers.TryAddWithoutValidation("Authorization", "Bearer " + Token);
                         request.Headers.TryAddWithoutValidation("Content-Type", "application/json");
@@ -1104,7 +1108,7 @@ namespace MerchantBLLWPF.Modelos
 
             try
             {
-                var client = new RestClient("https://api.mercadolibre.com/shipments/" + shipping_id_number + "/split");
+                var client = new RestClient(Api + "/shipments/" + shipping_id_number + "/split");
                 var request = new RestRequest(Method.POST);
                 request.AddHeader("Authorization", "Bearer " + this.Token);
 

@@ -1,5 +1,7 @@
+Imports System.IO
 Imports MySqlConnector
 Imports MerchantBLLWPF.Modelos
+Imports PdfPrintingNet
 
 Partial Module ModelWarehouse
     ''' <summary>
@@ -100,31 +102,178 @@ Partial Module ModelWarehouse
         Throw New NotImplementedException("Pending: purchase orders (CrearOC)")
     End Sub
 
+    ''' <summary>
+    ''' Prints the order's label file (guias\&lt;soid&gt;.pdf, where the converter and the carrier layouts leave it) on
+    ''' the laser printer (the default printer): the pages of page_range ("1-2"; "x-x" or none for all), pages copies,
+    ''' and with crop only the upper half of each page, where the label sits.
+    ''' </summary>
     Public Sub _printLabel_Laser(sale_order_id, pages, page_range, crop)
-        Throw New NotImplementedException("Pending: label printing (laser)")
+        Dim printer_name As String
+        With New System.Drawing.Printing.PrinterSettings()
+            Try
+                printer_name = .PrinterName
+            Catch ex As Exception
+                printer_name = ""
+            End Try
+        End With
+        _printLabel(sale_order_id, pages, page_range, crop, printer_name)
     End Sub
 
+    ''' <summary>As _printLabel_Laser, on the signed-in user's label printer (printer1), uncropped.</summary>
     Public Sub _printLabel_Zebra(sale_order_id, pages, page_range)
-        Throw New NotImplementedException("Pending: label printing (Zebra)")
+        _printLabel(sale_order_id, pages, page_range, False, ModelUser.ds_userinfo.Tables(0).Rows(0)("printer1").ToString)
     End Sub
 
+    Private Sub _printLabel(sale_order_id, pages, page_range, crop, printer_name)
+        Dim guias As String = clsRutas.Local("C:\MerchantExportCH\guias")
+        Dim label = PdfEdit.Pdf.IO.PdfReader.Open(Path.Combine(guias, sale_order_id & ".pdf"), PdfEdit.Pdf.IO.PdfDocumentOpenMode.Import)
+        Dim limits() As String = If(page_range, "x-x").ToString.Split("-"c)
+        Dim pages_in_range As New List(Of Integer)
+        For page = 1 To label.PageCount
+            If (Not IsNumeric(limits(0)) OrElse page >= CInt(limits(0))) AndAlso (limits.Length < 2 OrElse Not IsNumeric(limits(1)) OrElse page <= CInt(limits(1))) Then pages_in_range.Add(page)
+        Next
+        ' A range past the label's last page prints nothing.
+        If pages_in_range.Count = 0 Then Return
+        Dim print_file As String = Path.Combine(guias, sale_order_id & "_imp.pdf")
+        DocumentMergeSplitExtractRemove.DocumentUtil.ExtractPDFPages(label, pages_in_range).Save(print_file)
+        If crop Then
+            Dim reader As New iTextSharp.text.pdf.PdfReader(File.ReadAllBytes(print_file))
+            For page = 1 To reader.NumberOfPages
+                Dim size = reader.GetPageSize(page)
+                reader.GetPageN(page).Put(iTextSharp.text.pdf.PdfName.Cropbox, New iTextSharp.text.pdf.PdfRectangle(size.Left, size.Bottom + size.Height / 2, size.Right, size.Top))
+            Next
+            Using output As New FileStream(print_file, FileMode.Create)
+                Dim stamper As New iTextSharp.text.pdf.PdfStamper(reader, output)
+                stamper.Close()
+            End Using
+        End If
+        Dim pdfPrint As New PdfPrint("demoCompany", "demoKey")
+        pdfPrint.Copies = CShort(pages)
+        pdfPrint.IsLandscape = False
+        pdfPrint.Scale = PdfPrint.ScaleTypes.DefaultOrFit2Printable
+        pdfPrint.IsContentCentered = True
+        pdfPrint.PrinterName = printer_name
+        pdfPrint.Print(print_file)
+    End Sub
+
+    ''' <summary>
+    ''' Prints a kit order's picking ticket on the laser printer: the order, its channel and carrier data, and one line
+    ''' per component (KitItems rows) with its quantity for the order and the location it is taken from (locations,
+    ''' in the same order). The sheet is C:\MerchantExportCH\ptk_&lt;soid&gt;.pdf.
+    ''' </summary>
     Public Sub _getPTK_KIT_Laser_2(sale_order_id, sale_order_detail_id, customer_id, reference_order_number, seller_sku, product_name, supplier_name, date_add, quantity, carrier_name, tracking_number, shipping_recipient, KitItems, locations)
-        Throw New NotImplementedException("Pending: label printing (kit picking ticket)")
+        Dim pdf_doc As New PdfEdit.Pdf.PdfDocument
+        Dim pdf_page As PdfEdit.Pdf.PdfPage = pdf_doc.AddPage()
+        pdf_page.Size = PdfEdit.PageSize.Letter
+        Dim xgr As PdfEdit.Drawing.XGraphics = PdfEdit.Drawing.XGraphics.FromPdfPage(pdf_page)
+        Dim xfont9 As New PdfEdit.Drawing.XFont("Arial", 9)
+        Dim xfont15 As New PdfEdit.Drawing.XFont("Arial", 15)
+        Dim pen As New PdfEdit.Drawing.XPen(Color.Black, 1)
+        xgr.DrawString("Picking Ticket SO: " & sale_order_id & " / " & sale_order_detail_id, xfont15, PdfEdit.Drawing.XBrushes.Black, New Point(25, 40))
+        xgr.DrawString("Canal: " & customer_id & "  Orden: " & reference_order_number & "  Fecha: " & date_add.ToString, xfont9, PdfEdit.Drawing.XBrushes.Black, New Point(25, 60))
+        xgr.DrawString("Paqueteria: " & carrier_name & "  Guia: " & tracking_number & "  Destinatario: " & shipping_recipient, xfont9, PdfEdit.Drawing.XBrushes.Black, New Point(25, 75))
+        xgr.DrawString("Kit: " & seller_sku & " - " & product_name & " (" & supplier_name & ")  Cant: " & quantity, xfont9, PdfEdit.Drawing.XBrushes.Black, New Point(25, 90))
+        xgr.DrawLine(pen, New Point(25, 100), New Point(590, 100))
+        xgr.DrawString("SellerSku", xfont9, PdfEdit.Drawing.XBrushes.Black, New Point(25, 115))
+        xgr.DrawString("Item", xfont9, PdfEdit.Drawing.XBrushes.Black, New Point(150, 115))
+        xgr.DrawString("Piezas", xfont9, PdfEdit.Drawing.XBrushes.Black, New Point(430, 115))
+        xgr.DrawString("Ubicacion", xfont9, PdfEdit.Drawing.XBrushes.Black, New Point(480, 115))
+        Dim y As Integer = 135
+        For i = 0 To KitItems.Tables(0).Rows.Count - 1
+            Dim item As DataRow = KitItems.Tables(0).Rows(i)
+            xgr.DrawString(item("seller_sku").ToString, xfont9, PdfEdit.Drawing.XBrushes.Black, New Point(25, y))
+            xgr.DrawString(item("product_name").ToString, xfont9, PdfEdit.Drawing.XBrushes.Black, New Point(150, y))
+            xgr.DrawString(item("P_quantity") * quantity, xfont9, PdfEdit.Drawing.XBrushes.Black, New Point(430, y))
+            xgr.DrawString(If(i < locations.Count, locations(i).ToString, ""), xfont9, PdfEdit.Drawing.XBrushes.Black, New Point(480, y))
+            y += 15
+        Next
+        xgr.DrawString("Imprimio: " & MDIParent1.UserEmail_lbl.Text, xfont9, PdfEdit.Drawing.XBrushes.Black, New Point(25, y + 20))
+        xgr.Dispose()
+        pdf_doc.SetLicenseInfo("companyName", "licenseKey")
+        Dim ticket As String = clsRutas.Local("C:\MerchantExportCH\ptk_" & sale_order_id & ".pdf")
+        pdf_doc.Save(ticket)
+        Dim pdfPrint As New PdfPrint("demoCompany", "demoKey")
+        With New System.Drawing.Printing.PrinterSettings()
+            Try
+                pdfPrint.PrinterName = .PrinterName
+            Catch ex As Exception
+                pdfPrint.PrinterName = ""
+            End Try
+        End With
+        pdfPrint.Print(ticket)
     End Sub
 
+    ''' <summary>
+    ''' Downloads the Mercado Libre label of the shipment to guias\&lt;soid&gt;.pdf (and its ZPL .zip); True when a PDF
+    ''' came back.
+    ''' </summary>
     Public Function _download_MLLabel(sale_order_id, sale_order_detail_id, shipping_id_number, shipping_recipient, customer_id) As Boolean
-        Throw New NotImplementedException("Pending: Mercado Libre label download")
+        Try
+            Dim mercadoLibre As New mdlMercadoLibre
+            mercadoLibre.Login()
+            ' "JVBER" is "%PDF" in base64: an error reply is no label.
+            Return mercadoLibre.GetLabelPDF(CLng(shipping_id_number), sale_order_id).StartsWith("JVBER")
+        Catch ex As Exception
+            Return False
+        End Try
     End Function
 
+    ''' <summary>
+    ''' The shipment's Mercado Libre label as base64 (also left in guias\&lt;soid&gt;.pdf), stored as the order's label;
+    ''' "0" when Mercado Libre has none.
+    ''' </summary>
     Public Function _downloadB64_MLLabel_BETA(sale_order_id, shipping_id_number, product_id, seller_sku, quantity, carrier_name) As String
-        Throw New NotImplementedException("Pending: Mercado Libre label download")
+        Try
+            Dim mercadoLibre As New mdlMercadoLibre
+            mercadoLibre.Login()
+            Dim label_base64 As String = mercadoLibre.GetLabelPDF(CLng(shipping_id_number), sale_order_id)
+            If Not label_base64.StartsWith("JVBER") Then Return "0"
+            Dim cmd As New MySqlCommand
+            cmd.CommandText = "INSERT INTO sale_order_tracking_number (sale_order_id, tracking_base64, date_created) VALUES (@sale_order_id, @tracking_base64, NOW());"
+            cmd.Parameters.AddWithValue("@sale_order_id", sale_order_id)
+            cmd.Parameters.AddWithValue("@tracking_base64", label_base64)
+            _InsertUpdateData(cmd)
+            Return label_base64
+        Catch ex As Exception
+            Return "0"
+        End Try
     End Function
 
+    ''' <summary>
+    ''' Downloads the Linio label of the shipment (cfg ENDPOINT_LN_GETLABEL) to guias\&lt;soid&gt;.pdf; True when done.
+    ''' </summary>
     Public Function _download_LNLabel(sale_order_id, sale_order_detail_id, shipping_recipient, shipping_id_number, reference_order_number) As Boolean
-        Throw New NotImplementedException("Pending: Linio label download")
+        Dim cmd As New MySqlCommand
+        cmd.CommandText = "SELECT value FROM m_configuration WHERE name = 'ENDPOINT_LN_GETLABEL';"
+        Try
+            Dim client As New System.Net.WebClient
+            client.DownloadFile(_execScalar(cmd) & "?shippment_id=" & shipping_id_number & "&reference_order_number=" & reference_order_number, clsRutas.Local("C:\MerchantExportCH\guias\" & sale_order_id & ".pdf"))
+            Return True
+        Catch ex As Exception
+            Return False
+        End Try
     End Function
 
+    ''' <summary>
+    ''' The Paris label of the tracking number (cfg ENDPOINT_PARIS_GETLABEL), stamped with the order's data, left in
+    ''' guias\&lt;soid&gt;.pdf and stored as the order's label; "0" when Paris has none.
+    ''' </summary>
     Public Function _dowloadB64_Paris(tracking_number, sale_order_id, product_id, seller_sku, quantity) As String
-        Throw New NotImplementedException("Pending: Paris label download")
+        Dim cmd As New MySqlCommand
+        cmd.CommandText = "SELECT value FROM m_configuration WHERE name = 'ENDPOINT_PARIS_GETLABEL';"
+        Try
+            Dim client As New System.Net.WebClient
+            Dim label As Byte() = client.DownloadData(_execScalar(cmd) & "?tracking_number=" & tracking_number)
+            Dim tracking_base64 As String = New clsPDF().Base64Converter(Convert.ToBase64String(label), sale_order_id, product_id, seller_sku, quantity, "", "112", "")
+            If tracking_base64 = "0" Then Return "0"
+            cmd.CommandText = "INSERT INTO sale_order_tracking_number (sale_order_id, tracking_number, tracking_base64, date_created) VALUES (@sale_order_id, @tracking_number, @tracking_base64, NOW());"
+            cmd.Parameters.AddWithValue("@sale_order_id", sale_order_id)
+            cmd.Parameters.AddWithValue("@tracking_number", tracking_number)
+            cmd.Parameters.AddWithValue("@tracking_base64", tracking_base64)
+            _InsertUpdateData(cmd)
+            Return tracking_base64
+        Catch ex As Exception
+            Return "0"
+        End Try
     End Function
 End Module

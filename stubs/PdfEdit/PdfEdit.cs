@@ -66,11 +66,11 @@ namespace PdfEdit.Pdf
 
         public Drawing.XUnit Height => new Drawing.XUnit(Inner.Height.Point);
 
-        public PageOrientation Orientation
-        {
-            get => Inner.Orientation == Sharp.PageOrientation.Landscape ? PageOrientation.Landscape : PageOrientation.Portrait;
-            set => Inner.Orientation = value == PageOrientation.Landscape ? Sharp.PageOrientation.Landscape : Sharp.PageOrientation.Portrait;
-        }
+        /// <summary>
+        /// PdfEdit keeps a landscape sheet on the portrait page and measures its y from the landscape height, so the
+        /// sheets the code draws from y = -150 down to 600 fill the portrait page (see XGraphics.FromPdfPage).
+        /// </summary>
+        public PageOrientation Orientation { get; set; }
 
         public PageSize Size
         {
@@ -137,7 +137,13 @@ namespace PdfEdit.Drawing
 
         private XGraphics(Sharp.Drawing.XGraphics inner) { this.inner = inner; }
 
-        public static XGraphics FromPdfPage(Pdf.PdfPage page) => new XGraphics(Sharp.Drawing.XGraphics.FromPdfPage(page.Inner));
+        public static XGraphics FromPdfPage(Pdf.PdfPage page)
+        {
+            var inner = Sharp.Drawing.XGraphics.FromPdfPage(page.Inner);
+            if (page.Orientation == PageOrientation.Landscape)
+                inner.TranslateTransform(0, page.Inner.Height.Point - page.Inner.Width.Point);
+            return new XGraphics(inner);
+        }
 
         public void DrawString(string s, XFont font, XBrush brush, System.Drawing.Point point) =>
             inner.DrawString(s, font.Inner, brush.Inner, new Sharp.Drawing.XPoint(point.X, point.Y));
