@@ -182,7 +182,7 @@ INSERT INTO tblResults (channel_name, meli_oid, sale_order_id, product, result, 
 -- Deliveries by warehouse (Salidas x Almacen, 13000-13999): Mercado Libre orders assigned (status 6) with their
 -- label stored (13001, 13003 already on picking list P13003, kit 13004 by Estafeta), without one (13002, at
 -- Mercado Libre), with two labels (13005), downloaded (13009); one in another warehouse's location (13006); one
--- shipped (13007) and one packed (13008); a Linio (13020) and a Paris (13021) order whose labels their channels hold.
+-- shipped (13007) and one packed (13008); two shipped whose carriers (FedEx, DHL through SrEnvios) track them (13010, 13011); a Linio (13020) and a Paris (13021) order whose labels their channels hold.
 INSERT INTO m_configuration (name, value) VALUES
   ('MLC_ACCESS_TOKEN_CHML', 'APP_USR-elrevan-13'),
   ('ENDPOINT_LN_GETLABEL', 'http://127.0.0.1:8085/linio/label'),
@@ -207,12 +207,14 @@ INSERT INTO sale_order_header (sale_order_id, customer_id, user_id, carrier_id, 
   (13008, 27, 1, 1, 1, 1, 0, '2000013008', 'ready_to_ship', 'FX1300008', 'Fedex', 'Raul Vega', '41300008', NOW()),
   (13009, 27, 1, 1, 1, 1, 0, '2000013009', 'ready_to_ship', 'FX1300009', 'Fedex', 'Ivan Soto', '41300009', NOW()),
   (13020, 23, 1, 1, 1, 1, 0, 'LN13020', 'ready_to_ship', 'FX1302000', 'FEDEX', 'Marta Gil', 'LN-13020', NOW()),
-  (13021, 112, 1, 1, 1, 1, 0, 'PA-13021', 'ready_to_ship', 'PA1302100', NULL, 'Jorge Mena', NULL, NOW());
+  (13021, 112, 1, 1, 1, 1, 0, 'PA-13021', 'ready_to_ship', 'PA1302100', NULL, 'Jorge Mena', NULL, NOW()),
+  (13010, 27, 1, 1, 1, 1, 0, '2000013010', 'shipped', 'FX1300010', 'Fedex', 'Paula Diaz', '41300010', NOW()),
+  (13011, 27, 1, 6, 1, 1, 0, '2000013011', 'shipped', 'DHL1300011', 'DHL', 'Hugo Leal', '41300011', NOW());
 INSERT INTO sale_order_detail (sale_order_detail_id, sale_order_id, product_id, quantity, unit_price_tax_inc, sale_order_status_id) VALUES
   (13001, 13001, 1, 1, 19990, 6), (13002, 13002, 2, 1, 7990, 6), (13003, 13003, 1, 1, 19990, 6),
   (13004, 13004, 13010, 2, 24990, 6), (13005, 13005, 1, 2, 19990, 7), (13006, 13006, 1, 1, 19990, 6),
   (13007, 13007, 2, 1, 7990, 11), (13008, 13008, 2, 1, 7990, 2), (13009, 13009, 1, 1, 19990, 6),
-  (13020, 13020, 1, 1, 899, 6), (13021, 13021, 2, 1, 7990, 6);
+  (13020, 13020, 1, 1, 899, 6), (13021, 13021, 2, 1, 7990, 6), (13010, 13010, 1, 1, 19990, 11), (13011, 13011, 2, 1, 7990, 11);
 INSERT INTO picking_list (sale_order_id, user_id, batch, warehouse_id) VALUES (13003, 1, 'P13003', 1);
 -- The labels Mercado Libre gave for them (its stand-in's shipments 41300001, 41300004, 41300051 and 41300052).
 INSERT INTO sale_order_tracking_number (sale_order_id, tracking_number, tracking_base64, date_created) VALUES

@@ -206,4 +206,14 @@ Public Class DeliveriesByWarehouseTests
         Search(w, "13008")
         Assert.NotEqual("", w.DataGridView1.Rows(0).Cells("date_shipped").Value.ToString)
     End Sub
+
+    <Fact>
+    Public Sub EstatusPaqueteriaStoresEachCarriersStatus()
+        Dim w = OpenWindow()
+        Dim said = Apply(w, "EstatusPaqueteria", 13010, 13011)
+        Assert.Contains(said, Function(t) t.Contains("El proceso termino con exito"))
+        ' FedEx answers for its number; DHL through SrEnvios.
+        Assert.Equal("Delivered", Ui.Scalar("SELECT carrier_shipping_status FROM sale_order_header WHERE sale_order_id = 13010"))
+        Assert.Equal("Entregado", Ui.Scalar("SELECT carrier_shipping_status FROM sale_order_header WHERE sale_order_id = 13011"))
+    End Sub
 End Class
