@@ -139,6 +139,7 @@ Partial Module ModelWarehouse
         If crop Then
             Dim reader As New iTextSharp.text.pdf.PdfReader(File.ReadAllBytes(print_file))
             For page = 1 To reader.NumberOfPages
+                ' The upper half of the page's own (unrotated) box: a letter-size label's half with the label.
                 Dim size = reader.GetPageSize(page)
                 reader.GetPageN(page).Put(iTextSharp.text.pdf.PdfName.Cropbox, New iTextSharp.text.pdf.PdfRectangle(size.Left, size.Bottom + size.Height / 2, size.Right, size.Top))
             Next
@@ -255,17 +256,31 @@ Partial Module ModelWarehouse
     End Function
 
     ''' <summary>
-    ''' The Paris label of the tracking number (cfg ENDPOINT_PARIS_GETLABEL), stamped with the order's data, left in
-    ''' guias\&lt;soid&gt;.pdf and stored as the order's label; "0" when Paris has none.
+    ''' The Paris label of the tracking number (cfg ENDPOINT_PARIS_GETLABEL), downloaded to guias\&lt;soid&gt;.pdf and
+    ''' stamped there with the order's data as the Falabella label is, stored as the order's label; base64, or "0"
+    ''' when Paris has none.
     ''' </summary>
     Public Function _dowloadB64_Paris(tracking_number, sale_order_id, product_id, seller_sku, quantity) As String
         Dim cmd As New MySqlCommand
         cmd.CommandText = "SELECT value FROM m_configuration WHERE name = 'ENDPOINT_PARIS_GETLABEL';"
+        Dim pdf_file As String = clsRutas.Local("C:\MerchantExportCH\guias\" & sale_order_id & ".pdf")
         Try
             Dim client As New System.Net.WebClient
-            Dim label As Byte() = client.DownloadData(_execScalar(cmd) & "?tracking_number=" & tracking_number)
-            Dim tracking_base64 As String = New clsPDF().Base64Converter(Convert.ToBase64String(label), sale_order_id, product_id, seller_sku, quantity, "", "112", "")
-            If tracking_base64 = "0" Then Return "0"
+            client.DownloadFile(_execScalar(cmd) & "?tracking_number=" & tracking_number, pdf_file)
+            Dim docp = PdfEdit.Pdf.IO.PdfReader.Open(pdf_file, PdfEdit.Pdf.IO.PdfDocumentOpenMode.Modify)
+            Dim font = New PdfEdit.Drawing.XFont("Arial", 9)
+            For Each pdp As PdfEdit.Pdf.PdfPage In docp.Pages
+                Dim XG = PdfEdit.Drawing.XGraphics.FromPdfPage(pdp)
+                Dim xxpos As Integer = If(pdp.Width.Point > 400, pdp.Width.Point - 570, pdp.Width.Point - 150)
+                XG.DrawString("SO: " & sale_order_id, font, PdfEdit.Drawing.XBrushes.Black, New Point(xxpos, 150))
+                XG.DrawString("SKU: " & product_id, font, PdfEdit.Drawing.XBrushes.Black, New Point(xxpos, 160))
+                XG.DrawString(seller_sku, font, PdfEdit.Drawing.XBrushes.Black, New Point(xxpos, 170))
+                XG.DrawString("QTY: " & quantity, font, PdfEdit.Drawing.XBrushes.Black, New Point(xxpos, 180))
+                XG.Dispose()
+            Next
+            docp.SetLicenseInfo("companyName", "licenseKey")
+            docp.Save(pdf_file)
+            Dim tracking_base64 As String = Convert.ToBase64String(File.ReadAllBytes(pdf_file))
             cmd.CommandText = "INSERT INTO sale_order_tracking_number (sale_order_id, tracking_number, tracking_base64, date_created) VALUES (@sale_order_id, @tracking_number, @tracking_base64, NOW());"
             cmd.Parameters.AddWithValue("@sale_order_id", sale_order_id)
             cmd.Parameters.AddWithValue("@tracking_number", tracking_number)

@@ -1,6 +1,6 @@
 // Part of the service stand-in (see Program.cs): the shipping labels that the marketplace stand-ins hand out for
 // the shipments they hold, drawn from each shipment's record (carrier, tracking_number, recipient, address, order):
-// a 10 x 15 cm PDF page per shipment with the tracking number as a Code 128 barcode image, or the same as ZPL.
+// a PDF page per shipment (10 x 15 cm; FedEx's a letter sheet) with the tracking number as a Code 128 barcode image, or the same as ZPL.
 using System.Collections.Generic;
 using System.IO;
 using System.IO.Compression;
@@ -29,10 +29,14 @@ namespace ElreVanServices
             using (var ms = new MemoryStream())
             {
                 var doc = new Document(new Rectangle(283.5f, 425.2f), 14, 14, 14, 14);
-                PdfWriter.GetInstance(doc, ms);
+                PdfWriter.GetInstance(doc, ms).StrictImageSequence = true;
                 doc.Open();
                 foreach (var envio in envios)
                 {
+                    // FedEx hands a letter-size sheet out, with the label below its top band.
+                    var carta = ((string)envio["carrier"]).ToUpperInvariant().Contains("FEDEX");
+                    doc.SetPageSize(carta ? PageSize.Letter : new Rectangle(283.5f, 425.2f));
+                    doc.SetMargins(14, 14, carta ? 200 : 14, 14);
                     doc.NewPage();
                     doc.Add(new Paragraph((string)envio["carrier"], FontFactory.GetFont(FontFactory.HELVETICA_BOLD, 18)));
                     foreach (var linea in Lineas(envio))
