@@ -139,9 +139,20 @@ Partial Module ModelWarehouse
         If crop Then
             Dim reader As New iTextSharp.text.pdf.PdfReader(File.ReadAllBytes(print_file))
             For page = 1 To reader.NumberOfPages
-                ' The upper half of the page's own (unrotated) box: a letter-size label's half with the label.
+                ' The upper half as the page shows, given in its unrotated box.
                 Dim size = reader.GetPageSize(page)
-                reader.GetPageN(page).Put(iTextSharp.text.pdf.PdfName.Cropbox, New iTextSharp.text.pdf.PdfRectangle(size.Left, size.Bottom + size.Height / 2, size.Right, size.Top))
+                Dim half As iTextSharp.text.pdf.PdfRectangle
+                Select Case reader.GetPageRotation(page)
+                    Case 90
+                        half = New iTextSharp.text.pdf.PdfRectangle(size.Left, size.Bottom, size.Left + size.Width / 2, size.Top)
+                    Case 180
+                        half = New iTextSharp.text.pdf.PdfRectangle(size.Left, size.Bottom, size.Right, size.Bottom + size.Height / 2)
+                    Case 270
+                        half = New iTextSharp.text.pdf.PdfRectangle(size.Left + size.Width / 2, size.Bottom, size.Right, size.Top)
+                    Case Else
+                        half = New iTextSharp.text.pdf.PdfRectangle(size.Left, size.Bottom + size.Height / 2, size.Right, size.Top)
+                End Select
+                reader.GetPageN(page).Put(iTextSharp.text.pdf.PdfName.Cropbox, half)
             Next
             Using output As New FileStream(print_file, FileMode.Create)
                 Dim stamper As New iTextSharp.text.pdf.PdfStamper(reader, output)
