@@ -191,9 +191,9 @@ INSERT INTO m_configuration (name, value) VALUES
   ('LABEL_PRINT_OT_FEDEX', 'LASER'), ('PRINT_RANGE_FEDEX', '1-1'), ('PRINT_RANGE_ESTAFETA', '1-1');
 INSERT INTO warehouse (warehouse_id, warehouse_name, reference, warehouse_type_id, active) VALUES (13000, 'Almacen Sur', 'SUR', 1, 1);
 INSERT INTO location (location_id, warehouse_id, location_name, location_type_id, barcode) VALUES (13000, 13000, 'S-01-01', 1, 'S0101');
-INSERT INTO product (product_id, seller_sku, product_name, supplier_id, is_kit) VALUES
-  (13010, 'KIT-13010', 'Kit Parlante + Cables', 1, 1), (13011, 'CMP-13011', 'Cable Auxiliar', 1, 0),
-  (13012, 'CMP-13012', 'Parlante Mini', 1, 0);
+INSERT INTO product (product_id, seller_sku, product_name, supplier_id, is_kit, user_id) VALUES
+  (13010, 'KIT-13010', 'Kit Parlante + Cables', 1, 1, 1), (13011, 'CMP-13011', 'Cable Auxiliar', 1, 0, 1),
+  (13012, 'CMP-13012', 'Parlante Mini', 1, 0, 1);
 INSERT INTO product_kit (product_id, kit_product_id, quantity, user_id) VALUES (13010, 13011, 2, 1), (13010, 13012, 1, 1);
 INSERT INTO sale_order_header (sale_order_id, customer_id, user_id, carrier_id, warehouse_id, count_items, multiguia_flag,
   reference_order_number, shipping_status, tracking_number, shipment_provider, shipping_recipient, shipping_id_number, date_add) VALUES
