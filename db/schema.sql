@@ -292,6 +292,16 @@ CREATE TABLE shipping_label_info (
   date_created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
 );
 
+-- Orders put on a picking list (batch) when their labels are printed.
+CREATE TABLE picking_list (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  sale_order_id INT NOT NULL,
+  user_id INT,
+  batch VARCHAR(50) NOT NULL,
+  warehouse_id INT,
+  date_created DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
+);
+
 -- The carriers' status events of a tracking number (Tracking window; the 6th column sorts it).
 CREATE TABLE sale_order_tracking_history (
   id INT AUTO_INCREMENT PRIMARY KEY,
@@ -754,3 +764,20 @@ CREATE PROCEDURE SP_ReturnLocationQuantity(IN in_warehouse_id INT, IN in_product
         FROM mu_v_product_to_location
         WHERE warehouse_id = in_warehouse_id AND product_id = in_product_id AND location_type_id IN (1, 6) AND quantity > 0) t
   WHERE taken < in_qty_requested AND total >= in_qty_requested;
+
+-- What a picking list batch takes from the shelves: each order line's product, or a kit's components times the
+-- kit's quantity (kit_qty), with the order's warehouse.
+CREATE VIEW mu_v_picking_list_info AS
+SELECT pl.batch, pl.sale_order_id, p.product_id, p.seller_sku, p.product_name, w.warehouse_name, sod.quantity AS kit_qty
+FROM picking_list pl
+  JOIN sale_order_detail sod ON sod.sale_order_id = pl.sale_order_id
+  JOIN product p ON p.product_id = sod.product_id AND p.is_kit = 0
+  LEFT JOIN warehouse w ON w.warehouse_id = pl.warehouse_id
+UNION ALL
+SELECT pl.batch, pl.sale_order_id, c.product_id, c.seller_sku, c.product_name, w.warehouse_name, sod.quantity * pk.quantity
+FROM picking_list pl
+  JOIN sale_order_detail sod ON sod.sale_order_id = pl.sale_order_id
+  JOIN product k ON k.product_id = sod.product_id AND k.is_kit = 1
+  JOIN product_kit pk ON pk.product_id = k.product_id
+  JOIN product c ON c.product_id = pk.kit_product_id
+  LEFT JOIN warehouse w ON w.warehouse_id = pl.warehouse_id;
