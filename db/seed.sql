@@ -442,3 +442,32 @@ INSERT INTO sale_order_tracking_number (sale_order_id, tracking_number, tracking
   (13005, 'FX1300052', 'JVBERi0xLjQKJeLjz9MKMSAwIG9iago8PC9UeXBlL1hPYmplY3QvU3VidHlwZS9JbWFnZS9XaWR0aCAyNDAvSGVpZ2h0IDYwL0xlbmd0aCAxMjgvQ29sb3JTcGFjZS9EZXZpY2VHcmF5L0JpdHNQZXJDb21wb25lbnQgOC9GaWx0ZXIvRmxhdGVEZWNvZGU+PnN0cmVhbQp4nO3PUQoAIQgFQO9/aXcr3QsEsh/zCA1SaDLvEpGR65wSu7yt+36NqMF1i1PqZPee6c2szW/q7F9+9zq8vLy8vLy88+Hl5eXl5eWdDy8vLy8vL+98eHl5eXl5eefDy8vLy8vLOx9eXl5eXl7e+fDy8vLy8vLOh5f3T94HE/EIRwplbmRzdHJlYW0KZW5kb2JqCjQgMCBvYmoKPDwvTGVuZ3RoIDE3OC9GaWx0ZXIvRmxhdGVEZWNvZGU+PnN0cmVhbQp4nG3PwQrCMAwG4Huf4j8qqEvq6mRH0XkSnfbgtbgqFbY5N0Hf3tadhCWXH/IlkEY0kDEh9ILAMeJ5MlO4lIhceSOsa+QiF41YaRGmzDMJXQjCVCYhRBmDl9BXMcpsYd9jfRfhWm9Y9UaC6WfWtu1cZTrzdHWKU311Bkf7se3Q3uhg7h52dQuek5pgZ9zjNSj3z8JWKST58pbUoNq+nEmRnYMgJf/NIjzu40b7h7/mo0MGCmVuZHN0cmVhbQplbmRvYmoKNiAwIG9iago8PC9UeXBlL1BhZ2UvTWVkaWFCb3hbMCAwIDYxMiA3OTJdL1Jlc291cmNlczw8L1Byb2NTZXQgWy9QREYgL1RleHQgL0ltYWdlQiAvSW1hZ2VDIC9JbWFnZUldL0ZvbnQ8PC9GMSAyIDAgUi9GMiAzIDAgUj4+L1hPYmplY3Q8PC9pbWcwIDEgMCBSPj4+Pi9Db250ZW50cyA0IDAgUi9QYXJlbnQgNSAwIFI+PgplbmRvYmoKMiAwIG9iago8PC9UeXBlL0ZvbnQvU3VidHlwZS9UeXBlMS9CYXNlRm9udC9IZWx2ZXRpY2EtQm9sZC9FbmNvZGluZy9XaW5BbnNpRW5jb2Rpbmc+PgplbmRvYmoKMyAwIG9iago8PC9UeXBlL0ZvbnQvU3VidHlwZS9UeXBlMS9CYXNlRm9udC9IZWx2ZXRpY2EvRW5jb2RpbmcvV2luQW5zaUVuY29kaW5nPj4KZW5kb2JqCjUgMCBvYmoKPDwvVHlwZS9QYWdlcy9Db3VudCAxL0tpZHNbNiAwIFJdL0lUWFQoMy44LjEuMCk+PgplbmRvYmoKNyAwIG9iago8PC9UeXBlL0NhdGFsb2cvUGFnZXMgNSAwIFI+PgplbmRvYmoKOCAwIG9iago8PC9Qcm9kdWNlcihpVGV4dFNoYXJwLkxHUEx2Mi5Db3JlIDMuOC4xLjApL0NyZWF0aW9uRGF0ZShEOjIwMjYxMjE1MTQyMTUyKzAwJzAwJykvTW9kRGF0ZShEOjIwMjYxMjE1MTQyMTUyKzAwJzAwJyk+PgplbmRvYmoKeHJlZgowIDkKMDAwMDAwMDAwMCA2NTUzNSBmIAowMDAwMDAwMDE1IDAwMDAwIG4gCjAwMDAwMDA3MzIgMDAwMDAgbiAKMDAwMDAwMDgyNSAwMDAwMCBuIAowMDAwMDAwMjk4IDAwMDAwIG4gCjAwMDAwMDA5MTMgMDAwMDAgbiAKMDAwMDAwMDU0MyAwMDAwMCBuIAowMDAwMDAwOTc4IDAwMDAwIG4gCjAwMDAwMDEwMjMgMDAwMDAgbiAKdHJhaWxlcgo8PC9TaXplIDkvUm9vdCA3IDAgUi9JbmZvIDggMCBSL0lEIFs8NTlkYzA4NjBlODc3MjAwZGQzZTBjMGJkYmYyNzM1N2Q+PDk2Yzc4MDFkZWY1Nzk0MDUzNDlmNDZmODNlOGYwMjkxPl0+PgpzdGFydHhyZWYKMTE1NQolJUVPRgo=', NOW());
 INSERT INTO sale_order_tracking_number (sale_order_id, tracking_base64, date_created)
   SELECT 13003, tracking_base64, NOW() FROM sale_order_tracking_number WHERE sale_order_id = 13001;
+-- Channel status in Salidas (ActualizaEstatusMkp, issue 14, ids 14500-14999): the channels' APIs on the service
+-- stand-in and their keys, and an order of each channel: Linio (14501), Claroshop (14502), Walmart (14504), Elektra
+-- (14505), Liverpool (14506) and Coppel (14507); a Linio and a Liverpool order their channels don't hold (14508,
+-- 14509); a Liverpool and a Coppel order whose labels their channels hold (14510 as ZPL, 14511).
+INSERT INTO m_configuration (name, value) VALUES
+  ('ENDPOINT_LN_API', 'http://127.0.0.1:8085/linio/'), ('ENDPOINT_LN_USER', 'ventas@elrevan.local'), ('ENDPOINT_LN_APIKEY', 'ln-elrevan-key'),
+  ('ENDPOINT_CS', 'http://127.0.0.1:8085/claro/'), ('ENDPOINT_CS_PUBLICKEY', 'cs-elrevan-publica'), ('ENDPOINT_CS_PRIVATEKEY', 'cs-elrevan-privada'),
+  ('ENDPOINT_WM_API', 'http://127.0.0.1:8085/walmart/'), ('ENDPOINT_WM_CLIENTID', 'wm-elrevan-client'),
+  ('ENDPOINT_WM_CLIENTSECRET', 'wm-elrevan-secret'), ('ENDPOINT_WM_CONFIRMSHIPPING', 'http://127.0.0.1:8085/walmart/confirmshipping'),
+  ('ENDPOINT_EK', 'http://127.0.0.1:8085/elektra/'), ('ENDPOINT_EK_APPKEY', 'vtexappkey-elektra-elrevan'), ('ENDPOINT_EK_APPTOKEN', 'ek-elrevan-apptoken'),
+  ('ENDPOINT_LP', 'http://127.0.0.1:8085/liverpool/'), ('ENDPOINT_LP_APIKEY', 'lp-elrevan-shop-key'),
+  ('ENDPOINT_CP', 'http://127.0.0.1:8085/coppel/'), ('ENDPOINT_CP_APIKEY', 'cp-elrevan-shop-key'), ('LABEL_PRINT_LP_FEDEX', 'LASER');
+INSERT INTO sale_order_header (sale_order_id, customer_id, user_id, carrier_id, warehouse_id, reference_order_number,
+  shipping_status, tracking_number, shipment_provider, shipping_recipient, date_add) VALUES
+  (14501, 23, 1, 1, 1, 'LN14501', 'ready_to_ship', NULL, NULL, 'Marta Leon', NOW()),
+  (14502, 80, 1, 15, 1, 'CS14502', 'Pendiente', NULL, NULL, 'Hector Rivas', NOW()),
+  (14504, 81, 1, 1, 1, 'WM14504', 'Created', 'FX1450400', 'FedEx', 'Olga Ponce', NOW()),
+  (14505, 96, 1, 15, 1, 'EK14505-01', 'ready-for-handling', 'ES1450500', 'Estafeta', 'Ruben Carmona', NOW()),
+  (14506, 100, 1, 1, 1, 'LP14506', 'SHIPPING', 'FX1450600', 'FEDEX', 'Laura Ortiz', NOW()),
+  (14507, 102, 1, 6, 1, 'CP14507', 'SHIPPING', 'DHL1450700', 'DHL', 'Julia Mora', NOW()),
+  (14508, 23, 1, 1, 1, 'LN14508', 'ready_to_ship', NULL, NULL, 'Nadia Fuentes', NOW()),
+  (14509, 100, 1, 1, 1, 'LP14509', 'SHIPPING', 'FX1450900', 'FEDEX', 'Ignacio Vera', NOW()),
+  (14510, 100, 1, 1, 1, 'LP14510', 'SHIPPING', 'FX1451000', 'FEDEX', 'Pedro Salas', NOW()),
+  (14511, 102, 1, 1, 1, 'CP14511', 'SHIPPING', 'FX1451100', 'FEDEX', 'Ramon Cruz', NOW());
+INSERT INTO sale_order_detail (sale_order_detail_id, sale_order_id, product_id, quantity, unit_price_tax_inc, sale_order_status_id, combination) VALUES
+  (14501, 14501, 1, 1, 899, 6, NULL), (14502, 14502, 1, 1, 899, 6, NULL), (14504, 14504, 1, 1, 899, 6, NULL),
+  (14505, 14505, 1, 1, 899, 6, '145051'), (14506, 14506, 1, 1, 899, 6, NULL), (14507, 14507, 2, 1, 499, 6, NULL),
+  (14508, 14508, 1, 1, 899, 6, NULL), (14509, 14509, 1, 1, 899, 6, NULL), (14510, 14510, 1, 1, 899, 6, NULL),
+  (14511, 14511, 2, 1, 499, 6, NULL);

@@ -1,8 +1,18 @@
 using System;
+using System.Collections.Generic;
+using System.Linq;
+using System.Security.Cryptography;
+using System.Text;
+using Newtonsoft.Json;
+using RestSharp;
 
 namespace MerchantBLLWPF.Modelos
 {
-    /// <summary>ClaroShop / Sears marketplace calls: orders, status and labels.</summary>
+    /// <summary>
+    /// ClaroShop / Sears marketplace calls: orders, status and labels. Orders come from Claro Shop's API (its address and
+    /// keys are the m_configuration rows ENDPOINT_CS, ENDPOINT_CS_PUBLICKEY and ENDPOINT_CS_PRIVATEKEY): each request
+    /// goes under {public key}/{signature}/{date}/, the signature being SHA-256 of public key, date and private key.
+    /// </summary>
     public class mdlClaro
     {
         public clsGuiaClaro GetLabel(string reference_order_number, string customer_id)
@@ -10,14 +20,37 @@ namespace MerchantBLLWPF.Modelos
             throw new NotImplementedException("Pending: marketplaces (Claro)");
         }
 
+        /// <summary>The order's detail (pedidos?action=detallepedido), or null when Claro Shop answers an error.</summary>
         public clsPedidoClaro GetOrder(string reference_order_number)
         {
-            throw new NotImplementedException("Pending: marketplaces (Claro)");
+            try
+            {
+                var publica = clsCanal.Configuracion("ENDPOINT_CS_PUBLICKEY");
+                var fecha = DateTime.Now.ToString("yyyy-MM-ddTHH:mm:ss");
+                string firma;
+                using (var sha = SHA256.Create())
+                    firma = string.Concat(sha.ComputeHash(Encoding.UTF8.GetBytes(publica + fecha + clsCanal.Configuracion("ENDPOINT_CS_PRIVATEKEY"))).Select(b => b.ToString("x2")));
+                var client = new RestClient(clsCanal.Configuracion("ENDPOINT_CS") + publica + "/" + firma + "/" + fecha + "/pedidos");
+                var request = new RestRequest(Method.GET);
+                request.AddQueryParameter("action", "detallepedido");
+                request.AddQueryParameter("order", reference_order_number);
+                IRestResponse response = client.Execute(request);
+                var pedido = JsonConvert.DeserializeObject<clsPedidoClaro>(response.Content);
+                return pedido?.estatuspedido == null ? null : pedido;
+            }
+            catch (Exception)
+            {
+                return null;
+            }
         }
 
+        /// <summary>Writes the order's status, and the carrier and guide of its first product sent; 0 without an order.</summary>
         public int ActualizaEstatus(clsPedidoClaro pedido, string reference_order_number)
         {
-            throw new NotImplementedException("Pending: marketplaces (Claro)");
+            if (pedido == null)
+                return 0;
+            var producto = (pedido.productos ?? new List<clsProductoPedidoClaro>()).FirstOrDefault(p => !string.IsNullOrEmpty(p.guia));
+            return clsCanal.ActualizaEstatus(reference_order_number, pedido.estatuspedido.estatus, producto?.transportista, producto?.guia);
         }
 
         public string ManipulatePdf(string origenBase64, string sale_order_id) => new mdlMercadoLibre().ManipulatePdf(origenBase64, sale_order_id);
@@ -32,5 +65,23 @@ namespace MerchantBLLWPF.Modelos
         public string guia_embarque { get; set; }
     }
 
-    public class clsPedidoClaro { }
+    public class clsPedidoClaro
+    {
+        public clsEstatusPedidoClaro estatuspedido { get; set; }
+        public List<clsProductoPedidoClaro> productos { get; set; }
+    }
+
+    public class clsEstatusPedidoClaro
+    {
+        public string nopedido { get; set; }
+        public string estatus { get; set; }
+    }
+
+    public class clsProductoPedidoClaro
+    {
+        public string producto { get; set; }
+        public string estatus { get; set; }
+        public string transportista { get; set; }
+        public string guia { get; set; }
+    }
 }
