@@ -471,3 +471,10 @@ INSERT INTO sale_order_detail (sale_order_detail_id, sale_order_id, product_id, 
   (14505, 14505, 1, 1, 899, 6, '145051'), (14506, 14506, 1, 1, 899, 6, NULL), (14507, 14507, 2, 1, 499, 6, NULL),
   (14508, 14508, 1, 1, 899, 6, NULL), (14509, 14509, 1, 1, 899, 6, NULL), (14510, 14510, 1, 1, 899, 6, NULL),
   (14511, 14511, 2, 1, 499, 6, NULL);
+
+-- A Claroshop order assigned in warehouse 1 whose label Claro Shop holds (Salidas x Almacen > DescargarGuia).
+INSERT INTO sale_order_header (sale_order_id, customer_id, user_id, carrier_id, warehouse_id, reference_order_number,
+  shipping_status, tracking_number, shipment_provider, shipping_recipient, date_add) VALUES
+  (14601, 80, 1, 1, 1, 'CS14601', 'Pendiente', 'FX1460100', 'Fedex', 'Irene Campos', NOW());
+INSERT INTO sale_order_detail (sale_order_detail_id, sale_order_id, product_id, quantity, unit_price_tax_inc, sale_order_status_id) VALUES
+  (14601, 14601, 1, 1, 899, 6);

@@ -15,9 +15,21 @@ namespace MerchantBLLWPF.Modelos
     /// </summary>
     public class mdlClaro
     {
+        /// <summary>
+        /// The order's shipping label (pedidos?action=guiaembarque) as a data URI in guia_embarque, or null when Claro
+        /// Shop answers an error. Claroshop and Sears (customer_id) share the same account.
+        /// </summary>
         public clsGuiaClaro GetLabel(string reference_order_number, string customer_id)
         {
-            throw new NotImplementedException("Pending: marketplaces (Claro)");
+            try
+            {
+                var guia = JsonConvert.DeserializeObject<clsGuiaClaro>(Pedidos("guiaembarque", reference_order_number));
+                return guia?.guia_embarque == null ? null : guia;
+            }
+            catch (Exception)
+            {
+                return null;
+            }
         }
 
         /// <summary>The order's detail (pedidos?action=detallepedido), or null when Claro Shop answers an error.</summary>
@@ -25,23 +37,31 @@ namespace MerchantBLLWPF.Modelos
         {
             try
             {
-                var publica = clsCanal.Configuracion("ENDPOINT_CS_PUBLICKEY");
-                var fecha = DateTime.Now.ToString("yyyy-MM-ddTHH:mm:ss");
-                string firma;
-                using (var sha = SHA256.Create())
-                    firma = string.Concat(sha.ComputeHash(Encoding.UTF8.GetBytes(publica + fecha + clsCanal.Configuracion("ENDPOINT_CS_PRIVATEKEY"))).Select(b => b.ToString("x2")));
-                var client = new RestClient(clsCanal.Configuracion("ENDPOINT_CS") + publica + "/" + firma + "/" + fecha + "/pedidos");
-                var request = new RestRequest(Method.GET);
-                request.AddQueryParameter("action", "detallepedido");
-                request.AddQueryParameter("order", reference_order_number);
-                IRestResponse response = client.Execute(request);
-                var pedido = JsonConvert.DeserializeObject<clsPedidoClaro>(response.Content);
+                var pedido = JsonConvert.DeserializeObject<clsPedidoClaro>(Pedidos("detallepedido", reference_order_number));
                 return pedido?.estatuspedido == null ? null : pedido;
             }
             catch (Exception)
             {
                 return null;
             }
+        }
+
+        /// <summary>
+        /// The reply to pedidos?action=&lt;action&gt;&amp;order=&lt;order&gt;, signed with SHA-256 of the public key, the date and the
+        /// private key.
+        /// </summary>
+        private static string Pedidos(string action, string order)
+        {
+            var publica = clsCanal.Configuracion("ENDPOINT_CS_PUBLICKEY");
+            var fecha = DateTime.Now.ToString("yyyy-MM-ddTHH:mm:ss");
+            string firma;
+            using (var sha = SHA256.Create())
+                firma = string.Concat(sha.ComputeHash(Encoding.UTF8.GetBytes(publica + fecha + clsCanal.Configuracion("ENDPOINT_CS_PRIVATEKEY"))).Select(b => b.ToString("x2")));
+            var client = new RestClient(clsCanal.Configuracion("ENDPOINT_CS") + publica + "/" + firma + "/" + fecha + "/pedidos");
+            var request = new RestRequest(Method.GET);
+            request.AddQueryParameter("action", action);
+            request.AddQueryParameter("order", order);
+            return client.Execute(request).Content;
         }
 
         /// <summary>Writes the order's status, and the carrier and guide of its first product sent; 0 without an order.</summary>

@@ -191,6 +191,16 @@ Public Class DeliveriesByWarehouseTests
     End Sub
 
     <Fact>
+    Public Sub DescargarGuiaTakesAClaroshopLabelFromClaroShop()
+        Dim w = OpenWindow()
+        Dim said = Apply(w, "DescargarGuia", 14601)
+        Assert.Contains(said, Function(t) t.Contains("El proceso termino con exito"))
+        Dim stored = Ui.Scalar("SELECT tracking_base64 FROM sale_order_tracking_number WHERE sale_order_id = 14601 ORDER BY date_created DESC LIMIT 1")
+        Assert.StartsWith("%PDF-", Text.Encoding.ASCII.GetString(Convert.FromBase64String(stored)))
+        Assert.Equal(1, PagesOf(Path.Combine(Configuration.ConfigurationManager.AppSettings("ExportFolder"), "guias", "14601.pdf")))
+    End Sub
+
+    <Fact>
     Public Sub EntregadoMarksTheOrderDelivered()
         Dim w = OpenWindow()
         Apply(w, "Entregado", 13007)
