@@ -47,7 +47,9 @@ CREATE TABLE supplier (
 
 CREATE TABLE customer (
   customer_id INT AUTO_INCREMENT PRIMARY KEY,
-  customer_name VARCHAR(150) NOT NULL
+  customer_name VARCHAR(150) NOT NULL,
+  customer_phone VARCHAR(50), customer_address1 VARCHAR(255), customer_address2 VARCHAR(255), customer_address3 VARCHAR(255),
+  customer_taxid VARCHAR(50), grouptype VARCHAR(50)
 );
 
 CREATE TABLE channel (
@@ -87,6 +89,7 @@ CREATE TABLE location (
   location_name VARCHAR(100) NOT NULL,
   location_type_id INT NOT NULL DEFAULT 1,
   barcode VARCHAR(100),
+  pasillo VARCHAR(20), x INT NOT NULL DEFAULT 0, y INT NOT NULL DEFAULT 0,
   active TINYINT NOT NULL DEFAULT 1
 );
 
@@ -213,6 +216,7 @@ CREATE TABLE sale_order_header (
   shipping_municipality VARCHAR(100),
   shipping_id_number VARCHAR(100),
   shipping_cost DECIMAL(12,2) NOT NULL DEFAULT 0,
+  shipping_type VARCHAR(50),
   status_create_shipping_label TINYINT NOT NULL DEFAULT 0,
   payment_id INT,
   comments TEXT,
@@ -221,6 +225,7 @@ CREATE TABLE sale_order_header (
   location_id_kit VARCHAR(100),
   shipment_provider VARCHAR(100),
   linio_order_number VARCHAR(100),
+  ml_order_number VARCHAR(100),
   pack_id VARCHAR(100),
   carrier_date_tracking DATETIME,
   date_add DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
@@ -568,6 +573,21 @@ CREATE TABLE m_melibillinginfo (
   doc_number VARCHAR(20)
 );
 
+-- Mercado Libre orders as imported: the buyer and seller of each (meli_oid), and the listing (item, variation) of its lines.
+CREATE TABLE m_meliorder (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  meli_oid VARCHAR(100) NOT NULL,
+  buyer_id VARCHAR(50),
+  seller_id VARCHAR(50)
+);
+
+CREATE TABLE m_meliorderitem (
+  id INT AUTO_INCREMENT PRIMARY KEY,
+  meli_oid VARCHAR(100) NOT NULL,
+  item_id VARCHAR(100) NOT NULL,
+  variation_id VARCHAR(50)
+);
+
 CREATE TABLE m_parisorder (
   shipping_id_number VARCHAR(100) PRIMARY KEY,
   document_type VARCHAR(20),
@@ -659,11 +679,17 @@ FROM location l
   JOIN warehouse w ON w.warehouse_id = l.warehouse_id;
 
 CREATE VIEW mu_v_product_to_location AS
-SELECT pl.product_id, pl.location_id, pl.quantity, l.location_name, l.location_type_id, l.barcode,
+SELECT pl.product_id, pl.location_id, pl.quantity, l.location_name, l.location_type_id, l.barcode, l.pasillo, l.x, l.y,
        w.warehouse_id, w.warehouse_name, w.reference, w.warehouse_type_id, pl.c1, pl.c2, pl.c3, pl.c4, pl.c5, pl.c6
 FROM product_location pl
   JOIN location l ON l.location_id = pl.location_id
   JOIN warehouse w ON w.warehouse_id = l.warehouse_id;
+
+-- The stock a Mercado Libre listing (a_id, the item of the order lines) shows: its product's stock in stock locations.
+CREATE VIEW mu_v_meliitemsmerchantstock AS
+SELECT d.item_id AS a_id, IFNULL((SELECT SUM(v.quantity) FROM mu_v_product_to_location v
+  WHERE v.product_id = d.product_id AND v.location_type_id = 1), 0) AS new_qty
+FROM (SELECT DISTINCT item_id, product_id FROM sale_order_detail WHERE item_id IS NOT NULL) d;
 
 -- Walmart fulfilment orders (WalmartFulfillmentLoader): one row per order line, each value as the sheet shows it;
 -- sale_order_id is the sale order SP_SyncOrders_FBW made of it.

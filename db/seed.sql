@@ -442,3 +442,52 @@ INSERT INTO sale_order_tracking_number (sale_order_id, tracking_number, tracking
   (13005, 'FX1300052', 'JVBERi0xLjQKJeLjz9MKMSAwIG9iago8PC9UeXBlL1hPYmplY3QvU3VidHlwZS9JbWFnZS9XaWR0aCAyNDAvSGVpZ2h0IDYwL0xlbmd0aCAxMjgvQ29sb3JTcGFjZS9EZXZpY2VHcmF5L0JpdHNQZXJDb21wb25lbnQgOC9GaWx0ZXIvRmxhdGVEZWNvZGU+PnN0cmVhbQp4nO3PUQoAIQgFQO9/aXcr3QsEsh/zCA1SaDLvEpGR65wSu7yt+36NqMF1i1PqZPee6c2szW/q7F9+9zq8vLy8vLy88+Hl5eXl5eWdDy8vLy8vL+98eHl5eXl5eefDy8vLy8vLOx9eXl5eXl7e+fDy8vLy8vLOh5f3T94HE/EIRwplbmRzdHJlYW0KZW5kb2JqCjQgMCBvYmoKPDwvTGVuZ3RoIDE3OC9GaWx0ZXIvRmxhdGVEZWNvZGU+PnN0cmVhbQp4nG3PwQrCMAwG4Huf4j8qqEvq6mRH0XkSnfbgtbgqFbY5N0Hf3tadhCWXH/IlkEY0kDEh9ILAMeJ5MlO4lIhceSOsa+QiF41YaRGmzDMJXQjCVCYhRBmDl9BXMcpsYd9jfRfhWm9Y9UaC6WfWtu1cZTrzdHWKU311Bkf7se3Q3uhg7h52dQuek5pgZ9zjNSj3z8JWKST58pbUoNq+nEmRnYMgJf/NIjzu40b7h7/mo0MGCmVuZHN0cmVhbQplbmRvYmoKNiAwIG9iago8PC9UeXBlL1BhZ2UvTWVkaWFCb3hbMCAwIDYxMiA3OTJdL1Jlc291cmNlczw8L1Byb2NTZXQgWy9QREYgL1RleHQgL0ltYWdlQiAvSW1hZ2VDIC9JbWFnZUldL0ZvbnQ8PC9GMSAyIDAgUi9GMiAzIDAgUj4+L1hPYmplY3Q8PC9pbWcwIDEgMCBSPj4+Pi9Db250ZW50cyA0IDAgUi9QYXJlbnQgNSAwIFI+PgplbmRvYmoKMiAwIG9iago8PC9UeXBlL0ZvbnQvU3VidHlwZS9UeXBlMS9CYXNlRm9udC9IZWx2ZXRpY2EtQm9sZC9FbmNvZGluZy9XaW5BbnNpRW5jb2Rpbmc+PgplbmRvYmoKMyAwIG9iago8PC9UeXBlL0ZvbnQvU3VidHlwZS9UeXBlMS9CYXNlRm9udC9IZWx2ZXRpY2EvRW5jb2RpbmcvV2luQW5zaUVuY29kaW5nPj4KZW5kb2JqCjUgMCBvYmoKPDwvVHlwZS9QYWdlcy9Db3VudCAxL0tpZHNbNiAwIFJdL0lUWFQoMy44LjEuMCk+PgplbmRvYmoKNyAwIG9iago8PC9UeXBlL0NhdGFsb2cvUGFnZXMgNSAwIFI+PgplbmRvYmoKOCAwIG9iago8PC9Qcm9kdWNlcihpVGV4dFNoYXJwLkxHUEx2Mi5Db3JlIDMuOC4xLjApL0NyZWF0aW9uRGF0ZShEOjIwMjYxMjE1MTQyMTUyKzAwJzAwJykvTW9kRGF0ZShEOjIwMjYxMjE1MTQyMTUyKzAwJzAwJyk+PgplbmRvYmoKeHJlZgowIDkKMDAwMDAwMDAwMCA2NTUzNSBmIAowMDAwMDAwMDE1IDAwMDAwIG4gCjAwMDAwMDA3MzIgMDAwMDAgbiAKMDAwMDAwMDgyNSAwMDAwMCBuIAowMDAwMDAwMjk4IDAwMDAwIG4gCjAwMDAwMDA5MTMgMDAwMDAgbiAKMDAwMDAwMDU0MyAwMDAwMCBuIAowMDAwMDAwOTc4IDAwMDAwIG4gCjAwMDAwMDEwMjMgMDAwMDAgbiAKdHJhaWxlcgo8PC9TaXplIDkvUm9vdCA3IDAgUi9JbmZvIDggMCBSL0lEIFs8NTlkYzA4NjBlODc3MjAwZGQzZTBjMGJkYmYyNzM1N2Q+PDk2Yzc4MDFkZWY1Nzk0MDUzNDlmNDZmODNlOGYwMjkxPl0+PgpzdGFydHhyZWYKMTE1NQolJUVPRgo=', NOW());
 INSERT INTO sale_order_tracking_number (sale_order_id, tracking_base64, date_created)
   SELECT 13003, tracking_base64, NOW() FROM sale_order_tracking_number WHERE sale_order_id = 13001;
+-- Salidas' marketplace and EBOX actions (issue 14, ids 14000-14499): Mercado Libre orders whose status is asked
+-- (14005 assigned with tracking, 14006 pending without, 14007 whose shipment Mercado Libre doesn't hold), a cart to
+-- split (14008, 14009), one to message (14010), one to cancel (14011, listing MLC1400011); orders for EBOX: a
+-- Mercado Libre one (14001, custom shipping), a Falabella kit (14002, label address in its comments), a Paris order
+-- short of stock (14003) and one whose label Paris holds (14004). Their stock is in location 1 ('A-01-01').
+INSERT INTO product (product_id, seller_sku, product_name, supplier_id, cost_tax_inc, cost_tax_exc, is_kit, user_id) VALUES
+  (14001, 'EB14-AUD', 'Audifonos EBOX', 1, 5950, 5000, 0, 1), (14002, 'EB14-KIT', 'Kit EBOX', 1, 4760, 4000, 1, 1),
+  (14003, 'EB14-KA', 'Cable EBOX', 1, 1190, 1000, 0, 1), (14004, 'EB14-KB', 'Cargador EBOX', 1, 952, 800, 0, 1),
+  (14005, 'EB14-SIN', 'Parlante sin stock', 1, 2380, 2000, 0, 1), (14006, 'EB14-PAR', 'Mouse Paris', 1, 2380, 2000, 0, 1),
+  (14007, 'EB14-CAN', 'Parlante EBOX cancelado', 1, 2380, 2000, 0, 1), (14008, 'EB14-GEN', 'Teclado Mercado Libre', 1, 3570, 3000, 0, 1);
+INSERT INTO product_kit (product_id, kit_product_id, quantity, user_id) VALUES (14002, 14003, 2, 1), (14002, 14004, 1, 1);
+INSERT INTO product_location (product_id, location_id, quantity) VALUES
+  (14001, 1, 10), (14003, 1, 5), (14004, 1, 5), (14005, 1, 1), (14006, 1, 4), (14007, 1, 4);
+INSERT INTO product_avg_cost (product_id, avg_cost) VALUES (14001, 5100), (14003, 1000), (14004, 800), (14006, 2050);
+INSERT INTO sale_order_header (sale_order_id, customer_id, user_id, channel_id, carrier_id, payment_id, count_items,
+  reference_order_number, shipping_status, shipping_substatus, shipping_type, tracking_number, shipment_provider,
+  shipping_id_number, pack_id, shipping_recipient, shipping_address1, shipping_address2, shipping_city, shipping_phone,
+  comments, date_add) VALUES
+  (14001, 27, 1, 1, 1, 4, 1, '2000014001', 'ready_to_ship', 'printed', 'custom', 'FX1400001', 'Fedex', '41400001', NULL,
+   'Marta Rios', 'Los Leones 1401', 'Depto 14', 'Providencia', '+56914001001', NULL, NOW()),
+  (14002, 111, 1, NULL, 1, 1, 1, 'FA-14002', 'ready_to_ship', NULL, NULL, 'FL1400002', 'BLUEXPRESS', NULL, NULL,
+   'Andres Leiva', 'Pedro de Valdivia 1402', NULL, 'Nunoa', '+56914001002', 'http://127.0.0.1:8085/falabella/label/FL1400002', NOW()),
+  (14003, 112, 1, NULL, 1, 1, 1, 'PA-14003', 'pending', NULL, NULL, 'PA1400003', 'FEDEX', NULL, NULL,
+   'Hector Gil', 'Bandera 1403', NULL, 'Santiago', '+56914001003', NULL, NOW()),
+  (14004, 112, 1, NULL, 1, 1, 1, 'PA-14004', 'pending', NULL, NULL, 'PA1400004', 'FEDEX', NULL, NULL,
+   'Lucia Mora', 'Providencia 1404', NULL, 'Providencia', '+56914001004', NULL, NOW()),
+  (14005, 27, 1, 1, 1, 4, 1, '2000014005', 'ready_to_ship', 'printed', 'custom', 'FX1400005', 'Fedex', '41400005', NULL,
+   'Pablo Soto', 'Irarrazaval 1405', NULL, 'Nunoa', '+56914001005', NULL, NOW()),
+  (14006, 27, 1, 1, 1, 4, 1, '2000014006', 'paid', NULL, 'me2', NULL, NULL, '41400006', NULL,
+   'Rocio Vera', 'Macul 1406', NULL, 'Macul', '+56914001006', NULL, NOW()),
+  (14007, 27, 1, 1, 1, 4, 1, '2000014007', 'ready_to_ship', 'printed', 'custom', 'FX1400007', 'Fedex', '41400007', NULL,
+   'Nicolas Paz', 'Grecia 1407', NULL, 'Penalolen', '+56914001007', NULL, NOW()),
+  (14008, 27, 1, 1, 1, 4, 2, '2000014008', 'ready_to_ship', 'ready_to_print', 'me2', 'FX1400008', 'Fedex', '41400008', '2500014008',
+   'Ines Parra', 'Apoquindo 1408', NULL, 'Las Condes', '+56914001008', NULL, NOW()),
+  (14009, 27, 1, 1, 1, 4, 2, '2000014009', 'ready_to_ship', 'ready_to_print', 'me2', 'FX1400008', 'Fedex', '41400008', '2500014008',
+   'Ines Parra', 'Apoquindo 1408', NULL, 'Las Condes', '+56914001008', NULL, NOW()),
+  (14010, 27, 1, 1, 1, 4, 1, '2000014010', 'paid', NULL, 'me2', NULL, NULL, NULL, NULL,
+   'Sergio Lagos', 'Vitacura 1410', NULL, 'Vitacura', '+56914001010', NULL, NOW()),
+  (14011, 27, 1, 1, 1, 4, 1, '2000014011', 'ready_to_ship', NULL, 'me2', NULL, 'Fedex', NULL, NULL,
+   'Camila Ortiz', 'Pajaritos 1411', NULL, 'Maipu', '+56914001011', NULL, NOW());
+INSERT INTO sale_order_detail (sale_order_detail_id, sale_order_id, product_id, quantity, unit_price_tax_inc, sale_order_status_id, item_id) VALUES
+  (14001, 14001, 14001, 2, 19990, 1, NULL), (14002, 14002, 14002, 1, 14990, 1, NULL), (14003, 14003, 14005, 3, 7990, 1, NULL),
+  (14004, 14004, 14006, 1, 7990, 1, NULL), (14005, 14005, 14008, 1, 12990, 6, NULL), (14006, 14006, 14008, 1, 12990, 1, NULL),
+  (14007, 14007, 14008, 1, 12990, 6, NULL), (14008, 14008, 14008, 1, 12990, 1, NULL), (14009, 14009, 14008, 1, 12990, 1, NULL),
+  (14010, 14010, 14008, 1, 12990, 1, NULL), (14011, 14011, 14007, 1, 7990, 6, 'MLC1400011');
+INSERT INTO m_meliorder (meli_oid, buyer_id, seller_id) VALUES
+  ('2000014001', '7014001', '9001400'), ('2000014005', '7014005', '9001400'), ('2000014006', '7014006', '9001400'),
+  ('2000014007', '7014007', '9001400'), ('2000014011', '7014011', '9001400');
+INSERT INTO m_meliorderitem (meli_oid, item_id, variation_id) VALUES ('2000014011', 'MLC1400011', NULL);

@@ -114,8 +114,8 @@ namespace MerchantBLLWPF.Modelos
 
         /// <summary>
         /// Syncs shipping status, substatus and order type from a marketplace order and shipment
-        /// into the local header. The local row is looked up by shipping_id_number, but the update
-        /// matches on reference_order_number, and both are set from pedido.id. Returns the affected
+        /// into the local header. The local row is looked up by the order's shipment (shipping_id_number) and
+        /// updated by its order number (reference_order_number, pedido.id). Returns the affected
         /// row count, or 0 on any failure.
         /// </summary>
         public int ActualizaEstatus(clsPedidoMercadoLibre pedido, clsShipmentMercadoLibre shipment)
@@ -133,7 +133,7 @@ namespace MerchantBLLWPF.Modelos
                 // the same sale order, then to '', so a label already on file counts as existing
                 // tracking.
                 DataTable dt = objConn.TraeDataTable("select `soh`.`sale_order_id`                                          AS `sale_order_id`,\r\n       `soh`.`customer_id`                                            AS `customer_id`,\r\n       `c`.`customer_name`                                            AS `customer_name`,\r\n       `c`.`customer_phone`                                           AS `customer_phone`,\r\n       `c`.`customer_address1`                                        AS `customer_address1`,\r\n       `c`.`customer_address2`                                        AS `customer_address2`,\r\n       `c`.`customer_address3`                                        AS `customer_address3`,\r\n       `c`.`customer_taxid`                                           AS `customer_taxid`,\r\n       `c`.`grouptype`                                                AS `grouptype`,\r\n       `soh`.`user_id`                                                AS `user_id`,\r\n       `u`.`user_name`                                                AS `user_name`,\r\n       `soh`.`sale_order_type_id`                                     AS `sale_order_type_id`,\r\n       `sot`.`order_sale_name`                                        AS `sale_order_type_name`,\r\n       `soh`.`payment_id`                                             AS `payment_id`,\r\n       `sopl`.`payment_name`                                          AS `payment_name`,\r\n       `soh`.`sale_order_status_id`                                   AS `sale_order_status_id`,\r\n       `sos`.`status_name`                                            AS `status_name`,\r\n       `soh`.`carrier_id`                                             AS `carrier_id`,\r\n       `cc`.`carrier_name`                                            AS `carrier_name`,\r\n       `soh`.`date_add`                                               AS `date_add`,\r\n       `soh`.`shipping_recipient`                                     AS `shipping_recipient`,\r\n       `soh`.`shipping_address1`                                      AS `shipping_address1`,\r\n       `soh`.`shipping_address2`                                      AS `shipping_address2`,\r\n       `soh`.`shipping_city`                                          AS `shipping_city`,\r\n       `soh`.`shipping_zipcode`                                       AS `shipping_zipcode`,\r\n       `soh`.`shipping_phone`                                         AS `shipping_phone`,\r\n       `soh`.`shipping_cost`                                          AS `shipping_cost`,\r\n       `soh`.`comments`                                               AS `comments`,\r\n       `soh`.`linio_order_number`                                     AS `linio_order_number`,\r\n       `soh`.`ml_order_number`                                        AS `ml_order_number`,\r\n       `soh`.`reference_order_number`                                 AS `reference_order_number`,\r\n       `soh`.`shipment_provider`                                      AS `shipment_provider`,\r\n       `soh`.`shipping_status`                                        AS `shipping_status`,\r\n       `soh`.`shipping_substatus`                                     AS `shipping_substatus`,\r\n       ifnull(`soh`.`tracking_number`, IFNULL((select tracking_number from shipping_label_info where sale_order_id = `soh`.`sale_order_id` limit 1),'') ) AS `tracking_number`\r\nfrom `merchantu`.`sale_order_header` `soh`\r\n   join `merchantu`.`customer` `c` on `soh`.`customer_id` = `c`.`customer_id`\r\n   join `merchantu`.`user` `u` on `soh`.`user_id` = `u`.`user_id`\r\n   join `merchantu`.`sale_order_type` `sot` on `soh`.`sale_order_type_id` = `sot`.`sale_order_type_id`\r\n   join `merchantu`.`sale_order_payment_list` `sopl` on `soh`.`payment_id` = `sopl`.`payment_id`\r\n   join `merchantu`.`sale_order_status` `sos` on `soh`.`sale_order_status_id` = `sos`.`sale_order_status_id`\r\n        join `merchantu`.`carrier` `cc` on `soh`.`carrier_id` = `cc`.`carrier_id` WHERE soh.shipping_id_number=@shipping_id_number",
-                    new MySqlParameter[] { new MySqlParameter("@shipping_id_number", pedido.id.ToString()) }, CommandType.Text);
+                    new MySqlParameter[] { new MySqlParameter("@shipping_id_number", pedido.shipping.id.ToString()) }, CommandType.Text);
 
                 // Throws when no local row matches. The empty catch below then turns that into a
                 // return of 0 with nothing written.
@@ -169,19 +169,19 @@ namespace MerchantBLLWPF.Modelos
                         new MySqlParameter("@shipment_provider", paqueteria),
                         new MySqlParameter("@shipping_status", estatus),
                         new MySqlParameter("@tracking_number", shipment.tracking_number),
-                        new MySqlParameter("@shipping_id_number", pedido.id),
+                        new MySqlParameter("@shipping_id_number", pedido.shipping.id),
                         new MySqlParameter("@shipping_substatus", shipment.substatus),
                         new MySqlParameter("@sale_order_type_id", sale_order_type_id),
-                        new MySqlParameter("@reference_order_number", pedido.id));
+                        new MySqlParameter("@reference_order_number", pedido.id.ToString()));
                 }
                 else
                 {
                     iReturn = objConn.EjecutaConsulta("UPDATE sale_order_header SET shipping_status=@shipping_status,  shipping_id_number=@shipping_id_number, shipping_substatus=@shipping_substatus, sale_order_type_id=@sale_order_type_id WHERE reference_order_number=@reference_order_number",
                         new MySqlParameter("@shipping_status", estatus),
-                        new MySqlParameter("@shipping_id_number", pedido.id),
+                        new MySqlParameter("@shipping_id_number", pedido.shipping.id),
                         new MySqlParameter("@shipping_substatus", shipment.substatus),
                         new MySqlParameter("@sale_order_type_id", sale_order_type_id),
-                        new MySqlParameter("@reference_order_number", pedido.id));
+                        new MySqlParameter("@reference_order_number", pedido.id.ToString()));
                 }
 
 

@@ -1566,7 +1566,7 @@ Module ModelDropshippingCtiGroup
 
             JsonRequest = Encoding.UTF8.GetString(stream.ToArray(), 0, stream.Length)
             JsonRequest = JsonRequest.Replace("\/", "/")
-            endpoint = "https://apiebox.loditec.cl/api/SolicitudPedido"
+            endpoint = If(System.Configuration.ConfigurationManager.AppSettings("Loditec.Url"), "https://apiebox.loditec.cl") & "/api/SolicitudPedido"
 
             bytesSoap = Encoding.UTF8.GetBytes(JsonRequest)
 

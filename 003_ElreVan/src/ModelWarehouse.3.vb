@@ -31,7 +31,7 @@ Partial Module ModelWarehouse
                 Dim _param As String = "CHML"
                 _SQL.CommandText = "select `value` from m_configuration where `name` = 'MLC_ACCESS_TOKEN_" & _param & "'"
                 Dim _accessToken As String = _execScalar(_SQL)
-                Dim _url As String = "https://api.mercadolibre.com/shipment_labels?shipment_ids=" & shipment_id & "&response_type=zpl2" & "&access_token=" & _accessToken
+                Dim _url As String = If(System.Configuration.ConfigurationManager.AppSettings("mdlMercadoLibre.Url"), "https://api.mercadolibre.com") & "/shipment_labels?shipment_ids=" & shipment_id & "&response_type=zpl2" & "&access_token=" & _accessToken
                 Dim client2 As WebClient = New WebClient()
                 client2.DownloadFile(_url, clsRutas.Local(_path & "\" & _fileName))
                 System.IO.Directory.CreateDirectory(_unzipUrl)

@@ -2,6 +2,7 @@ Imports System.IO
 Imports MySqlConnector
 Imports MerchantBLLWPF.Modelos
 Imports PdfPrintingNet
+Imports Newtonsoft.Json.Linq
 
 Partial Module ModelWarehouse
     ''' <summary>
@@ -78,12 +79,31 @@ Partial Module ModelWarehouse
         Return mercadoLibre.ActualizaEstatus(pedido, mercadoLibre.GetShipmentInfo(pedido.shipping.id))
     End Function
 
+    ''' <summary>
+    ''' Tells Mercado Libre the order was not fulfilled (it was cancelled), with the reason as its message; the
+    ''' exchange is recorded (pcg_request, "ML Feedback").
+    ''' </summary>
     Public Sub _Meli_feedback(reference_order_number, reason)
-        Throw New NotImplementedException("Pending: Mercado Libre order feedback (Cancelar)")
+        Dim body As New JObject(New JProperty("fulfilled", False), New JProperty("rating", "neutral"),
+                                New JProperty("reason", If(reason = "Falta de Stock", "OUT_OF_STOCK", "OTHER_MY_RESPONSIBILITY")),
+                                New JProperty("message", Left(reason, 160)), New JProperty("restock_item", False))
+        Dim response = ModelMeli.Request(RestSharp.Method.POST, "/orders/" & reference_order_number & "/feedback", body)
+        _addRequestTrack(body.ToString, response.Content, reference_order_number, "0", "ML Feedback")
     End Sub
 
+    ''' <summary>
+    ''' Publishes new_stock as the available quantity of the listing (item_id), or of its variation when it has one;
+    ''' the exchange is recorded (pcg_request, "ML Stock"). Returns Mercado Libre's answer.
+    ''' </summary>
     Public Function _Meli_ItemStockChange(item_id, new_stock, product_id, variation_id) As String
-        Throw New NotImplementedException("Pending: Mercado Libre listing stock (Cancelar)")
+        Dim quantity As New JProperty("available_quantity", CInt(new_stock))
+        Dim body As New JObject(quantity)
+        If Not IsDBNull(variation_id) AndAlso CStr(variation_id) <> "" AndAlso CStr(variation_id) <> "0" Then
+            body = New JObject(New JProperty("variations", New JArray(New JObject(New JProperty("id", CLng(variation_id)), quantity))))
+        End If
+        Dim response = ModelMeli.Request(RestSharp.Method.PUT, "/items/" & item_id, body)
+        _addRequestTrack(body.ToString, response.Content, item_id, "0", "ML Stock")
+        Return response.Content
     End Function
 
     Public Function _sendAlmex(sale_order_id, seller_sku, quantity, tracking_number, label_base64, carrier_code, is_kit, ds_kit, label_zpl) As Boolean

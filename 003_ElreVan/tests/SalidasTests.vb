@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 ' (12000-12999, found by their channel order numbers).
 Public Class SalidasTests
 
-    Private Shared Function Open(Optional user As String = "admin") As WarehouseDeliveryOrderList
+    Friend Shared Function Open(Optional user As String = "admin") As WarehouseDeliveryOrderList
         Ui.SignIn(user, user)
         ElreVan.My.MyProject.Forms.WarehouseDeliveryOrderList.Dispose()
         ElreVan.My.MyProject.Forms.WarehouseDeliveryOrderListLog.Dispose()
@@ -32,7 +32,7 @@ Public Class SalidasTests
     ''' Searches the orders, ticks them (Todos, or the rows tick chooses) and applies action: Yes to every question,
     ''' each other window handed to answer. Returns the windows' texts.
     ''' </summary>
-    Private Shared Function Apply(list As WarehouseDeliveryOrderList, references As String, action As String,
+    Friend Shared Function Apply(list As WarehouseDeliveryOrderList, references As String, action As String,
                                   Optional answer As Action(Of Form) = Nothing, Optional tick As Func(Of DataGridViewRow, Boolean) = Nothing) As List(Of String)
         Search(list, references)
         If tick Is Nothing Then
@@ -53,15 +53,15 @@ Public Class SalidasTests
                               End Sub)
     End Function
 
-    Private Shared Function Apply(references As String, action As String, Optional answer As Action(Of Form) = Nothing) As List(Of String)
+    Friend Shared Function Apply(references As String, action As String, Optional answer As Action(Of Form) = Nothing) As List(Of String)
         Return Apply(Open(), references, action, answer)
     End Function
 
-    Private Shared Function Status(saleOrderDetailId As Integer) As Integer
+    Friend Shared Function Status(saleOrderDetailId As Integer) As Integer
         Return CInt(Ui.Scalar("SELECT sale_order_status_id FROM sale_order_detail WHERE sale_order_detail_id = @p0", saleOrderDetailId))
     End Function
 
-    Private Shared Function Stock(productId As Integer, locationId As Integer) As Integer
+    Friend Shared Function Stock(productId As Integer, locationId As Integer) As Integer
         Return CInt(Ui.Scalar("SELECT quantity FROM product_location WHERE product_id = @p0 AND location_id = @p1", productId, locationId))
     End Function
 
@@ -230,7 +230,7 @@ Public Class SalidasTests
         Assert.Equal("12008|2|2000.00|S12-OC|Pendiente", Ui.Scalar("SELECT CONCAT_WS('|', d.product_id, d.quantity, d.unit_cost_tax_exc, d.reference, s.status_name) FROM purchase_order_detail d JOIN purchase_order_status s ON s.purchase_order_status_id = d.purchase_order_status_id WHERE d.purchase_order_id = @p0", purchase))
     End Sub
 
-    Private Shared Function Reason(text As String) As Action(Of Form)
+    Friend Shared Function Reason(text As String) As Action(Of Form)
         Return Sub(f)
                    Dim dialog = TryCast(f, WarehouseCancelationList)
                    If dialog Is Nothing OrElse text Is Nothing Then Exit Sub
