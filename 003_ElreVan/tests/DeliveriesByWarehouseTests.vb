@@ -82,9 +82,9 @@ Public Class DeliveriesByWarehouseTests
         Dim shown = kit.Cells("count_items").FormattedValue
         Assert.Equal(Drawing.Color.Beige, kit.Cells("seller_sku").Style.BackColor)
 
-        Raise(w.LinkSelectAll, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(w.LinkSelectAll.Links(0)))
+        GridUi.ClickLink(w.LinkSelectAll)
         Assert.All(w.DataGridView1.Rows.Cast(Of DataGridViewRow)(), Sub(r) Assert.True(CBool(r.Cells("chk").Value)))
-        Raise(w.LinkUnselectAll, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(w.LinkUnselectAll.Links(0)))
+        GridUi.ClickLink(w.LinkUnselectAll)
         Assert.All(w.DataGridView1.Rows.Cast(Of DataGridViewRow)(), Sub(r) Assert.False(CBool(r.Cells("chk").Value)))
     End Sub
 

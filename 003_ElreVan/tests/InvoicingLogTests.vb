@@ -63,18 +63,13 @@ Public Class InvoicingLogTests
         Return Text.Encoding.ASCII.GetString(bytes, 0, 5) = "%PDF-"
     End Function
 
-    Private Shared Sub ClickLink(link As LinkLabel)
-        GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-            Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
-    End Sub
-
     <Fact>
     Public Sub SearchTicksExportsAndColoursTheOrders()
         Dim log = OpenLog("10001,10002")
         Assert.Equal({10002, 10001}, log.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CInt(r.Cells("sale_order_id").Value)))
-        ClickLink(log.LinkSelectAll)
+        GridUi.ClickLink(log.LinkSelectAll)
         Assert.True(log.DataGridView1.Rows.Cast(Of DataGridViewRow)().All(Function(r) CBool(r.Cells("chk").Value)))
-        ClickLink(log.LinkUnselectAll)
+        GridUi.ClickLink(log.LinkUnselectAll)
         Assert.True(log.DataGridView1.Rows.Cast(Of DataGridViewRow)().All(Function(r) Not CBool(r.Cells("chk").Value)))
 
         Tick(log, 10001)

@@ -50,14 +50,6 @@ Public Class ReturnsTests
         Return DirectCast(f.Controls.Find(name, True)(0), T)
     End Function
 
-    Private Shared Function Scalar(sql As String, ParamArray values() As Object) As String
-        Dim c As New MySqlCommand(sql)
-        For i = 0 To values.Length - 1
-            c.Parameters.AddWithValue("@p" & i, values(i))
-        Next
-        Return ModelMain._execScalar(c)
-    End Function
-
     ' --- Returned-package reception ---
 
     Private Shared Function OpenReception() As MerchantBLLWinForm.RecepcionPaquete
@@ -92,7 +84,7 @@ Public Class ReturnsTests
         Assert.Equal("", Find(Of Label)(f, "ErrorLbl").Text)
         Assert.Equal("2", Find(Of TextBox)(f, "TotalCountTXT").Text)
         Assert.Equal(2, Find(Of DataGridView)(f, "gridDevoluciones").Rows.Count)
-        Assert.Equal("2", Scalar("SELECT COUNT(*) FROM return_manifest WHERE batch = @p0 AND user_id = 1 AND carrier_id = 1 AND warehouse_id = 1 AND trackingnumber_return IN (@p1, @p2) AND date_sync IS NULL", batch, first, second))
+        Assert.Equal("2", Ui.Scalar("SELECT COUNT(*) FROM return_manifest WHERE batch = @p0 AND user_id = 1 AND carrier_id = 1 AND warehouse_id = 1 AND trackingnumber_return IN (@p1, @p2) AND date_sync IS NULL", batch, first, second))
 
         Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
         Dim shown = Dialogs(Sub()
@@ -103,7 +95,7 @@ Public Class ReturnsTests
                                 Loop
                             End Sub)
         Assert.Equal({"Cerrar recepcion"}, shown)
-        Assert.Equal("2", Scalar("SELECT COUNT(*) FROM return_manifest WHERE batch = @p0 AND date_sync IS NOT NULL", batch))
+        Assert.Equal("2", Ui.Scalar("SELECT COUNT(*) FROM return_manifest WHERE batch = @p0 AND date_sync IS NOT NULL", batch))
         Assert.NotEqual(batch, Find(Of TextBox)(f, "BatchTxt").Text)
         Assert.Equal("0", Find(Of TextBox)(f, "TotalCountTXT").Text)
         Assert.Equal(0, Find(Of DataGridView)(f, "gridDevoluciones").Rows.Count)
@@ -120,7 +112,7 @@ Public Class ReturnsTests
         Assert.Equal("Guia Invalida", Find(Of Label)(f, "ErrorLbl").Text)
         Assert.Equal("", Find(Of TextBox)(f, "TrackingNumberTXT").Text)
         Assert.Equal("1", Find(Of TextBox)(f, "TotalCountTXT").Text)
-        Assert.Equal("1", Scalar("SELECT COUNT(*) FROM return_manifest WHERE trackingnumber_return IN (@p0, @p1)", tracking, tracking.Substring(1)))
+        Assert.Equal("1", Ui.Scalar("SELECT COUNT(*) FROM return_manifest WHERE trackingnumber_return IN (@p0, @p1)", tracking, tracking.Substring(1)))
     End Sub
 
     ' --- Refund requests (seeded orders 9000: 1 piece at 19990, 9001: 3 pieces at 1500) ---
@@ -143,7 +135,7 @@ Public Class ReturnsTests
     End Sub
 
     Private Shared Function Refund(order As Integer, column As String) As String
-        Return Scalar("SELECT " & column & " FROM sale_order_refunds WHERE sale_order_id = @p0", order)
+        Return Ui.Scalar("SELECT " & column & " FROM sale_order_refunds WHERE sale_order_id = @p0", order)
     End Function
 
     <Fact>

@@ -76,10 +76,13 @@ Public Class SalesLogTests
     End Sub
 
     <Fact>
-    Public Sub ExportWritesTheTickedRowsIntoTheExportFolder()
+    Public Sub TodosNingunoAndExportWriteTheTickedRowsIntoTheExportFolder()
         Dim log = OpenLog()
         Search(log, "2000001234,PA-5550102")
         Assert.Equal({102, 102, 101}, Ids(log))
+        GridUi.ClickLink(log.LinkSelectAll)
+        Assert.All(log.DataGridView1.Rows.Cast(Of DataGridViewRow)(), Sub(r) Assert.True(CBool(r.Cells("chk").Value)))
+        GridUi.ClickLink(log.LinkUnselectAll)
         log.DataGridView1.Rows(2).Cells("chk").Value = True
         Dim folder = Directory.CreateDirectory(Configuration.ConfigurationManager.AppSettings("ExportFolder")).FullName
         Dim before = Directory.GetFiles(folder, "bitacora_ventas_*.txt").ToDictionary(Function(f) f, Function(f) File.GetLastWriteTimeUtc(f))
@@ -168,9 +171,7 @@ Public Class SalesLogActionTests
         Dim log = ElreVan.My.MyProject.Forms.BitacoraVentas
         log.SearchTxt.Text = search
         Ui.WithDialogs(Sub() log.Button3.PerformClick())
-        log.LinkSelectAll.Links(0).Enabled = True
-        GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-            Invoke(log.LinkSelectAll, {New LinkLabelLinkClickedEventArgs(log.LinkSelectAll.Links(0))})
+        GridUi.ClickLink(log.LinkSelectAll)
         log.ActionMerchantCB.SelectedIndex = log.ActionMerchantCB.Items.ToList().FindIndex(Function(i) i.Text = action)
         Return Ui.WithDialogs(Sub() log.Button2.PerformClick(), Sub(f) If f.Text = "Aviso" AndAlso f.Controls.OfType(Of Button)().Any(Function(b) b.Text.Replace("&", "") = "Yes") Then Ui.Click(f, "Yes"))
     End Function

@@ -18,12 +18,6 @@ Public Class SalidasTests
         Return Ui.WithDialogs(Sub() list.Button3.PerformClick())
     End Function
 
-    Private Shared Sub ClickLink(link As LinkLabel)
-        link.Links(0).Enabled = True
-        GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-            Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
-    End Sub
-
     Private Shared Function Ids(list As WarehouseDeliveryOrderList) As List(Of Integer)
         Return list.DataGridView1.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CInt(r.Cells("sale_order_id").Value)).OrderBy(Function(i) i).ToList()
     End Function
@@ -36,7 +30,7 @@ Public Class SalidasTests
                                   Optional answer As Action(Of Form) = Nothing, Optional tick As Func(Of DataGridViewRow, Boolean) = Nothing) As List(Of String)
         Search(list, references)
         If tick Is Nothing Then
-            ClickLink(list.LinkSelectAll)
+            GridUi.ClickLink(list.LinkSelectAll)
         Else
             For Each row As DataGridViewRow In list.DataGridView1.Rows
                 row.Cells("chk").Value = tick(row)
@@ -96,7 +90,7 @@ Public Class SalidasTests
     Public Sub TodosNingunoAndExportarWriteTheTickedRows()
         Dim list = Open()
         Search(list, "S12-GUIA,S12-IENVIOS-X")
-        ClickLink(list.LinkSelectAll)
+        GridUi.ClickLink(list.LinkSelectAll)
         Assert.All(list.DataGridView1.Rows.Cast(Of DataGridViewRow)(), Sub(r) Assert.True(CBool(r.Cells("chk").Value)))
         Dim folder = Directory.CreateDirectory(Configuration.ConfigurationManager.AppSettings("ExportFolder")).FullName
         Dim before = Directory.GetFiles(folder, "salidas_*.txt").ToDictionary(Function(f) f, Function(f) File.GetLastWriteTimeUtc(f))
@@ -108,7 +102,7 @@ Public Class SalidasTests
         Assert.StartsWith("chk;count_items;sale_order_id;status_name;shipping_status;reference_order_number;", lines(0))
         Assert.Equal({"True;1;12016;Pendiente;pending;S12-GUIA;12008;", "True;1;12019;Embarcado;shipped;S12-IENVIOS-X;12008;"},
                      lines.Skip(1).Select(Function(l) String.Join(";", l.Split(";"c).Take(7)) & ";").OrderBy(Function(l) l))
-        ClickLink(list.LinkUnselectAll)
+        GridUi.ClickLink(list.LinkUnselectAll)
         Assert.All(list.DataGridView1.Rows.Cast(Of DataGridViewRow)(), Sub(r) Assert.False(CBool(r.Cells("chk").Value)))
     End Sub
 

@@ -85,6 +85,12 @@ Friend Module GridUi
             Invoke(grid, {New DataGridViewCellEventArgs(cell.ColumnIndex, rowIndex)})
     End Sub
 
+    ''' <summary>Clicks a link label (Todos, Ninguno) as the user does.</summary>
+    Friend Sub ClickLink(link As LinkLabel)
+        GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
+    End Sub
+
     Friend Function RowOf(grid As DataGridView, column As String, value As Object) As Integer
         Return grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) r.Cells(column).Value.ToString() = value.ToString()).Index
     End Function
