@@ -105,6 +105,7 @@ Public Class InvoicingLogTests
                        End Sub)
         Assert.Equal({"BOLETA 501", "NOTA DE CREDITO 71"}, listed)
         Assert.Equal({"http://127.0.0.1:8085/bsale/view/b100003.pdf", "http://127.0.0.1:8085/bsale/view/n100003.xml"}, opened)
+        Assert.True(IsPdf(Download(opened(0))))
     End Sub
 
     <Fact>

@@ -1,5 +1,6 @@
 // Stand-in for Bsale, the electronic invoicing service that declares documents to the SII (which can't be had
-// here), under /bsale/. It keeps in memory what it is sent, numbers it and answers from it:
+// here), under /bsale/. It starts from the documents of data/bsale.json (those the seed says Bsale issued), keeps
+// in memory what it is sent, numbers it after them and answers from both:
 //   POST v1/documents.json                 a document (22 boleta, 5 factura): client, lines, payments; answers it
 //                                          with its id, folio ("number"), totals and the addresses of its PDF and XML
 //   GET  v1/documents/<id>.json            the document        GET v1/documents/<id>/details.json   its lines
@@ -34,7 +35,7 @@ namespace ElreVanServices
         private static readonly List<JObject> Documents = new List<JObject>();
         private static readonly Dictionary<string, JObject> Clients = new Dictionary<string, JObject>();
         private static readonly Dictionary<int, long> Folios = new Dictionary<int, long>();
-        private static int details, returns;
+        private static int documents, details, returns;
 
         private static Answer Error(int status, string message) => new Answer(status, new JObject(new JProperty("error", message)).ToString());
 
@@ -42,6 +43,15 @@ namespace ElreVanServices
 
         public static void Register()
         {
+            foreach (JObject d in ElreVanServices.Store.Load("bsale")["documents"])
+            {
+                d["clientId"] = Client(d["client"] as JObject);
+                Documents.Add(d);
+            }
+            documents = Documents.Select(d => (int)d["id"]).DefaultIfEmpty().Max();
+            details = Documents.SelectMany(d => d["details"]).Select(l => (int)l["id"]).DefaultIfEmpty().Max();
+            foreach (var type in Documents.GroupBy(d => (int)d["documentTypeId"]))
+                Folios[type.Key] = type.Max(d => (long)d["number"]);
             Program.Services["/bsale/"] = (request, body) =>
             {
                 var path = request.Url.AbsolutePath.Substring("/bsale/".Length);
@@ -92,27 +102,32 @@ namespace ElreVanServices
         private static JObject Link(string root, string kind, object id, params JProperty[] more) =>
             new JObject(new JProperty("href", root + "v1/" + kind + "/" + id + ".json"), new JProperty("id", id.ToString()), more);
 
+        /// <summary>Keeps the client under its code (its fields updated) and gives its id.</summary>
+        private static JToken Client(JObject client)
+        {
+            if (client == null || string.IsNullOrEmpty((string)client["code"])) return null;
+            if (!Clients.ContainsKey((string)client["code"]))
+                Clients[(string)client["code"]] = new JObject(new JProperty("id", Clients.Count + 1));
+            var stored = Clients[(string)client["code"]];
+            foreach (var p in client.Properties())
+                stored[p.Name.Trim()] = p.Value;
+            return stored["id"];
+        }
+
         /// <summary>Stores a document of type and client with the given lines (quantity, netUnitValue, comment, sku…), numbered.</summary>
         private static JObject Store(int type, JObject client, IEnumerable<JObject> lines, JObject sent)
         {
-            if (client != null && !string.IsNullOrEmpty((string)client["code"]))
-            {
-                if (!Clients.ContainsKey((string)client["code"]))
-                    Clients[(string)client["code"]] = new JObject(new JProperty("id", Clients.Count + 1));
-                var stored = Clients[(string)client["code"]];
-                foreach (var p in client.Properties())
-                    stored[p.Name.Trim()] = p.Value;
-            }
+            var clientId = Client(client);
             var items = new JArray(lines.Select((l, i) => new JObject(new JProperty("id", ++details), new JProperty("lineNumber", i + 1),
                 new JProperty("quantity", l["quantity"]), new JProperty("netUnitValue", (double)l["netUnitValue"]),
                 new JProperty("comment", l["comment"]), new JProperty("sku", l["sku"]), new JProperty("discount", (double?)l["discount"] ?? 0))));
             long net = items.Sum(l => Round((double)l["netUnitValue"] * (double)l["quantity"] - (double)l["discount"]));
             long tax = Round(net * 0.19);
             Folios[type] = (Folios.ContainsKey(type) ? Folios[type] : 0) + 1;
-            var d = new JObject(new JProperty("id", Documents.Count + 1), new JProperty("documentTypeId", type), new JProperty("number", Folios[type]),
+            var d = new JObject(new JProperty("id", ++documents), new JProperty("documentTypeId", type), new JProperty("number", Folios[type]),
                 new JProperty("emissionDate", (long?)sent["emissionDate"] ?? DateTimeOffset.UtcNow.ToUnixTimeSeconds()),
                 new JProperty("generationDate", DateTimeOffset.UtcNow.ToUnixTimeSeconds()), new JProperty("token", Guid.NewGuid().ToString("N")),
-                new JProperty("client", client), new JProperty("clientId", client == null ? null : Clients[(string)client["code"]]["id"]),
+                new JProperty("client", client), new JProperty("clientId", clientId),
                 new JProperty("details", items), new JProperty("netAmount", net), new JProperty("taxAmount", tax), new JProperty("totalAmount", net + tax),
                 new JProperty("salesId", sent["salesId"]), new JProperty("sent", sent));
             Documents.Add(d);
