@@ -106,6 +106,7 @@ Partial Public Class BitacoraFacturacion
             cmbEnviadoAF.SelectedIndex = 0
 
         Catch ex As Exception
+            RadMessageBox.Show(ex.Message, "Aviso", MessageBoxButtons.OK, RadMessageIcon.Error)
         End Try
 
     End Sub
