@@ -62,7 +62,7 @@ Partial Public Class BitacoraFacturacion
         r_details.Comment = DataGridView1.Rows(i).Cells("product_name").Value
         r_details.Discount = 0
         details.Add(r_details)
-        Dim pu_float_tot As Double = DataGridView1.Rows(i).Cells("unit_price_tax_inc").Value
+        Dim pu_float_tot As Double = DataGridView1.Rows(i).Cells("unit_price_tax_inc").Value * DataGridView1.Rows(i).Cells("quantity").Value
 
         Dim cmd_cost_shipping As New MySqlCommand
         cmd_cost_shipping.CommandText = "select sale_order_id, shipping_cost, shipping_amount
@@ -156,12 +156,16 @@ Partial Public Class BitacoraFacturacion
 
         Dim atributos As New Boletinar.model.AtributosResponse
 
-        ' An empty body deserializes to Nothing, and reading atributos.Error then throws. A body
-        ' that is not JSON throws here.
+        ' An empty body deserializes to Nothing; the failure is shown and the row is skipped. A
+        ' body that is not JSON throws here.
         atributos = JsonConvert.DeserializeObject(Of Boletinar.model.AtributosResponse)(jsonLINQ)
+        If atributos Is Nothing Then
+            MessageBox.Show("Error" & response.ErrorMessage)
+            Return
+        End If
 
-        ' Only a response without an Error value is stored. Otherwise the error goes to the
-        ' console and no row is inserted.
+        ' Only a response without an Error value is stored. Otherwise the error is shown and no
+        ' row is inserted.
         If IsNothing(atributos.Error) Then
 
             Dim id_bsale As String = atributos.Id.ToString
@@ -235,6 +239,7 @@ Partial Public Class BitacoraFacturacion
 
         Else
             Console.WriteLine("Error" & atributos.Error.ToString)
+            MessageBox.Show("Error" & atributos.Error.ToString)
         End If
 
 
@@ -286,7 +291,7 @@ Partial Public Class BitacoraFacturacion
         r_details.Comment = DataGridView1.Rows(i).Cells("product_name").Value
         r_details.Discount = 0
         details.Add(r_details)
-        Dim pu_float_tot As Double = DataGridView1.Rows(i).Cells("unit_price_tax_inc").Value
+        Dim pu_float_tot As Double = DataGridView1.Rows(i).Cells("unit_price_tax_inc").Value * DataGridView1.Rows(i).Cells("quantity").Value
 
         Dim cmd_cost_shipping As New MySqlCommand
         cmd_cost_shipping.CommandText = "select sale_order_id, shipping_cost, shipping_amount
@@ -367,9 +372,12 @@ Partial Public Class BitacoraFacturacion
         Dim atributos As New Boletinar.model.AtributosResponse
 
         atributos = JsonConvert.DeserializeObject(Of Boletinar.model.AtributosResponse)(jsonLINQ)
+        If atributos Is Nothing Then
+            MessageBox.Show("Error" & response.ErrorMessage)
+            Return
+        End If
 
-        ' If the body was empty, atributos is Nothing and this check throws. On a reported error,
-        ' only the console gets output.
+        ' On a reported error, the error is shown and no row is inserted.
         If IsNothing(atributos.Error) Then
 
             Dim id_bsale As String = atributos.Id.ToString
@@ -438,6 +446,7 @@ Partial Public Class BitacoraFacturacion
 
         Else
             Console.WriteLine("Error" & atributos.Error.ToString)
+            MessageBox.Show("Error" & atributos.Error.ToString)
         End If
 
 
