@@ -223,18 +223,16 @@ Partial Public Class BitacoraFacturacion
 
                             ' When several records match, the loop keeps the last ID, so only that
                             ' record is updated.
+                            ID_zoho = Nothing
                             For index = 0 To ResulData.Count - 1
                                 ID_zoho = ResulData(index).SelectToken("attributes.ID")
                             Next
 
-                            Dim jsonz As String = "{
-                                            ""data"": {
-                                                ""sku"": ""MLM926115380_2"",
-                                                ""product_name"": ""Nueva API v2-UPD-""
-                                            }
-                                        }"
+                            Dim jsonz As String = Newtonsoft.Json.JsonConvert.SerializeObject(New With {.data = New With {.sku = seller_sku, .product_name = SafeStr(DataGridView1.Rows(i).Cells("product_name").Value)}})
 
-                            ModelZoho._UpdateZohoRecord("order-management-cross-border", "Facturacion_MT_ELT_Report", ID_zoho, jsonz)
+                            If ID_zoho IsNot Nothing Then
+                                ModelZoho._UpdateZohoRecord("order-management-cross-border", "Facturacion_MT_ELT_Report", ID_zoho, jsonz)
+                            End If
 
                         End If
 
@@ -251,6 +249,10 @@ Partial Public Class BitacoraFacturacion
 
             Dim answareProcess As New Integer
             answareProcess = RadMessageBox.Show("Estas Apunto de Timbrar las Boletas de los SO_id seleccionados", "Aviso", MessageBoxButtons.YesNo)
+
+            If answareProcess = DialogResult.No Then
+                Return
+            End If
 
             Dim customer_name As String
 
@@ -488,7 +490,7 @@ Partial Public Class BitacoraFacturacion
                     ' after the reload.
                     _SearchWarehouseDeliveryOrderList()
 
-                Case plat_selected = 28
+                Case 28
                     Exit Select
 
                 Case Else
@@ -504,6 +506,10 @@ Partial Public Class BitacoraFacturacion
 
             Dim answareProcess As New Integer
             answareProcess = RadMessageBox.Show("Estas Apunto de Timbrar las Boletas de los SO_id seleccionados", "Aviso", MessageBoxButtons.YesNo)
+
+            If answareProcess = DialogResult.No Then
+                Return
+            End If
 
             Dim cmd As New MySqlConnector.MySqlCommand
 

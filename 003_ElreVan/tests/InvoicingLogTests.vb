@@ -270,6 +270,6 @@ Public Class InvoicingLogTests
         Assert.Equal("En reparto", Ui.Scalar("SELECT carrier_shipping_status FROM sale_order_header WHERE sale_order_id = 7003"))
         Apply(log, "SyncZoho", {7005})
         Dim record = Newtonsoft.Json.Linq.JObject.Parse(ModelZoho._SearchInZohoForms("order-management-cross-border", "Facturacion_MT_ELT_Report", "Numero_contenedor=CONT-7005"))
-        Assert.Equal("Nueva API v2-UPD-", CStr(record.SelectToken("included[0].attributes.product_name")))
+        Assert.Equal("Cargador USB-C", CStr(record.SelectToken("included[0].attributes.product_name")))
     End Sub
 End Class
