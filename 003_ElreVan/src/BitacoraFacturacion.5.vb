@@ -244,7 +244,7 @@ Partial Public Class BitacoraFacturacion
         Dim d As Decimal
         ' The invariant culture is tried first, so "1.5" reads as 1.5 on any machine. The current
         ' culture is used only when that fails.
-        If Decimal.TryParse(v.ToString(), Globalization.NumberStyles.Any, _
+        If Decimal.TryParse(Convert.ToString(v, Globalization.CultureInfo.InvariantCulture), Globalization.NumberStyles.Any, _
                             Globalization.CultureInfo.InvariantCulture, d) Then Return d
         If Decimal.TryParse(v.ToString(), d) Then Return d
         Return def
