@@ -63,7 +63,7 @@ Namespace Boletinar.model
         <JsonProperty("isForeigner")>
         Public Property IsForeigner As Integer
 
-        <JsonProperty("companyOrPerson ")>
+        <JsonProperty("companyOrPerson")>
         Public Property CompanyOrPerson As Integer
     End Class
 
