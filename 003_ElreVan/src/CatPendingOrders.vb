@@ -46,6 +46,7 @@ Public Class CatPendingOrders
         If numberOfRows <= 0 Then
 
             Me.GroupBox2.Text = "Resultado: 0"
+            MDIParent1.MDIMessage_lbl.Text = "..."
             MsgBox("Sin resultados en la busqueda", MsgBoxStyle.Critical, "Sin resultados")
 
         Else
