@@ -191,6 +191,10 @@ Public Class ClienteDatosBsale
                     _InsertUpdateData(cmd)
 
                     TexId.Text = ""
+                Else
+                    RadMessageBox.Show("No se ha cargado el cliente, busque el Rut nuevamente", "Aviso", MessageBoxButtons.OK, RadMessageIcon.Info)
+                    TexRut.Focus()
+                    Exit Sub
                 End If
             End If
 
