@@ -60,16 +60,20 @@ Namespace DocumentMergeSplitExtractRemove
             Dim outputDocument As New PdfDocument()
 
             ' add pages from doc1 starting from the first page
-            For Each page1 As Integer In pdf1Pages
-                ' Pages are added in list order. A number listed twice adds that page twice.
-                outputDocument.AddPage(pdf1.Pages(page1 - 1))
-            Next
+            If pdf1Pages IsNot Nothing Then
+                For Each page1 As Integer In pdf1Pages
+                    ' Pages are added in list order. A number listed twice adds that page twice.
+                    outputDocument.AddPage(pdf1.Pages(page1 - 1))
+                Next
+            End If
 
             ' add pages from doc2 starting from the first page
-            For Each page2 As Integer In pdf2Pages
-                ' Pages from pdf2 always follow every selected page of pdf1.
-                outputDocument.AddPage(pdf2.Pages(page2 - 1))
-            Next
+            If pdf2Pages IsNot Nothing Then
+                For Each page2 As Integer In pdf2Pages
+                    ' Pages from pdf2 always follow every selected page of pdf1.
+                    outputDocument.AddPage(pdf2.Pages(page2 - 1))
+                Next
+            End If
 
             ' return the new document
             Return outputDocument
@@ -95,11 +99,13 @@ Namespace DocumentMergeSplitExtractRemove
             Dim outputDocument As New PdfDocument()
 
             ' add the selected pages to the new doc
-            For Each page As Integer In pdfPages
-                ' The order of pdfPages is kept, so this can also reorder pages. For example, {3,
-                ' 1} gives page 3 and then page 1.
-                outputDocument.AddPage(pdfInput.Pages(page - 1))
-            Next
+            If pdfPages IsNot Nothing Then
+                For Each page As Integer In pdfPages
+                    ' The order of pdfPages is kept, so this can also reorder pages. For example, {3,
+                    ' 1} gives page 3 and then page 1.
+                    outputDocument.AddPage(pdfInput.Pages(page - 1))
+                Next
+            End If
 
             ' return the output document
             Return outputDocument
@@ -158,7 +164,7 @@ Namespace DocumentMergeSplitExtractRemove
                 ' The loop index is compared as i + 1 against the 1-based numbers. A number listed
                 ' twice still removes its page only once. Listing every page gives an empty
                 ' document.
-                If pdfPages.Contains(i + 1) Then
+                If pdfPages IsNot Nothing AndAlso pdfPages.Contains(i + 1) Then
                     Continue For
                 End If
                 outputDocument.AddPage(pdfInput.Pages(i))
