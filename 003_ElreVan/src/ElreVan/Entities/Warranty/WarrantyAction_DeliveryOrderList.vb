@@ -47,6 +47,7 @@ Namespace ElreVan.Entities.Warranty
             ' touched.
             productos_a_cambiar.ShowDialog()
             Dim productos = productos_a_cambiar.productos_seleccinados
+            productos_a_cambiar.Dispose()
             For Each line_pro As DataRow In productos.Rows
 
                 ' Every value is taken from the selected row rather than from this method's
@@ -70,6 +71,7 @@ Namespace ElreVan.Entities.Warranty
             productos_a_cambiar.warranty_user_id = MDIParent1.UserID_lbl.Text
             productos_a_cambiar.ShowDialog()
             Dim productos = productos_a_cambiar.productos_seleccinados
+            productos_a_cambiar.Dispose()
             For Each line_pro As DataRow In productos.Rows
 
                 ' Works like the partial claim but also passes the kit product id for each row.
