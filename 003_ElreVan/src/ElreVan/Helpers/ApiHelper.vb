@@ -87,7 +87,7 @@ Public Class ApiHelper
             If Not String.IsNullOrEmpty(oParams.Body) Then request.AddJsonBody(oParams.Body)
             Dim response = Await restClient.ExecuteAsync(request)
             'Si el source es diferente de nulo o vacío se guarda el request/response enviado en validaciones
-            If Not String.IsNullOrEmpty(oParams.Source) AndAlso String.IsNullOrEmpty(saleOrderId) Then
+            If Not String.IsNullOrEmpty(oParams.Source) AndAlso Not String.IsNullOrEmpty(saleOrderId) Then
                 ' purchase_order_id is always written as 0 and user_id as 1.
                 Dim insertCommand As New MySqlConnector.MySqlCommand("INSERT INTO pcg_request (request_str, response_str, purchase_order_id, sale_order_id, date_created, source, user_id) " &
                                      "VALUES (@request_str, @response_str, 0, @sale_order_id, NOW(), @source, 1)")
@@ -129,8 +129,8 @@ Public Class ApiHelper
     End Function
 
     ''' <summary>
-    ''' The caller supplies Url, Method and Format directly. When Source is set, order must not be
-    ''' Nothing, because its sale_order_id is read.
+    ''' The caller supplies Url, Method and Format directly. When Source is set and order carries a
+    ''' sale_order_id, the request and response are logged.
     ''' </summary>
     Public Shared Async Function ApiManagerAsync(Of T)(ByVal oParams As ApiManagerParams, Optional ByVal order As RequiredCarriersProps = Nothing) As Task(Of GenericResponse)
         Dim result As New GenericResponse
@@ -155,7 +155,7 @@ Public Class ApiHelper
             If Not String.IsNullOrEmpty(oParams.Body) Then request.AddJsonBody(oParams.Body)
             Dim response = Await restClient.ExecuteAsync(request)
             'Si el source es diferente de nulo o vacío se guarda el request/response enviado en validaciones
-            If Not String.IsNullOrEmpty(oParams.Source) AndAlso String.IsNullOrEmpty(order.sale_order_id) Then
+            If Not String.IsNullOrEmpty(oParams.Source) AndAlso order IsNot Nothing AndAlso Not String.IsNullOrEmpty(order.sale_order_id) Then
                 Dim insertCommand As New MySqlConnector.MySqlCommand("INSERT INTO pcg_request (request_str, response_str, purchase_order_id, sale_order_id, date_created, source, user_id) " &
                                      "VALUES (@request_str, @response_str, 0, @sale_order_id, NOW(), @source, 1)")
                 insertCommand.Parameters.AddWithValue("@request_str", oParams.Body)
