@@ -123,7 +123,7 @@ Namespace ElreVan.Models.Interfaces
 
         Public Sub CreaDevolucion(sale_order_id As String, current_status As Integer, reason_id As Integer, carrier_id As Integer, product_id As Integer, tracking_number As String, comments As String, quantity As Integer)
             ' All three inserts run in one transaction. Any failure cancels the whole return, and
-            ' the caller gets no exception or result.
+            ' the exception is passed on to the caller.
             Dim conn As New clsConexionTransaccion
             Try
                 Dim returnHeaderId As Object
@@ -168,6 +168,7 @@ Namespace ElreVan.Models.Interfaces
                 conn.Termina()
             Catch ex As Exception
                 conn.Cancela()
+                Throw
             End Try
         End Sub
         Public Function CarrierIsActive(nameConfig As String, customerId As String) As Boolean
