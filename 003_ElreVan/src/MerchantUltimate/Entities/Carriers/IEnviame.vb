@@ -297,10 +297,6 @@ Namespace MerchantUltimate.Entities.Carriers
                 Order.FinalCarrierId = If(_transientDt IsNot Nothing AndAlso _transientDt.Rows.Count > 0, _transientDt.Rows(0)("carrier_id").ToString, "36")
 
                 Dim trackingNumber As String = _responseShipment.data.tracking_number
-                ' Each split guide is charged an equal share of the quote, for example 15000 / 3
-                ' guides = 5000.
-                Dim amountPerGuide As Double = Order.AmountQuote / Order.Guides
-
                 ' Only COORDINADORA labels with more than one guide are split. Each PDF page is
                 ' stored as its own guide row, and every other carrier stores the whole document
                 ' once.
@@ -316,6 +312,8 @@ Namespace MerchantUltimate.Entities.Carriers
                         ' "001". The stored tracking number is then "7" & tracking & suffix, for
                         ' example "7ABC001". Above 999 pages the suffix grows to four digits.
                         Dim suffix As String = (i + 1).ToString.PadLeft(3, "0"c)
+                        ' Each page's row gets an equal share of the quote, so the rows add up to it:
+                        ' 15000 / 3 pages = 5000.
                         Dim amount As Double = Double.Parse(CStr(Order.AmountQuote)) / pages.Count
                         Dim guideCommand As New MySqlCommand("CALL SP_Creator_RegisterGuides(@sale_order_id, @tracking_number, @carrier, @carrier_id, @service_type, @amount, @label_type, @user_id, @document, @update_header)")
                         guideCommand.Parameters.AddWithValue("@sale_order_id", _Order.sale_order_id)
@@ -323,7 +321,7 @@ Namespace MerchantUltimate.Entities.Carriers
                         guideCommand.Parameters.AddWithValue("@carrier", Order.FinalCarrier)
                         guideCommand.Parameters.AddWithValue("@carrier_id", Order.FinalCarrierId)
                         guideCommand.Parameters.AddWithValue("@service_type", Order.ServiceType)
-                        guideCommand.Parameters.AddWithValue("@amount", amountPerGuide.ToString)
+                        guideCommand.Parameters.AddWithValue("@amount", amount.ToString)
                         guideCommand.Parameters.AddWithValue("@label_type", Order.LabelType)
                         guideCommand.Parameters.AddWithValue("@user_id", My.Forms.MDIParent1.UserID_lbl.Text)
                         guideCommand.Parameters.AddWithValue("@document", pages(i))
