@@ -124,6 +124,9 @@ Module ModelDropshippingCtiGroup
             result = False
             Return result
 
+        Finally
+            If reader IsNot Nothing Then reader.Close()
+            If response IsNot Nothing Then response.Close()
         End Try
     End Function
 
@@ -241,6 +244,9 @@ Module ModelDropshippingCtiGroup
             result = False
             Return result
 
+        Finally
+            If reader IsNot Nothing Then reader.Close()
+            If response IsNot Nothing Then response.Close()
         End Try
     End Function
 
@@ -386,6 +392,9 @@ Module ModelDropshippingCtiGroup
             result = False
             Return result
 
+        Finally
+            If reader IsNot Nothing Then reader.Close()
+            If response IsNot Nothing Then response.Close()
         End Try
     End Function
 
@@ -530,6 +539,9 @@ Module ModelDropshippingCtiGroup
             result = False
             Return result
 
+        Finally
+            If reader IsNot Nothing Then reader.Close()
+            If response IsNot Nothing Then response.Close()
         End Try
     End Function
 
@@ -741,6 +753,9 @@ Module ModelDropshippingCtiGroup
             result = False
             Return result
 
+        Finally
+            If reader IsNot Nothing Then reader.Close()
+            If response IsNot Nothing Then response.Close()
         End Try
     End Function
 
@@ -951,6 +966,9 @@ Module ModelDropshippingCtiGroup
             result = False
             Return result
 
+        Finally
+            If reader IsNot Nothing Then reader.Close()
+            If response IsNot Nothing Then response.Close()
         End Try
     End Function
 
@@ -1161,6 +1179,9 @@ Module ModelDropshippingCtiGroup
             result = False
             Return result
 
+        Finally
+            If reader IsNot Nothing Then reader.Close()
+            If response IsNot Nothing Then response.Close()
         End Try
     End Function
 
@@ -1323,7 +1344,7 @@ Module ModelDropshippingCtiGroup
             Return True
         Catch ex As Exception
             _addRequestTrack(JsonRequest, ex.Message, "0", sale_order_id, "EBOX SPA Velocity Create Order")
-            Return True
+            Return False
         End Try
 
     End Function
@@ -1625,6 +1646,9 @@ Module ModelDropshippingCtiGroup
             result = False
             Return result
 
+        Finally
+            If reader IsNot Nothing Then reader.Close()
+            If response IsNot Nothing Then response.Close()
         End Try
     End Function
     Public Function _sendEBOXSPAGC(TipoOrden, sale_order_id, seller_sku, quantity, tracking_number, base64_tracking_number, carrier_name, is_kit, KitItems, zpl_code, product_id, reference_order_number, customer_id, comments) As Boolean
@@ -1862,6 +1886,9 @@ Module ModelDropshippingCtiGroup
             result = False
             Return result
 
+        Finally
+            If reader IsNot Nothing Then reader.Close()
+            If response IsNot Nothing Then response.Close()
         End Try
     End Function
 
