@@ -211,6 +211,9 @@ Module ModelEstafeta
             responseData = response.GetResponseStream()
             responseReader = New StreamReader(responseData)
             responseXml = responseReader.ReadToEnd()
+            responseData.Close()
+            responseReader.Close()
+            response.Close()
 
             ' The raw response is logged before it is parsed, so it is kept even if parsing or the
             ' result check fails.
@@ -229,11 +232,6 @@ Module ModelEstafeta
                 MsgBox("Ocurrio un error al enviar WS Estafeta: " & result)
                 responseXml = "0"
             End If
-
-            ' These closes run only on the success path after parsing.
-            responseData.Close()
-            responseReader.Close()
-            response.Close()
 
             Return responseXml
         Catch ex As WebException
@@ -330,6 +328,9 @@ Module ModelEstafeta
             responseData = response.GetResponseStream()
             responseReader = New StreamReader(responseData)
             responseXml = responseReader.ReadToEnd()
+            responseData.Close()
+            responseReader.Close()
+            response.Close()
 
             _addRequestTrack(sentXml, responseXml, "0", sale_order_id, "Estafeta")
 
@@ -467,6 +468,9 @@ Module ModelEstafeta
             responseData = response.GetResponseStream()
             responseReader = New StreamReader(responseData)
             responseXml = responseReader.ReadToEnd()
+            responseData.Close()
+            responseReader.Close()
+            response.Close()
 
             _addRequestTrack(sentXml, responseXml, "0", sale_order_id, "Estafeta")
 
@@ -480,10 +484,6 @@ Module ModelEstafeta
                 MsgBox("Ocurrio un error al enviar WS Estafeta: " & result)
                 responseXml = "0"
             End If
-
-            responseData.Close()
-            responseReader.Close()
-            response.Close()
 
             Return responseXml
         Catch ex As Exception
