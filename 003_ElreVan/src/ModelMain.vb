@@ -138,6 +138,7 @@ Module ModelMain
             ' "xx<b>hi</b>" with "<b>" and "</b>" gives iStart 3, so TxtResult is "b>hi</b>" and
             ' iEnd is 5. Substring(2, 2) then returns "hi".
             iStart = InStr(1, HtmlBody, StartString, vbTextCompare)
+            If iStart = 0 Then Return ""
             TxtResult = HtmlBody.Substring(iStart)
             iEnd = InStr(1, TxtResult, EndString, vbTextCompare)
             TxtResult2 = TxtResult.Substring(Len(StartString) - 1, iEnd - Len(StartString))
@@ -280,10 +281,9 @@ Module ModelMain
 
             Dim oResult As IRestResponse = Await oClient.ExecuteAsync(oRequest)
 
-            ' Logging runs only when both Source and order.sale_order_id are set. When Source is
-            ' set, order must be passed; if it is Nothing, this line throws and the function
-            ' returns Nothing.
-            If Not String.IsNullOrEmpty(oParams.Source) AndAlso Not String.IsNullOrEmpty(order.sale_order_id) Then
+            ' Logging runs only when Source, order and order.sale_order_id are all set. When order
+            ' is Nothing, logging is skipped.
+            If Not String.IsNullOrEmpty(oParams.Source) AndAlso order IsNot Nothing AndAlso Not String.IsNullOrEmpty(order.sale_order_id) Then
                 oParams.Body = If(oParams.Body Is Nothing, "", oParams.Body)
                 Dim cmd As New MySqlCommand("INSERT INTO pcg_request (request_str, response_str, purchase_order_id, sale_order_id, date_created, source, user_id) VALUES (@request_str, @response_str, 0, @sale_order_id, NOW(), @source, @user_id)")
                 ' Sources containing "Cotiza IEnviame" log the full request URI instead of the
