@@ -74,8 +74,14 @@ Module ModelStock
             Else
                 quantity = dataset1.Tables(0).Rows(0)("quantity")
                 If move_type_id = 1 Then
+                    cmdLocationInsert.CommandText = "UPDATE `product_location` SET `quantity` = (quantity + @quantity), `date_updated` = NOW() WHERE location_id = @location_id AND product_id = @product_id;"
+                    cmdProductChange.CommandText = "UPDATE product SET inventory_qty = (inventory_qty + @quantity) WHERE product_id = @product_id"
                 ElseIf move_type_id = 2 Then
+                    cmdLocationInsert.CommandText = "UPDATE `product_location` SET `quantity` = (quantity + @quantity), `date_updated` = NOW() WHERE location_id = @location_id AND product_id = @product_id;"
+                    cmdProductChange.CommandText = "UPDATE product SET inventory_qty = (inventory_qty + @quantity) WHERE product_id = @product_id"
                 ElseIf move_type_id = 3 Then
+                    cmdLocationInsert.CommandText = "UPDATE `product_location` SET `quantity` = (quantity - @quantity), `date_updated` = NOW() WHERE location_id = @location_id AND product_id = @product_id;"
+                    cmdProductChange.CommandText = "UPDATE product SET inventory_qty = (inventory_qty - @quantity) WHERE product_id = @product_id"
                 ElseIf move_type_id = 4 Then
                     cmdLocationInsert.CommandText = "UPDATE `product_location` SET `quantity` = @quantity, `date_updated` = NOW() WHERE location_id = @location_id AND product_id = @product_id;"
                 ElseIf move_type_id = 5 Then
@@ -84,10 +90,12 @@ Module ModelStock
                 cmdLocationInsert.Parameters.AddWithValue("@location_id", destination_location_id)
                 cmdLocationInsert.Parameters.AddWithValue("@product_id", product_id)
                 cmdLocationInsert.Parameters.AddWithValue("@quantity", qty_onhand)
+                cmdProductChange.Parameters.AddWithValue("@quantity", qty_onhand)
+                cmdProductChange.Parameters.AddWithValue("@product_id", product_id)
             End If
 
             _InsertUpdateData(cmdLocationInsert)
-            _InsertUpdateData(cmdProductChange)
+            If cmdProductChange.CommandText <> "" Then _InsertUpdateData(cmdProductChange)
 
         Catch ex As Exception
             MsgBox(ex.Message & vbNewLine & ex.StackTrace, MsgBoxStyle.Critical, "Error")
@@ -95,7 +103,8 @@ Module ModelStock
         End Try
 
         Try
-            diff = qty_onhand - quantity
+            diff = qty_onhand
+            If move_type_id = 4 Then diff = qty_onhand - quantity
 
             cmdCountOnHand.CommandText = "UPDATE `product` SET `qty_onhand` = (SELECT SUM(`quantity`) as quantity FROM `mu_v_product_to_location` WHERE `product_id` = @product_id AND location_type_id = 1) WHERE `product_id` = @product_id;"
             cmdCountOnHand.Parameters.AddWithValue("@product_id", product_id)
@@ -498,8 +507,7 @@ Module ModelStock
             cmdL.CommandText = "UPDATE product SET qty_onhand = (qty_onhand + @quantity) WHERE product_id = @product_id"
             source_location_id = 19
             dest_location_id = 1
-            cmdPl.CommandText = "UPDATE product_location SET quantity = (quantity - @quantity) WHERE product_id = @product_id AND location_id = @source_location_id"
-            cmdPl.CommandText = "UPDATE product_location SET quantity = (quantity + @quantity) WHERE product_id = @product_id AND location_id = @location_id"
+            cmdPl.CommandText = "UPDATE product_location SET quantity = (quantity + CASE WHEN location_id = @location_id THEN @quantity ELSE -@quantity END) WHERE product_id = @product_id AND location_id IN (@source_location_id, @location_id)"
             ' Stock Decrease
         ElseIf move_type = 3 Then
             cmdL.CommandText = "UPDATE product SET qty_onhand = (qty_onhand - @quantity) WHERE product_id = @product_id"
@@ -508,16 +516,16 @@ Module ModelStock
             cmdPl.CommandText = "UPDATE product_location SET quantity = (quantity - @quantity) WHERE product_id = @product_id AND location_id = @source_location_id"
             ' Stock Count Update
         ElseIf move_type = 4 Then
-            cmdL.CommandText = "UPDATE product SET qty_onhand = @qty_onhand WHERE product_id = @product_id"
+            cmdL.CommandText = "UPDATE product SET qty_onhand = @quantity WHERE product_id = @product_id"
             source_location_id = 1
             dest_location_id = 1
-            cmdPl.CommandText = "UPDATE product_location SET quantity =  " & quantity & " WHERE product_id = " & product_id & " AND location_id = " & cmdPl.CommandText = "UPDATE product_location SET quantity = (quantity - " & quantity & ") WHERE product_id = " & product_id & " AND location_id = " & source_location_id
+            cmdPl.CommandText = "UPDATE product_location SET quantity = @quantity WHERE product_id = @product_id AND location_id = @location_id"
             ' Assembly/Dismantle
         ElseIf move_type = 5 Then
             cmdL.CommandText = "UPDATE product SET qty_onhand = (qty_onhand + @quantity) WHERE product_id = @product_id"
             source_location_id = 1
             dest_location_id = 1
-            cmdPl.CommandText = "UPDATE product_location SET quantity =  " & quantity & " WHERE product_id = " & product_id & " AND location_id = " & cmdPl.CommandText = "UPDATE product_location SET quantity = (quantity - " & quantity & ") WHERE product_id = " & product_id & " AND location_id = " & source_location_id
+            cmdPl.CommandText = "UPDATE product_location SET quantity = (quantity + @quantity) WHERE product_id = @product_id AND location_id = @location_id"
 
         End If
         cmdL.Parameters.AddWithValue("@quantity", quantity)
