@@ -303,8 +303,8 @@ Partial Module ModelWarehouse
         xgr.DrawLine(pen2, New Point(5, -145), New Point(600, -145))
 
         xgr.DrawString(seller_sku, xfont50, PdfEdit.Drawing.XBrushes.Black, New Point(140, -350))
-        xgr.DrawString("(" & product_id & ")", xfont15, PdfEdit.Drawing.XBrushes.Black, New Point(140, -360))
-        xgr.DrawString(cont, xfont7, PdfEdit.Drawing.XBrushes.Black, New Point(140, -370))
+        xgr.DrawString("(" & product_id & ")", xfont15, PdfEdit.Drawing.XBrushes.Black, New Point(140, -320))
+        xgr.DrawString(cont, xfont7, PdfEdit.Drawing.XBrushes.Black, New Point(140, -305))
 
         xgr.DrawLine(pen2, New Point(5, 575), New Point(600, 575))
         xgr.DrawString("Batch: " & batch, xfont7, PdfEdit.Drawing.XBrushes.Black, New Point(500, 585))
