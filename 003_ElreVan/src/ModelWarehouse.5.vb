@@ -6,9 +6,9 @@ Imports System.Data
 Partial Module ModelWarehouse
     Public Sub _printPackageReturnManifest(carrier_name, batch, dataset_list)
 
-        ' "/" gives a Double that is rounded to nearest even on assignment, so 100 rows gives 2.22
-        ' → 2 and 70 rows gives 1.56 → 2. The loop below runs num_pages + 1 times.
-        Dim num_pages As Integer = dataset_list.Tables(0).Rows.Count / 45
+        ' "\" is integer division, so num_pages is the index of the last page: 90 rows gives 1
+        ' and 70 rows gives 1. The loop below runs num_pages + 1 times.
+        Dim num_pages As Integer = (dataset_list.Tables(0).Rows.Count - 1) \ 45
         Dim item_number = 0
         Dim item_counter = 0
 
@@ -43,7 +43,7 @@ Partial Module ModelWarehouse
 
             Dim dateValue = String.Format("{0:yyyy-MM-dd H:mm:ss}", Date.Now.AddDays(0))
 
-            gfx.DrawString("Total: " & dataset_list.Tables(0).Rows.Count & " / Pag: " & indexPage & " de " & num_pages, font_footer1, PdfEdit.Drawing.XBrushes.Black, New Point(15, -150))
+            gfx.DrawString("Total: " & dataset_list.Tables(0).Rows.Count & " / Pag: " & (indexPage + 1) & " de " & (num_pages + 1), font_footer1, PdfEdit.Drawing.XBrushes.Black, New Point(15, -150))
 
             gfx.DrawString("*" + dateValue + "*", font_footer1, PdfEdit.Drawing.XBrushes.Black, New Point(500, -150))
 
@@ -109,6 +109,7 @@ Partial Module ModelWarehouse
 
             If pdfPrintStatus = PdfPrintingNet.PdfPrint.Status.Ok Then
             Else
+                MsgBox("No se pudo imprimir el manifiesto (pagina " & (indexPage + 1) & "). Impresora: '" & printer_name & "' Estado: " & pdfPrintStatus.ToString(), MsgBoxStyle.Information, "Error")
             End If
 
         Next
