@@ -10,8 +10,7 @@ Partial Module ModelWarehouse
     ''' <summary>
     ''' Builds one label per package in respuesta.Response.Data, saves each to the database and
     ''' writes all of them to one file per sale order. It returns the combined label text, or "" if
-    ''' it is under 100 characters. On an exception it returns whatever was built so far, without
-    ''' the length check or a message.
+    ''' it is under 100 characters. On an exception it shows a message and returns "".
     ''' </summary>
     Private Function _CreateMultiLabelWSP(sale_order_id, reference_order_number, product_id, seller_sku, quantity, carrier_name, ByRef service_type, ByRef warehouse_id, ByRef tracking_number, ByRef ID_PROCESO, ByRef BARRA, ByRef IDENTIFICADOR, ByRef BOLETA, ByRef GUIA, ByRef product_name, ByRef nombre, ByRef direccion, ByRef destino, ByRef respuesta, ByRef amount) As String
         Dim lbl As String = ""
@@ -136,7 +135,8 @@ Partial Module ModelWarehouse
             End If
             Return lbl
         Catch ex As Exception
-            Return etiqueta
+            MsgBox("No se pudo generar guia: " & ex.Message, MsgBoxStyle.Critical, "Error")
+            Return ""
         End Try
     End Function
     ''' <summary>
