@@ -196,6 +196,10 @@ Public Class ProductWarranty_detail
                         MsgBox("Sin resultados en la busqueda, el producto no tiene la bandera de Kit", MsgBoxStyle.Critical, "Sin resultados")
                         Exit Sub
                     End If
+                    If IsDBNull(row.Item("kit_product_id")) Then
+                        MsgBox("Sin resultados en la busqueda, el producto no se encuentra la tabla de Kits", MsgBoxStyle.Critical, "Sin resultados")
+                        Exit Sub
+                    End If
                 End If
 
                 Dim qty_sod As Integer = If(IsDBNull(row.Item("qty_sod")), 0, row.Item("qty_sod"))
@@ -281,8 +285,8 @@ Public Class ProductWarranty_detail
         ' Verificar si el valor es válido según tus requisitos
         ' Por ejemplo, aquí verificamos si el valor es un número entero
         Dim intValue As Integer
-        ' Only checks that the text is an integer, so zero and negative numbers are accepted.
-        Return Integer.TryParse(value, intValue)
+        ' Accepts only a whole number greater than zero.
+        Return Integer.TryParse(value, intValue) AndAlso intValue > 0
     End Function
 
     Function IsMinor(value1 As String, value2 As String) As Boolean
