@@ -219,7 +219,7 @@ Partial Class Refund_Invoice
         '
         Me.TexCorreo.EmbeddedLabelText = "Solo numeros, sin espacios"
         Me.TexCorreo.Location = New System.Drawing.Point(400, 233)
-        Me.TexCorreo.MaxLength = 18
+        Me.TexCorreo.MaxLength = 150
         Me.TexCorreo.Name = "TexCorreo"
         Me.TexCorreo.Size = New System.Drawing.Size(224, 20)
         Me.TexCorreo.TabIndex = 90
