@@ -16,7 +16,7 @@ Public Class Refund_Invoice
             cmd.Parameters.AddWithValue("@sale_order_id", SearchTxt.Text)
             Dim dt As DataTable = ModelMain._GetDataTable(cmd)
             Dim numero_goo As Integer
-            If IsNothing(dt) Then
+            If IsNothing(dt) OrElse dt.Rows.Count = 0 Then
                 numero_goo = 0
                 MsgBox("Sin resultados en la busqueda", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Sin resultados")
                 Exit Sub
@@ -34,7 +34,7 @@ Public Class Refund_Invoice
             TxtPrecio.Text = dt.Rows(0).Item("unit_price_tax_inc").ToString
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "Error")
         End Try
 
     End Sub
@@ -110,7 +110,7 @@ Public Class Refund_Invoice
 
         ElseIf CmbDevolucion.Text = "T-TOTAL" Then
             TxtCantidadDev.Enabled = False
-            numero = Decimal.Parse(TxtPrecio.Text, New CultureInfo("es-MX"))
+            numero = Decimal.Parse(TxtPrecio.Text, New CultureInfo("es-MX")) * CDec(TxtCantidad.Text)
             DwCantidadDevolver.Items.Clear()
             DwCantidadDevolver.Text = TxtCantidad.Text
             TxtCantidadDev.Text = numero.ToString("N2")
@@ -176,6 +176,10 @@ Public Class Refund_Invoice
             End If
             If CmbBanco.Text = "" Then
                 MsgBox("Debe de selecionar un Banco", MsgBoxStyle.Critical, Nothing)
+                Exit Sub
+            End If
+            If CmbTipoCuenta.Text.Length < 2 Then
+                MsgBox("Debe de selecionar un tipo de Cuenta", MsgBoxStyle.Critical, Nothing)
                 Exit Sub
             End If
             ' The refund may not exceed quantity times unit price. For example, 3 × 1500 allows at
@@ -247,7 +251,7 @@ Public Class Refund_Invoice
 
             GroupReembolso.Enabled = False
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Critical, Nothing)
         End Try
     End Sub
 
