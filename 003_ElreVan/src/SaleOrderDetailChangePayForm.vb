@@ -32,7 +32,7 @@ Public Class SaleOrderDetailChangePayForm
             myCmd.CommandText = "UPDATE sale_order_header SET payment_id = @payment_id WHERE sale_order_id = " & rowID
             myCmd.Parameters.AddWithValue("@payment_id", newPay)
             _InsertUpdateData(myCmd)
-            SaleOrderDetailForm.PaymentNameTxt.Text = newPay
+            SaleOrderDetailForm.PaymentNameTxt.Text = NewPaymentForm.Text
             Me.Dispose()
         Else
             MsgBox("No se seleccino un pedido de venta", vbInformation, "Aviso")

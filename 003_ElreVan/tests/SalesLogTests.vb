@@ -138,7 +138,7 @@ Public Class SalesLogOrderWindowTests
                            Assert.Equal("106", pay.SaleOrderIDTxt.Text)
                            pay.NewPaymentForm.SelectedValue = 4
                            pay.Button1.PerformClick()
-                           Assert.Equal("4", detail.PaymentNameTxt.Text)
+                           Assert.Equal("MercadoPago", detail.PaymentNameTxt.Text)
                        End Sub)
         Assert.Equal("4", Ui.Scalar("SELECT payment_id FROM sale_order_header WHERE sale_order_id = 106"))
     End Sub
