@@ -99,7 +99,7 @@ Partial Public Class ShippmentList
         Dim parts As String() = service.Split(New Char() {" "c})
         Dim firstPart As String = parts(0)
 
-        Dim additional_info As String = ds_info_to.Tables(0).Rows(0)("comments")
+        Dim additional_info As String = ds_info_to.Tables(0).Rows(0)("comments").ToString()
         ' FormD splits an accented letter into the plain letter plus a mark, and the regex then
         ' drops the mark. This keeps only ASCII letters, digits and spaces, so "Día" becomes
         ' "Dia". Quotes are removed as well.
@@ -134,7 +134,7 @@ Partial Public Class ShippmentList
             request = WebRequest.Create(endpoint)
             request.Method = "POST"
             request.Headers("api-key") = apikey
-            request.ContentType = "aplication/json"
+            request.ContentType = "application/json"
 
             Dim addla1 = ds_info_to.Tables(0).Rows(0)("shipping_address1").Replace(",", "")
             addla1 = addla1.Replace(vbLf, "")
@@ -145,9 +145,9 @@ Partial Public Class ShippmentList
             request_str = "{
                         ""shipping_order"" :  {
 		                    ""n_packages"": " & qty & ",
-		                    ""content_description"": """ & dt_info_product.Rows(0)("product_name") & """,
+		                    ""content_description"": """ & JsonText(dt_info_product.Rows(0)("product_name")) & """,
 		                    ""imported_id"": """ & sale_order_id & """,
-		                    ""order_price"": " & sale_order_total & ",
+		                    ""order_price"": " & Convert.ToString(sale_order_total, System.Globalization.CultureInfo.InvariantCulture) & ",
 		                    ""weight"": """ & dt_info_product.Rows(0)("weight") & """,
 		                    ""volume"": """ & dimension & """,
 		                    ""type"": ""delivery""
@@ -157,14 +157,14 @@ Partial Public Class ShippmentList
 	                    },
 	                    ""shipping_destination"": {
 		                    ""customer"": {
-			                    ""name"": """ & ds_info_to.Tables(0).Rows(0)("shipping_recipient") & """,
-			                    ""phone"": """ & ds_info_to.Tables(0).Rows(0)("shipping_phone") & """,
+			                    ""name"": """ & JsonText(ds_info_to.Tables(0).Rows(0)("shipping_recipient")) & """,
+			                    ""phone"": """ & JsonText(ds_info_to.Tables(0).Rows(0)("shipping_phone")) & """,
 			                    ""email"": """"
 		                    },
 		                    ""delivery_address"": {
                                     ""home_address"": {
-                                        ""place"": """ & ds_info_to.Tables(0).Rows(0)("shipping_neighborhood") & """,
-                                        ""full_address"": """ & addr & """,
+                                        ""place"": """ & JsonText(ds_info_to.Tables(0).Rows(0)("shipping_neighborhood")) & """,
+                                        ""full_address"": """ & JsonText(addr) & """,
                                         ""information"": """ & cleanedString2 & """
                                     }
 		                    }
@@ -177,12 +177,17 @@ Partial Public Class ShippmentList
                     }"
 
             bytes = Encoding.UTF8.GetBytes(request_str)
-            request.GetRequestStream().Write(bytes, 0, bytes.Count())
+            Using reqStream As Stream = request.GetRequestStream()
+                reqStream.Write(bytes, 0, bytes.Count())
+            End Using
 
             response2 = request.GetResponse()
-            sr = New StreamReader(response2.GetResponseStream())
-
-            response = sr.ReadToEnd()
+            Using response2
+                sr = New StreamReader(response2.GetResponseStream())
+                Using sr
+                    response = sr.ReadToEnd()
+                End Using
+            End Using
 
             Dim r = response
 
