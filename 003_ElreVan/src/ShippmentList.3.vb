@@ -132,12 +132,16 @@ Partial Public Class ShippmentList
             request.ContentType = "application/json"
 
             'Abro el stream para escritura
-            request.GetRequestStream.Write(System.Text.Encoding.UTF8.GetBytes(json), 0, System.Text.Encoding.UTF8.GetBytes(json).Count())
+            Using reqStream As Stream = request.GetRequestStream
+                reqStream.Write(System.Text.Encoding.UTF8.GetBytes(json), 0, System.Text.Encoding.UTF8.GetBytes(json).Count())
+            End Using
 
             'Recibo y guardo el response
-            Dim Response As System.Net.HttpWebResponse = CType(request.GetResponse, System.Net.HttpWebResponse)
-            Dim sr As New StreamReader(Response.GetResponseStream)
-            Response_Text = sr.ReadToEnd
+            Using Response As System.Net.HttpWebResponse = CType(request.GetResponse, System.Net.HttpWebResponse)
+                Using sr As New StreamReader(Response.GetResponseStream)
+                    Response_Text = sr.ReadToEnd
+                End Using
+            End Using
 
             Dim dataResponse As String = Response_Text
             Dim Jobject As JObject = JObject.Parse(dataResponse)
@@ -256,7 +260,9 @@ Partial Public Class ShippmentList
             clienvios.destinatario.direccion.comentarios = to_data_ds.Tables(0).Rows(0).Item("comments")
             clienvios.destinatario.direccion.num_ext = to_data_ds.Tables(0).Rows(0).Item("shipping_address2")
             clienvios.destinatario.direccion.num_int = ""
+            request_text = JsonConvert.SerializeObject(clienvios)
             Dim result = miEnvios.CreaGuia(clienvios)
+            response_text = JsonConvert.SerializeObject(result)
 
             ' In this model, error = False is the success flag. On failure, mensaje carries the
             ' service's reason.
