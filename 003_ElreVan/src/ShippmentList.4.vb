@@ -167,7 +167,7 @@ Partial Public Class ShippmentList
 
             Dim strRequest_guias_agencia = Newtonsoft.Json.JsonConvert.SerializeObject(guiaagencia)
 
-            ModelMain._addRequestTrack(strRequest_guias_agencia, Newtonsoft.Json.JsonConvert.SerializeObject(guias), "0", SaleOrderDetailForm.SaleOrderIdTxt.Text, "Merch Cobertura RedPack")
+            ModelMain._addRequestTrack(strRequest_guias_agencia, Newtonsoft.Json.JsonConvert.SerializeObject(guias_agencias), "0", SaleOrderDetailForm.SaleOrderIdTxt.Text, "Merch Cobertura RedPack")
 
             guiaagencia = guias_agencias(0)
 
@@ -228,7 +228,7 @@ Partial Public Class ShippmentList
         guia.auxiliar = Nothing
         guia.resultadoConsumoWS = Nothing
 
-        guia.tipoServicio = New MerchantBLLWPF.wsRedPack.IdDesc With {.id = 1, .descripcion = "", .idSpecified = True}
+        guia.tipoServicio = New MerchantBLLWPF.wsRedPack.IdDesc With {.id = 2, .descripcion = "", .idSpecified = True}
 
         Dim guias As New List(Of wsRedPack.Guia)
         guias.Add(guia)
