@@ -314,13 +314,18 @@ Partial Public Class ShippmentList
                         ""P_EMAIL"":  " & JsonQuoted(email) & "
                      }"
 
-            request.GetRequestStream().Write(Encoding.UTF8.GetBytes(jsonToPost), 0, Encoding.UTF8.GetBytes(jsonToPost).Count)
+            Using requestStream = request.GetRequestStream()
+                requestStream.Write(Encoding.UTF8.GetBytes(jsonToPost), 0, Encoding.UTF8.GetBytes(jsonToPost).Count)
+            End Using
 
             ' GetResponse throws a WebException for an error status, which the Catch below
             ' handles.
-            Dim httpResponse = DirectCast(request.GetResponse(), HttpWebResponse)
-            Dim reader As New StreamReader(httpResponse.GetResponseStream())
-            Dim result = reader.ReadToEnd()
+            Dim result As String
+            Using httpResponse = DirectCast(request.GetResponse(), HttpWebResponse)
+                Using reader As New StreamReader(httpResponse.GetResponseStream())
+                    result = reader.ReadToEnd()
+                End Using
+            End Using
             Dim jString = result 'Convierto datos obtenidos de los proveedores a modelo.
             Dim model As AtributosRespuestaWsp = JsonConvert.DeserializeObject(Of AtributosRespuestaWsp)(jString)
 
@@ -458,11 +463,15 @@ Partial Public Class ShippmentList
                      }"
 
 
-            request.GetRequestStream().Write(Encoding.UTF8.GetBytes(jsonToPost), 0, Encoding.UTF8.GetBytes(jsonToPost).Count)
+            Using requestStream = request.GetRequestStream()
+                requestStream.Write(Encoding.UTF8.GetBytes(jsonToPost), 0, Encoding.UTF8.GetBytes(jsonToPost).Count)
+            End Using
 
-            Dim httpResponse = DirectCast(request.GetResponse(), HttpWebResponse)
-            Dim reader As New StreamReader(httpResponse.GetResponseStream())
-            response = reader.ReadToEnd()
+            Using httpResponse = DirectCast(request.GetResponse(), HttpWebResponse)
+                Using reader As New StreamReader(httpResponse.GetResponseStream())
+                    response = reader.ReadToEnd()
+                End Using
+            End Using
 
             Dim jString = response 'Convierto datos obtenidos de los proveedores a modelo.
             Dim model As AtributosRespuestaWspConsultaId = JsonConvert.DeserializeObject(Of AtributosRespuestaWspConsultaId)(jString)
