@@ -136,7 +136,7 @@ Public Class ShippmentReturnList
             _getCheaper()
         End If
 
-        If DataGridViewSrEnvios.Rows.Count = 0 Then
+        If resultsA.Count > 0 AndAlso DataGridViewSrEnvios.Rows.Count = 0 Then
             RadMessageBox.Show("No se encontro cobertura en ninguna paquetera.", "Pedido sin cobertura", MessageBoxButtons.OK, RadMessageIcon.Error)
         End If
 
