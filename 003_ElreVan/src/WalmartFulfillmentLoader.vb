@@ -150,9 +150,9 @@ Public Class WalmartFulfillmentLoader
                                             cancel As CancellationToken,
                                             info As ProgresoCarga) As Integer
 
-        Dim SQL_EXISTE As String = "SELECT COUNT(1) FROM m_walmartorderfbw WHERE walmart_order_number = ?"
+        Dim SQL_EXISTE As String = "SELECT COUNT(1) FROM m_walmartorderfbw WHERE walmart_order_number <=> ?"
         Dim SQL_INSERT As String = "INSERT INTO m_walmartorderfbw (order_id, purchase_order_number, walmart_order_number, order_date, shipping_date, reception_date, shipping_first_name, delivery_additional, delivery_number, delivery_street_1, delivery_street_2, delivery_city, delivery_state, delivery_zipcode, flids, line_number, shipment_line_no, upc, state, product_name, shipping_method, quantity, seller_sku, price, shipping_price, tax, commission_without_taxes, discount, carrier_id, tracking_number, link_for_tracking, package_number) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)"
-        Dim SQL_UPDATE As String = "UPDATE m_walmartorderfbw SET state = ? WHERE walmart_order_number = ?"
+        Dim SQL_UPDATE As String = "UPDATE m_walmartorderfbw SET state = ? WHERE order_id = ?"
 
         Dim cn As New clsConexion()
         Dim nuevos As Integer = 0
@@ -173,9 +173,9 @@ Public Class WalmartFulfillmentLoader
             Dim yaExiste As Boolean = (dt IsNot Nothing AndAlso dt.Rows.Count > 0 AndAlso CInt(dt.Rows(0)(0)) > 0)
 
             If yaExiste Then
-                ' Only the first row is kept, and its state is written to every stored row of that
-                ' order; the other rows of the group are not used.
-                ordenesExistentes.Add(grupo.First())
+                ' Every row is kept, and each row's state is written to its own stored line of that
+                ' order.
+                ordenesExistentes.AddRange(grupo.ToList())
             Else
                 ' Every line of a new order is inserted.
                 ordenesNuevas.AddRange(grupo.ToList())
@@ -246,7 +246,7 @@ Public Class WalmartFulfillmentLoader
 
             Dim args As MySqlParameter() = {
                 Param("?", ObtenerValor(fila, C_STATE)),
-                Param("?", ObtenerValor(fila, C_WALMART_ORDER))
+                Param("?", ObtenerValor(fila, "__order_id__"))
             }
 
             Dim resultado = cn.EjecutaConsulta(SQL_UPDATE, args, CommandType.Text)
