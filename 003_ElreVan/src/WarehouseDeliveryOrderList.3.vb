@@ -324,6 +324,8 @@ Partial Public Class WarehouseDeliveryOrderList
                 DateTimePicker1.Value = Today()
                 DateTimePicker2.Value = Today()
                 RadMessageBox.Show("La fecha final debe ser posterior a la inicial.", "Fecha incorrecta", MessageBoxButtons.OK, RadMessageIcon.Error)
+                Application.UseWaitCursor = False
+                MDIParent1.MDIMessage_lbl.Text = "..."
                 Exit Sub
             End If
         Else
@@ -341,7 +343,7 @@ Partial Public Class WarehouseDeliveryOrderList
                 ' and hyphens are concatenated into the text.
                 mainCMD.CommandText += " AND sod.date_add like " + "'%" & searchDTP1 & "%'"
             Else
-                mainCMD.CommandText += " AND sod.date_add between " & "'" + searchDTP1 & "'" + " AND " & "'" + searchDTP2 & "'"
+                mainCMD.CommandText += " AND sod.date_add >= " & "'" + searchDTP1 & "'" + " AND sod.date_add < DATE_ADD(" & "'" + searchDTP2 & "'" + ", INTERVAL 1 DAY)"
             End If
         Else
             ' The window moves with the server's current date: a search run on the 15th starts at
@@ -658,6 +660,7 @@ Partial Public Class WarehouseDeliveryOrderList
             DataGridView1.Columns(42).DataPropertyName = "location_name"
             DataGridView1.Columns(42).Width = 70
             DataGridView1.Columns(42).ReadOnly = True
+            DataGridView1.Columns(42).Visible = False
 
             DataGridView1.Columns(43).Name = "product_avg_cost"
             DataGridView1.Columns(43).HeaderText = "product_avg_cost"
@@ -671,7 +674,7 @@ Partial Public Class WarehouseDeliveryOrderList
             DataGridView1.Columns(44).DataPropertyName = "package_quantity"
             DataGridView1.Columns(44).Width = 70
             DataGridView1.Columns(44).ReadOnly = True
-            DataGridView1.Columns(44).Visible = True
+            DataGridView1.Columns(44).Visible = False
 
             DataGridView1.Columns(45).Name = "flag_package_quantity"
             DataGridView1.Columns(45).HeaderText = "flag_package_quantity"
