@@ -19,7 +19,7 @@ Partial Public Class WarehouseDeliveryOrderList
                 If DataGridView1.Columns("mediation_status") Is Nothing Then
 
                 Else
-                    Dim mediation_status As String = DataGridView1.Rows(e.RowIndex).Cells("mediation_status").Value
+                    Dim mediation_status As String = Convert.ToString(DataGridView1.Rows(e.RowIndex).Cells("mediation_status").Value)
                     ' Option Compare Text makes these comparisons case-insensitive, so
                     ' "Claim_Opened" also matches.
                     If mediation_status = "claim_opened" Or mediation_status = "dispute_opened" Then
