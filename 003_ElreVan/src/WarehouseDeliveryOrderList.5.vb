@@ -136,11 +136,11 @@ Partial Public Class WarehouseDeliveryOrderList
                                 ' run. Rows already handled keep their stock moves and status 6.
                                 If ds_userinfo.Tables(0).Rows(0)("warehouse_changestock") = 1 Then
                                     ' Exceptions from the stock move or the status update are
-                                    ' dropped. A failed row gives no message, and the run
-                                    ' continues with the next row.
+                                    ' logged for the row, and the run continues with the next
+                                    ' row.
                                     Try
                                         If new_location_id <> 0 Then
-                                            _ProductStockUpdate(product_id, quantity_to_move, 3, sale_order_id, sale_order_detail_id, new_location_id, 1, WL_c1, WL_c2, WL_c3, WL_c4, WL_c5, WL_c6)
+                                            If Not _ProductStockUpdate(product_id, quantity_to_move, 3, sale_order_id, sale_order_detail_id, new_location_id, 1, WL_c1, WL_c2, WL_c3, WL_c4, WL_c5, WL_c6) Then Throw New Exception("No se pudo mover el stock")
                                             _updSaleOrderStatus(sale_order_id, sale_order_detail_id, 6)
 
                                             'Log
@@ -150,7 +150,9 @@ Partial Public Class WarehouseDeliveryOrderList
 
                                         End If
                                     Catch ex As Exception
-
+                                        Dim msg_row() As String = {sale_order_id, "ERROR", ex.Message}
+                                        WarehouseDeliveryOrderListLog.DataGridView1.Rows.Add(msg_row)
+                                        WarehouseDeliveryOrderListLog.Show()
                                     End Try
                                 Else
                                     MsgBox("No tiene privilegios para modificar el inventario (warehouse_changestock=0)", 0 Or 64, "Aviso")
@@ -787,7 +789,12 @@ Partial Public Class WarehouseDeliveryOrderList
                                 Else
                                     ret_base64 =
                                     _getTrackingNumberBase64(sale_order_id, 1, False)
-                                    ret_base64 = _base64converter(ret_base64, sale_order_id, product_id, seller_sku, quantity_to_move, carrier_name, DataGridView1.Rows.Item(i).Cells("customer_id").Value, reference_order_number)
+                                    If ret_base64 <> "0" And Not IsNothing(ret_base64) Then
+                                        ret_base64 = _base64converter(ret_base64, sale_order_id, product_id, seller_sku, quantity_to_move, carrier_name, DataGridView1.Rows.Item(i).Cells("customer_id").Value, reference_order_number)
+                                    End If
+                                    If ret_base64 = "0" Or IsNothing(ret_base64) Then
+                                        MsgBox("El pedido: " & sale_order_id & " no tiene guia  o ya fue archivada, favor de crear una antes de asignarlo." & vbNewLine & "El proceso continuará con el resto de los pedidos seleccionados", 0 Or 64, "Aviso")
+                                    End If
                                 End If
                             End If
 
@@ -870,10 +877,10 @@ Partial Public Class WarehouseDeliveryOrderList
                         Dim supplier_id As Integer = DataGridView1.Rows.Item(i).Cells("supplier_id").Value
                         Dim cost_tax_inc = DataGridView1.Rows.Item(i).Cells("cost_tax_inc").Value
                         Dim cost_tax_exc = DataGridView1.Rows.Item(i).Cells("cost_tax_exc").Value
-                        ' The delivery date is one day ahead. "hh" is the 12-hour hour, so 15:30
-                        ' is written as 03:30:00.
+                        ' The delivery date is one day ahead. "HH" is the 24-hour hour, so 15:30
+                        ' is written as 15:30:00.
                         Dim fecha_entrega As Date = DateTime.Now.AddDays(1)
-                        Dim fecha_entregastr = String.Format("{0:yyyy-MM-dd hh:mm:ss}", fecha_entrega)
+                        Dim fecha_entregastr = String.Format("{0:yyyy-MM-dd HH:mm:ss}", fecha_entrega)
                         ' One purchase order is created per ticked row, even when several rows
                         ' share a supplier.
                         purchase_order_header_id = _addPurchaseOderHeader(1, cost_tax_inc, cost_tax_exc, supplier_id, "", "", "", "", 3, "", fecha_entregastr, "")
@@ -1000,12 +1007,15 @@ Partial Public Class WarehouseDeliveryOrderList
                             Dim ds9 As DataTable
                             ds9 = _GetDataTable(cmd2)
                             ' cmd2 is reused, so @meli_oid stays on the command alongside @a_id.
-                            cmd2.CommandText = "SELECT a.new_qty FROM mu_v_meliitemsmerchantstock AS a WHERE a_id = @a_id"
-                            cmd2.Parameters.AddWithValue("@a_id", ds9.Rows(0)("item_id"))
-                            Dim new_stock As String = _execScalar(cmd2)
+                            Dim new_stock As String = "0"
+                            If ds9 IsNot Nothing Then
+                                cmd2.CommandText = "SELECT a.new_qty FROM mu_v_meliitemsmerchantstock AS a WHERE a_id = @a_id"
+                                cmd2.Parameters.AddWithValue("@a_id", ds9.Rows(0)("item_id"))
+                                new_stock = _execScalar(cmd2)
+                            End If
                             _Meli_feedback(reference_order_number, cancel_reason)
                             System.Threading.Thread.Sleep(250)
-                            Dim numregs = ds9.Rows.Count
+                            Dim numregs = If(ds9 Is Nothing, 0, ds9.Rows.Count)
                             ' "Falta de Stock" publishes 0 stock on the listing instead of the
                             ' view's new_qty.
                             If cancel_reason = "Falta de Stock" Then
