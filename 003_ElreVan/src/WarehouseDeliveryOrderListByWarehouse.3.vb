@@ -240,9 +240,25 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
 
         End If
         If StrCarrier <> "--Todos--" Then
-            ' WHERE cannot see select-list aliases, so carrier_name here is resolved against the
-            ' joined tables, not against the computed carrier_name shown in the grid.
-            myQuery.CommandText &= " AND carrier_name like @carrier"
+            ' WHERE cannot see select-list aliases, so this repeats the CASE of the carrier_name
+            ' column in the SELECT. Change both together.
+            myQuery.CommandText &= " AND (case
+           when ((`soh`.`shipment_provider` = '') or isnull(`soh`.`shipment_provider`)) then convert((select `s`.`carrier_name`
+                                                                                                      from `merchantu`.`shipping_label_info` `s`
+                                                                                                      where (`s`.`sale_order_id` = `soh`.`sale_order_id`)
+                                                                                                      order by `s`.`date_created` desc
+                                                                                                      limit 1) using utf8)
+           when (`sod`.`sale_order_status_id` in (6, 8, 2) and `soh`.`customer_id` <> 81) then convert(if((`soh`.`shipment_provider` = 'custom'), convert((select `s`.`carrier_name`
+                                                                                                                             from `merchantu`.`shipping_label_info` `s`
+                                                                                                                             where (`s`.`sale_order_id` = `soh`.`sale_order_id`)
+                                                                                                                             order by `s`.`date_created` desc
+                                                                                                                             limit 1) using utf8),
+                                                                            `soh`.`shipment_provider`) using utf8)
+           else (case
+                    when ((`soh`.`customer_id` = 23) or (`soh`.`customer_id` = 80) or (`soh`.`customer_id` = 27) or (`soh`.`customer_id` = 53))
+                       then `soh`.`shipment_provider`
+                    when (`soh`.`customer_id` = 81) then `merchantu`.`carrier`.`carrier_name`
+                    else `merchantu`.`carrier`.`carrier_name` end) end) like @carrier"
             myQuery.Parameters.AddWithValue("@carrier", "%" & StrCarrier & "%")
         End If
         ' Zero means all warehouses. The comparison is on w.warehouse_id, where w is the location
@@ -252,8 +268,9 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
         End If
 
         ' SUM over no matching rows gives NULL, and NULL is neither > 0 nor <= 0. A product with
-        ' no rows in mu_v_product_to_location for these warehouses is therefore left out by both
-        ' stock options. With neither option checked, stock is not filtered at all.
+        ' no rows in mu_v_product_to_location for these warehouses is left out by the stock
+        ' option and counted as zero by the no-stock option. With neither option checked, stock
+        ' is not filtered at all.
         If Inventory1RB.IsChecked Then
             myQuery.CommandText &= " AND ((SELECT
 			        sum(`pi_x6`.`quantity`)
@@ -276,7 +293,7 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
 			        )) > 0)"
 
         ElseIf Inventory0RB.IsChecked Then
-            myQuery.CommandText &= " AND ((SELECT
+            myQuery.CommandText &= " AND (IFNULL((SELECT
 			        sum(`pi_x6`.`quantity`)
 		        FROM
 			        `mu_v_product_to_location` `pi_x6`
@@ -294,7 +311,7 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
 				        AND (
 					        `pi_x6`.`product_id` = `p`.`product_id`
 				        )
-			        )) <=0 )"
+			        )), 0) <=0 )"
 
         End If
         If isKitCHK.IsChecked Then
@@ -332,9 +349,9 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
                 ' yyyy-MM-dd strings built at the top.
                 myQuery.CommandText &= " AND sod.date_add like '%" & StrdateStart & "%'"
             Else
-                ' The end string means midnight at the start of the end date, so lines added later
-                ' that day fall outside the range.
-                myQuery.CommandText &= " AND sod.date_add between '" & StrdateStart & "' AND '" & StrdateEnd & "'"
+                ' The range runs up to, but not including, midnight after the end date, so the whole
+                ' end date is included.
+                myQuery.CommandText &= " AND sod.date_add >= '" & StrdateStart & "' AND sod.date_add < DATE_ADD('" & StrdateEnd & "', INTERVAL 1 DAY)"
             End If
         Else
             ' With date filtering off, only lines added in the last two months before the server's
