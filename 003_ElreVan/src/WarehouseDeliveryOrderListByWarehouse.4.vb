@@ -367,7 +367,7 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
                             If imprimirB64 <> "0" And Not IsNothing(imprimirB64) Then
                                 Dim cmd As New MySqlCommand
                                 Dim printer As String = "LASER"
-                                Dim pageRange As String
+                                Dim pageRange As String = Nothing
                                 Dim crop As Boolean
                                 Dim pagesPrint As Integer
                                 ' These Mercado Libre carriers always go to ZEBRA regardless of
@@ -419,14 +419,15 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
                                 ElseIf carrierService.ToUpper = "REDPACK" Then
 
                                     ' REDPACK reads the FedEx page-range and printer keys, so
-                                    ' changing those keys changes REDPACK too. crop is not set
-                                    ' here and stays False.
+                                    ' changing those keys changes REDPACK too. crop is set to
+                                    ' False here.
                                     cmd.CommandText = "SELECT `value` from m_configuration where `name` = 'PRINT_RANGE_FEDEX';"
 
                                     pageRange = ModelMain._execScalar(cmd)
                                     cmd.CommandText = "SELECT `value` from m_configuration where `name` = 'LABEL_PRINT_ML_FEDEX';"
                                     printer = ModelMain._execScalar(cmd)
                                     imprimirB64 = ws.ManipulatePdfRedPack(imprimirB64, saleId)
+                                    crop = False
                                     pagesPrint = 1
 
                                 ElseIf carrierService.ToUpper = "PAQUETEXPRESS" Then
@@ -587,13 +588,14 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
                                 Dim pageRange As String
                                 Dim crop As Boolean
                                 Dim pagesPrint As Integer
-                                ' In this branch crop keeps its default False, and the page range
+                                ' For FedEx in this branch crop is False, and the page range
                                 ' is fixed at "1-1" instead of being read from configuration.
                                 If InStr(1, UCase(carrierService), "FEDEX") > 0 Then
                                     cmd.CommandText = "SELECT `value` from m_configuration where `name` = 'LABEL_PRINT_LN_FEDEX';"
                                     printer = ModelMain._execScalar(cmd)
                                     pageRange = "1-1"
                                     imprimirB64 = wsLN.ManipulatePdf(imprimirB64, saleId)
+                                    crop = False
                                     pagesPrint = 1
                                 ElseIf InStr(1, UCase(carrierService), "ESTAFETA") > 0 Then
                                     pageRange = "1-1"
@@ -714,6 +716,8 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
 
 
                                     End If
+                                    Dim row0 As String() = New String() {saleId, "OK", "Guia impresa correctamente"}
+                                    WarehouseDeliveryOrderListLog.DataGridView1.Rows.Add(row0)
 
                                 End If
                             End If
@@ -946,15 +950,14 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
                             Dim countMultiguia As Integer
                             countMultiguia = ModelWarehouse._isMultiguia(saleId, 1)
 
-                            ' A merge failure here uses Return instead of Continue For. It ends
-                            ' the whole handler, so later checked rows are not processed, and
-                            ' neither the final message nor the log window appears.
+                            ' A merge failure here logs the error and moves on to the next
+                            ' checked row with Continue For.
                             If countMultiguia >= 1 Then
                                 imprimirB64 = ModelWarehouse._mergeTrackingLabelBase4(saleId, countMultiguia, 1, carrierService)
                                 If imprimirB64 = "0" Then
                                     Dim row0 As String() = New String() {saleId, "ERROR", "No se pudo unir multiguia, revise que todas las guias esten correctas"}
                                     WarehouseDeliveryOrderListLog.DataGridView1.Rows.Add(row0)
-                                    Return
+                                    Continue For
                                 End If
                             Else
                                 If isKit = 1 Then
@@ -1001,6 +1004,7 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
 
                                     End If
                                     pageRange = "1-1"
+                                    crop = False
                                     pagesPrint = 1
                                 ElseIf InStr(1, UCase(carrierService), "ESTAFETA") > 0 Then
                                     cmd.CommandText = "SELECT `value` from m_configuration where `name` = 'LABEL_PRINT_CS_ESTAFETA';"
@@ -1103,8 +1107,8 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
                                         Dim sellerSkuK As String = ""
                                         Dim productKitId As String = ""
                                         For x = 0 To dsKit.Tables(0).Rows.Count - 1
-                                            sellerSkuK = dsKit.Tables(0).Rows(x)("seller_sku") & "+"
-                                            productKitId = dsKit.Tables(0).Rows(x)("p_quantity") * qty & "+"
+                                            sellerSkuK += dsKit.Tables(0).Rows(x)("seller_sku") & "+"
+                                            productKitId += dsKit.Tables(0).Rows(x)("p_quantity") * qty & "+"
                                         Next
                                         imprimirB64 = ModelWarehouse._base64converter(imprimirB64, saleId, productId, sellerSkuK, productKitId, carrierService, customerId, noPurchaseOrder)
                                     Else
@@ -1157,8 +1161,8 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
                                                     Dim sellerSkuK As String = ""
                                                     Dim productKitId As String = ""
                                                     For x = 0 To dsKit.Tables(0).Rows.Count - 1
-                                                        sellerSkuK = dsKit.Tables(0).Rows(x)("seller_sku") & "+"
-                                                        productKitId = dsKit.Tables(0).Rows(x)("p_quantity") * qty & "+"
+                                                        sellerSkuK += dsKit.Tables(0).Rows(x)("seller_sku") & "+"
+                                                        productKitId += dsKit.Tables(0).Rows(x)("p_quantity") * qty & "+"
                                                     Next
                                                     imprimirB64 = ModelWarehouse._base64converterZPL(imprimirB64, saleId, productId, sellerSkuK, productKitId, carrierService, customerId, noPurchaseOrder)
                                                 Else
@@ -1315,8 +1319,8 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
                                     Dim sellerSkuK As String = ""
                                     Dim productKitId As String = ""
                                     For x = 0 To dsKit.Tables(0).Rows.Count - 1
-                                        sellerSkuK = dsKit.Tables(0).Rows(x)("seller_sku") & "+"
-                                        productKitId = dsKit.Tables(0).Rows(x)("quantity") * qty & "+"
+                                        sellerSkuK += dsKit.Tables(0).Rows(x)("seller_sku") & "+"
+                                        productKitId += dsKit.Tables(0).Rows(x)("quantity") * qty & "+"
                                     Next
                                     imprimirB64 = ModelWarehouse._base64converter(imprimirB64, saleId, productId, sellerSkuK, productKitId, carrierService, customerId, noPurchaseOrder)
                                 Else
@@ -1403,8 +1407,8 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
                                     Dim sellerSkuK As String = ""
                                     Dim productKitId As String = ""
                                     For x = 0 To dsKit.Tables(0).Rows.Count - 1
-                                        sellerSkuK = dsKit.Tables(0).Rows(x)("seller_sku") & "+"
-                                        productKitId = dsKit.Tables(0).Rows(x)("p_quantity") * qty & "+"
+                                        sellerSkuK += dsKit.Tables(0).Rows(x)("seller_sku") & "+"
+                                        productKitId += dsKit.Tables(0).Rows(x)("p_quantity") * qty & "+"
                                     Next
                                     imprimirB64 = ModelWarehouse._base64converter(imprimirB64, saleId, productId, sellerSkuK, productKitId, carrierService, customerId, noPurchaseOrder)
                                 Else
@@ -1461,8 +1465,8 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
                                     Dim sellerSkuK As String = ""
                                     Dim productKitId As String = ""
                                     For x = 0 To dsKit.Tables(0).Rows.Count - 1
-                                        sellerSkuK = dsKit.Tables(0).Rows(x)("seller_sku") & "+"
-                                        productKitId = dsKit.Tables(0).Rows(x)("quantity") * qty & "+"
+                                        sellerSkuK += dsKit.Tables(0).Rows(x)("seller_sku") & "+"
+                                        productKitId += dsKit.Tables(0).Rows(x)("quantity") * qty & "+"
                                     Next
                                     imprimirB64 = ModelWarehouse._base64converter(imprimirB64, saleId, productId, sellerSkuK, productKitId, carrierService, customerId, noPurchaseOrder)
                                 Else
@@ -1512,8 +1516,8 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
                                     Dim sellerSkuK As String = ""
                                     Dim productKitId As String = ""
                                     For x = 0 To dsKit.Tables(0).Rows.Count - 1
-                                        sellerSkuK = dsKit.Tables(0).Rows(x)("seller_sku") & "+"
-                                        productKitId = dsKit.Tables(0).Rows(x)("p_quantity") * qty & "+"
+                                        sellerSkuK += dsKit.Tables(0).Rows(x)("seller_sku") & "+"
+                                        productKitId += dsKit.Tables(0).Rows(x)("p_quantity") * qty & "+"
                                     Next
                                     imprimirB64 = ModelWarehouse._base64converter(imprimirB64, saleId, productId, sellerSkuK, productKitId, carrierService, customerId, noPurchaseOrder)
                                 Else
@@ -1619,8 +1623,8 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
                                     Dim sellerSkuK As String = ""
                                     Dim productKitId As String = ""
                                     For x = 0 To dsKit.Tables(0).Rows.Count - 1
-                                        sellerSkuK = dsKit.Tables(0).Rows(x)("seller_sku") & "+"
-                                        productKitId = dsKit.Tables(0).Rows(x)("p_quantity") * qty & "+"
+                                        sellerSkuK += dsKit.Tables(0).Rows(x)("seller_sku") & "+"
+                                        productKitId += dsKit.Tables(0).Rows(x)("p_quantity") * qty & "+"
                                     Next
                                     imprimirB64 = ModelWarehouse._base64converter(imprimirB64, saleId, productId, sellerSkuK, productKitId, carrierService, customerId, noPurchaseOrder)
 
