@@ -210,7 +210,7 @@ Public Class ShipmentWarranty
 
         End If
 
-        If DataGridViewSrEnvios.Rows.Count = 0 Then
+        If quoteList.Count > 0 AndAlso DataGridViewSrEnvios.Rows.Count = 0 Then
 
             RadMessageBox.Show("No se encontro cobertura en ninguna paquetera.", "Pedido sin cobertura", MessageBoxButtons.OK, RadMessageIcon.Error)
 
