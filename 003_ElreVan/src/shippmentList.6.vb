@@ -35,7 +35,7 @@ Partial Public Class ShippmentList
             Dim client As HttpWebRequest = HttpWebRequest.Create(enpoint_eniamelabels)
             client.Method = "POST"
             client.Headers("api-key") = enpoint_apikey
-            client.ContentType = "aplication/json"
+            client.ContentType = "application/json"
 
             'Build request
             Dim _newJSON = "[" + deliveries + "]"
@@ -47,12 +47,17 @@ Partial Public Class ShippmentList
                          ""type"": ""pdf"",
                          ""labelsPerPage"" : 3
                         }"
-            client.GetRequestStream().Write(Encoding.UTF8.GetBytes(_body), 0, Encoding.UTF8.GetBytes(_body).Count)
+            Using reqStream = client.GetRequestStream()
+                reqStream.Write(Encoding.UTF8.GetBytes(_body), 0, Encoding.UTF8.GetBytes(_body).Count)
+            End Using
 
             'getResponse
-            Dim response As HttpWebResponse = client.GetResponse()
-            Dim stream As New IO.StreamReader(response.GetResponseStream())
-            Dim respuestaString = stream.ReadToEnd()
+            Dim respuestaString As String
+            Using response As HttpWebResponse = client.GetResponse()
+                Using stream As New IO.StreamReader(response.GetResponseStream())
+                    respuestaString = stream.ReadToEnd()
+                End Using
+            End Using
             Dim deserializedDetail As clsResponseEnviameEtiquetas = JsonConvert.DeserializeObject(Of clsResponseEnviameEtiquetas)(respuestaString)
             Return _labelsBase64
 
@@ -92,12 +97,17 @@ Partial Public Class ShippmentList
                               ""size"": ""zebra"",
                               ""orientation"": ""vertical""
                             }"
-            client.GetRequestStream().Write(Encoding.UTF8.GetBytes(_body), 0, Encoding.UTF8.GetBytes(_body).Count)
+            Using reqStream = client.GetRequestStream()
+                reqStream.Write(Encoding.UTF8.GetBytes(_body), 0, Encoding.UTF8.GetBytes(_body).Count)
+            End Using
 
             'getResponse
-            Dim response As HttpWebResponse = client.GetResponse()
-            Dim stream As New IO.StreamReader(response.GetResponseStream())
-            Dim respuestaString = stream.ReadToEnd()
+            Dim respuestaString As String
+            Using response As HttpWebResponse = client.GetResponse()
+                Using stream As New IO.StreamReader(response.GetResponseStream())
+                    respuestaString = stream.ReadToEnd()
+                End Using
+            End Using
             Dim deserializedDetail As AttributesRespuestaEtiquetaPdf99Minutos = JsonConvert.DeserializeObject(Of AttributesRespuestaEtiquetaPdf99Minutos)(respuestaString)
             Dim _pdfString = deserializedDetail.Pdf.ToString
             ' Strips a bytes-literal wrapper: b'ABC' becomes ABC. This also removes every other
