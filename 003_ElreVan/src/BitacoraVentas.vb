@@ -1183,7 +1183,7 @@ Public Class BitacoraVentas
 
                             Dim searchfmrecord As String = ModelZoho._SearchInZohoForms("order-management-cross-border", "Facturacion_MT_ELT_Report", "Numero_contenedor=" + _zoho_code_fm_to_update + "&Producto=" + _zoho_product_zoho)
                             Dim jobjectsearch As JObject = JObject.Parse(searchfmrecord)
-                            Dim _zid As String
+                            Dim _zid As String = Nothing
                             ' A record is updated only when the search response code is "3000".
                             If CType(jobjectsearch.SelectToken("code"), String) = "3000" Then
                                 Dim _z As IEnumerable(Of JToken) = jobjectsearch.SelectTokens("$.included[?(@.type == 'data')]")
@@ -1195,13 +1195,10 @@ Public Class BitacoraVentas
                                     _zid = CType(_z(index).SelectToken("attributes.ID"), String)
 
                                 Next
-                                Dim RecordZohoDataJson As String = "{
-                                            ""data"": {
-                                                ""sku"": ""MLM926115380_2"",
-                                                ""product_name"": ""Nueva API v2-UPD-""
-                                            }
-                                        }"
-                                ModelZoho._UpdateZohoRecord("order-management-cross-border", "Facturacion_MT_ELT_Report", _zid, RecordZohoDataJson)
+                                Dim RecordZohoDataJson As String = Newtonsoft.Json.JsonConvert.SerializeObject(New With {.data = New With {.sku = _zoho_product_zoho, .product_name = Convert.ToString(DataGridView1.Rows(i).Cells("product_name").Value)}})
+                                If _zid IsNot Nothing Then
+                                    ModelZoho._UpdateZohoRecord("order-management-cross-border", "Facturacion_MT_ELT_Report", _zid, RecordZohoDataJson)
+                                End If
                             Else
                             End If
                         End If

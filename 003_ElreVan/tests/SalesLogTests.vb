@@ -200,7 +200,7 @@ Public Class SalesLogActionTests
     Public Sub SyncZohoUpdatesTheSparePartsRecord()
         Apply("CONT-7005", "SyncZoho")
         Dim record = Newtonsoft.Json.Linq.JObject.Parse(ModelZoho._SearchInZohoForms("order-management-cross-border", "Facturacion_MT_ELT_Report", "Numero_contenedor=CONT-7005"))
-        Assert.Equal("Nueva API v2-UPD-", CStr(record.SelectToken("included[0].attributes.product_name")))
+        Assert.Equal("Cargador USB-C", CStr(record.SelectToken("included[0].attributes.product_name")))
     End Sub
 End Class
 
