@@ -91,9 +91,9 @@ Module ModelBsale_Fact
             detail.Discount = 0
             detail_list_bsale.Add(detail)
 
-            ' The payment amount starts from the tax-inclusive price and gains gross shipping
-            ' below, while the detail lines carry net values. The API receives both.
-            Dim total_con_envio As Double = unit_price_tax_inc
+            ' The payment amount starts from the tax-inclusive price times the quantity and gains
+            ' gross shipping below, while the detail lines carry net values. The API receives both.
+            Dim total_con_envio As Double = unit_price_tax_inc * quantity
 
             Dim sql_consultaEnvio As New MySqlConnector.MySqlCommand
             sql_consultaEnvio.CommandText = "select sale_order_id, shipping_cost, shipping_amount
@@ -377,7 +377,7 @@ Module ModelBsale_Fact
             detail.Discount = 0
             detail_list_bsale.Add(detail)
 
-            Dim total_con_envio As Double = unit_price_tax_inc
+            Dim total_con_envio As Double = unit_price_tax_inc * quantity
 
             Dim sql_consultaEnvio As New MySqlConnector.MySqlCommand
             sql_consultaEnvio.CommandText = "select sale_order_id, shipping_cost, shipping_amount
@@ -618,7 +618,7 @@ Module ModelBsale_Fact
             detail.Discount = 0
             detail_list_bsale.Add(detail)
 
-            Dim total_con_envio As Double = unit_price_tax_inc
+            Dim total_con_envio As Double = unit_price_tax_inc * quantity
             Dim sql_consultaEnvio As New MySqlConnector.MySqlCommand
             sql_consultaEnvio.CommandText = "select sale_order_id, shipping_cost, shipping_amount
                                             from sale_order_detail    
@@ -941,7 +941,7 @@ Module ModelBsale_Fact
                 detail.Discount = 0
                 detail_list_bsale.Add(detail)
 
-                Dim total_con_envio As Double = price
+                Dim total_con_envio As Double = price * quantity
                 Dim detail_envio_total As Double
 
                 If shipping_cost > 0 Then
@@ -1722,7 +1722,7 @@ Module ModelBsale_Fact
                 detail.Discount = 0
                 detail_list_bsale.Add(detail)
 
-                Dim total_price As Double = price
+                Dim total_price As Double = price * quantity
                 If shipping_Cost > 0 Then
                     Dim detail_envio As New Boletinar.model.Detail
                     Dim envio As Double = shipping_Cost / 1.19
@@ -2267,7 +2267,7 @@ Module ModelBsale_Fact
             .Comment = $"{item.SaleOrderId}_{item.ReferenceOrderNumber}_{item.ProductName}",
             .Discount = 0
         })
-                total_con_envio += item.UnitPriceTaxInc
+                total_con_envio += item.UnitPriceTaxInc * item.Quantity
             Next
 
             ' Shipping is taken only from the first line's sale order. Lines belonging to other
