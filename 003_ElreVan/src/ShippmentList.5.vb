@@ -170,31 +170,31 @@ Partial Public Class ShippmentList
             ' The origin is the first row's address_1 from info_from. The destination reads
             ' "street number, city, state". Both countries are fixed to CHL.
             _request = "{
-                            ""weight"": " & mb_ProductWeight & ",
-                            ""width"": " & mb_ProductWidth & ",
-                            ""depth"":" & mb_ProductDepth & ",
-                            ""height"":" & mb_ProductHeight & ",
+                            ""weight"": " & Convert.ToString(mb_ProductWeight, System.Globalization.CultureInfo.InvariantCulture) & ",
+                            ""width"": " & Convert.ToString(mb_ProductWidth, System.Globalization.CultureInfo.InvariantCulture) & ",
+                            ""depth"":" & Convert.ToString(mb_ProductDepth, System.Globalization.CultureInfo.InvariantCulture) & ",
+                            ""height"":" & Convert.ToString(mb_ProductHeight, System.Globalization.CultureInfo.InvariantCulture) & ",
                             ""origin"": { 
-                                ""pickup"": """ & info_from.Tables(0).Rows(0).Item("address_1") & """,
+                                ""pickup"": """ & JsonText(info_from.Tables(0).Rows(0).Item("address_1")) & """,
                                 ""country"": ""CHL""
                                 },
                             ""destination"": {
-                                ""destination"":""" & mb_ShippingAddress & " " & mb_ShippingExtNo & ", " & mb_ShippingCity & ", " & mb_ShippingState & """ ,
+                                ""destination"":""" & JsonText(mb_ShippingAddress & " " & mb_ShippingExtNo & ", " & mb_ShippingCity & ", " & mb_ShippingState) & """ ,
                                 ""country"": ""CHL""
                                 }
        
                         }"
 
             Dim byteData = Encoding.UTF8.GetBytes(_request)
-            Dim postReqStream = request.GetRequestStream()
+            Using postReqStream = request.GetRequestStream()
+                postReqStream.Write(byteData, 0, byteData.Count())
+            End Using
 
-            postReqStream.Write(byteData, 0, byteData.Count())
-
-            Dim Response As HttpWebResponse = request.GetResponse()
-
-            Dim postreqreader As New StreamReader(Response.GetResponseStream())
-
-            responseString = postreqreader.ReadToEnd()
+            Using Response As HttpWebResponse = request.GetResponse()
+                Using postreqreader As New StreamReader(Response.GetResponseStream())
+                    responseString = postreqreader.ReadToEnd()
+                End Using
+            End Using
             Dim s = responseString
 
 
