@@ -257,7 +257,7 @@ Partial Public Class ShippmentList
             clienvios.destinatario.direccion.calle = to_data_ds.Tables(0).Rows(0).Item("shipping_address1")
             clienvios.destinatario.direccion.colonia = to_data_ds.Tables(0).Rows(0).Item("shipping_neighborhood")
             clienvios.destinatario.direccion.cp = to_data_ds.Tables(0).Rows(0).Item("shipping_zipcode")
-            clienvios.destinatario.direccion.comentarios = to_data_ds.Tables(0).Rows(0).Item("comments")
+            clienvios.destinatario.direccion.comentarios = to_data_ds.Tables(0).Rows(0).Item("comments").ToString()
             clienvios.destinatario.direccion.num_ext = to_data_ds.Tables(0).Rows(0).Item("shipping_address2")
             clienvios.destinatario.direccion.num_int = ""
             request_text = JsonConvert.SerializeObject(clienvios)

@@ -86,7 +86,7 @@ Partial Public Class ShippmentList
             consignatario.contacto = info_to.Rows(0)("shipping_recipient")
             consignatario.email = "NA"
             consignatario.pais = "México"
-            consignatario.referenciaUbicacion = info_to.Rows(0)("comments")
+            consignatario.referenciaUbicacion = info_to.Rows(0)("comments").ToString()
             consignatario.telefonos = telefonosconsignatario.ToArray
 
             guia.consignatario = consignatario
