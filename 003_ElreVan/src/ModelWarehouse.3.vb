@@ -190,10 +190,10 @@ Partial Module ModelWarehouse
     End Function
 
     Public Sub _printTrackingNumberList(carrier_name, batch, dataset_list)
-        ' Assigning the Double from "/" to an Integer rounds to nearest, and the loop below runs 0
-        ' To _perPage inclusive. For example, 100 rows give 2.22, so 2, and pages 0, 1 and 2 are
-        ' built.
-        Dim _perPage As Integer = (dataset_list.Tables(0).Rows.Count / 45)
+        ' "\" is integer division, so _perPage is the index of the last page, and the loop below
+        ' runs 0 To _perPage inclusive. For example, 100 rows give 2, and pages 0, 1 and 2 are
+        ' built; 90 rows give 1.
+        Dim _perPage As Integer = (dataset_list.Tables(0).Rows.Count - 1) \ 45
         Dim _counter As Integer = 0
         ' Index of the next row to print. It carries over between pages so each page resumes where
         ' the last stopped.

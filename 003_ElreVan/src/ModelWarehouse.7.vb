@@ -367,9 +367,8 @@ Partial Module ModelWarehouse
             Return pdfBase64
 
         Catch ex As Exception
-            ' Whatever ZPL was built before the failure is returned. If a database write threw,
-            ' this is the whole label, and it passes the callers' 200-character check.
-            Return convertedPdf
+            MsgBox("No se pudo generar guia: " & ex.Message, MsgBoxStyle.Critical, "Error")
+            Return ""
         End Try
 
     End Function
