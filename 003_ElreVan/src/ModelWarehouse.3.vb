@@ -296,6 +296,7 @@ Partial Module ModelWarehouse
             'HINT: Landscape orientation, margins, contentcentered should be set for every such printing request
 
             Dim status As PdfPrint.Status = pdfPrint.Print(path2)
+            If status <> PdfPrint.Status.Ok Then MsgBox("No se pudo imprimir. Impresora: '" & internalPrinterName & "' Estado: " & status.ToString(), MsgBoxStyle.Information, "Error")
 
         Next
     End Sub

@@ -126,6 +126,7 @@ Partial Module ModelWarehouse
             ' Printing happens once per page file, right after that file is saved. A failure
             ' partway leaves the earlier pages already printed.
             Dim intStat As PdfPrint.Status = objPrint.Print(outputFilePath)
+            If intStat <> PdfPrint.Status.Ok Then MsgBox("No se pudo imprimir. Impresora: '" & printer_name & "' Estado: " & intStat.ToString(), MsgBoxStyle.Information, "Error")
 
         Next
 
@@ -255,6 +256,7 @@ Partial Module ModelWarehouse
             End With
             objPrint.PrinterName = printer_name
             Dim intStat As PdfPrint.Status = objPrint.Print(outputFilePath)
+            If intStat <> PdfPrint.Status.Ok Then MsgBox("No se pudo imprimir. Impresora: '" & printer_name & "' Estado: " & intStat.ToString(), MsgBoxStyle.Information, "Error")
 
         Next
 
@@ -331,6 +333,7 @@ Partial Module ModelWarehouse
         End With
         objPrint.PrinterName = printer_name
         Dim intStat As PdfPrint.Status = objPrint.Print(outputFilePath)
+        If intStat <> PdfPrint.Status.Ok Then MsgBox("No se pudo imprimir. Impresora: '" & printer_name & "' Estado: " & intStat.ToString(), MsgBoxStyle.Information, "Error")
 
     End Sub
 

@@ -216,7 +216,8 @@ Partial Module ModelWarehouse
         pdfPrint.Scale = PdfPrint.ScaleTypes.DefaultOrFit2Printable
         pdfPrint.IsContentCentered = True
         pdfPrint.PrinterName = printer_name
-        pdfPrint.Print(print_file)
+        Dim status As PdfPrint.Status = pdfPrint.Print(print_file)
+        If status <> PdfPrint.Status.Ok Then MsgBox("No se pudo imprimir. Impresora: '" & printer_name & "' Estado: " & status.ToString(), MsgBoxStyle.Information, "Error")
     End Sub
 
     ''' <summary>
@@ -263,7 +264,8 @@ Partial Module ModelWarehouse
                 pdfPrint.PrinterName = ""
             End Try
         End With
-        pdfPrint.Print(ticket)
+        Dim status As PdfPrint.Status = pdfPrint.Print(ticket)
+        If status <> PdfPrint.Status.Ok Then MsgBox("No se pudo imprimir. Impresora: '" & pdfPrint.PrinterName & "' Estado: " & status.ToString(), MsgBoxStyle.Information, "Error")
     End Sub
 
     ''' <summary>
