@@ -271,12 +271,30 @@ Partial Public Class WarehouseDeliveryOrderList
         End If
         If CarrierId <> "--Todos--" Then
             mainCMD.Parameters.AddWithValue("@carrierName", CarrierId)
-            mainCMD.CommandText += " AND carrier_name like CONCAT('%', @carrierName, '%')"
+            ' WHERE cannot see select-list aliases, so this repeats the CASE of the carrier_name
+            ' column in the SELECT. Change both together.
+            mainCMD.CommandText += " AND (case
+                    when ((`soh`.`shipment_provider` = '') or isnull(`soh`.`shipment_provider`)) then convert((select `s`.`carrier_name`
+                                                                                                               from `shipping_label_info` `s`
+                                                                                                               where (`s`.`sale_order_id` = `soh`.`sale_order_id`)
+                                                                                                               order by `s`.`date_created` desc
+                                                                                                               limit 1) using utf8)
+                    when (`sod`.`sale_order_status_id` in (6, 8, 2) and `soh`.`customer_id` <> 81) then convert(
+                            if((`soh`.`shipment_provider` = 'custom'), convert((select `s`.`carrier_name`
+                                                                                from `shipping_label_info` `s`
+                                                                                where (`s`.`sale_order_id` = `soh`.`sale_order_id`)
+                                                                                order by `s`.`date_created` desc
+                                                                                limit 1) using utf8), `soh`.`shipment_provider`) using utf8)
+                    else (case
+                              when ((`soh`.`customer_id` = 23) or (`soh`.`customer_id` = 80) or (`soh`.`customer_id` = 27) or (`soh`.`customer_id` = 53))
+                                  then `soh`.`shipment_provider`
+                              when (`soh`.`customer_id` = 81) then `carrier`.`carrier_name`
+                              else `carrier`.`carrier_name` end) end) like CONCAT('%', @carrierName, '%')"
         End If
 
 
-        ' When a product has no rows in the view, SUM returns NULL. Both NULL > 0 and NULL <= 0
-        ' are unknown, so such a product matches neither the in-stock nor the out-of-stock filter.
+        ' When a product has no rows in the view, SUM returns NULL. NULL > 0 is unknown, so the
+        ' in-stock filter leaves such a product out, and the out-of-stock filter counts it as zero.
         If Inventory1RB.IsChecked = True Then
             mainCMD.CommandText += " AND ((SELECT
 			        sum(`pi_x6`.`quantity`)
@@ -292,7 +310,7 @@ Partial Public Class WarehouseDeliveryOrderList
 					        `pi_x6`.`product_id` = `p`.`product_id`
 			        ) > 0)"
         ElseIf Inventory0RB.IsChecked = True Then
-            mainCMD.CommandText += " AND ((SELECT
+            mainCMD.CommandText += " AND (IFNULL((SELECT
 			        sum(`pi_x6`.`quantity`)
 		        FROM
 			        `mu_v_product_to_location` `pi_x6`
@@ -304,7 +322,7 @@ Partial Public Class WarehouseDeliveryOrderList
 					        `pi_x6`.`warehouse_id` IN (28, 11,34)
 				        AND 
 					        `pi_x6`.`product_id` = `p`.`product_id`
-			        ) <=0 )"
+			        ), 0) <=0 )"
         End If
 
         If isKitCHK.IsChecked Then
