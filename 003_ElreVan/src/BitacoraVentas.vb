@@ -381,6 +381,7 @@ Public Class BitacoraVentas
                 DateTimePicker1.Value = Today
                 DateTimePicker2.Value = Today
                 RadMessageBox.Show("La fecha final debe ser posterior a la inicial.", "Fecha incorrecta", MessageBoxButtons.OK, RadMessageIcon.Error)
+                MDIParent1.MDIMessage_lbl.Text = "..."
                 Exit Sub
             End If
         Else
@@ -416,12 +417,12 @@ Public Class BitacoraVentas
         End If
 
         ' Equal dates become a LIKE on the date text, which matches every row from that day.
-        ' Different dates use BETWEEN with date-only bounds.
+        ' Different dates take every line from the start date up to the end of the end date.
         If _date_from <> "0" And _date_to <> "0" Then
             If _date_from = _date_to Then
                 MysqlCommand.CommandText += " AND sod.date_add like '%" + _date_from + "%'"
             Else
-                MysqlCommand.CommandText += " AND sod.date_add between '" + _date_from + "' AND '" + _date_to + "'"
+                MysqlCommand.CommandText += " AND sod.date_add >= '" + _date_from + "' AND sod.date_add < DATE_ADD('" + _date_to + "', INTERVAL 1 DAY)"
             End If
 
         Else
@@ -438,6 +439,7 @@ Public Class BitacoraVentas
         Dim Rows As Integer = ds_orderlist.Tables(0).Rows.Count
         If Rows <= 0 Then
             GroupBox2.Text = "Resultado: 0"
+            MDIParent1.MDIMessage_lbl.Text = "..."
             MsgBox("Sin resultados en la busqueda", MsgBoxStyle.Critical, "Sin resultados")
         Else
             GroupBox2.Text = "Resultado: " & Rows & " registros"
@@ -1003,7 +1005,7 @@ Public Class BitacoraVentas
             Else
                 ' The sale_order_id cell is colored by mediation state: claims and disputes opened
                 ' or closed, and returns. Any other value gives white.
-                Dim valuemediation As String = DataGridView1.Rows(e.RowIndex).Cells("mediation_status").Value
+                Dim valuemediation As String = Convert.ToString(DataGridView1.Rows(e.RowIndex).Cells("mediation_status").Value)
                 If (valuemediation = "claim_opened" Or valuemediation = "dispute_opened") Then
                     DataGridView1.Rows(e.RowIndex).Cells("sale_order_id").Style.BackColor = Color.IndianRed
                 ElseIf (valuemediation = "claim_closed" Or valuemediation = "dispute_closed") Then

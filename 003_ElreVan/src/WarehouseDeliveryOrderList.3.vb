@@ -380,6 +380,7 @@ Partial Public Class WarehouseDeliveryOrderList
 
         If rows <= 0 Then
             GroupBox2.Text = "Resultado: 0"
+            MDIParent1.MDIMessage_lbl.Text = "..."
             MsgBox("Sin resultados en la busqueda", vbCritical, "Sin resultados")
         Else
             GroupBox2.Text = "Resultado: " & rows & " registros"

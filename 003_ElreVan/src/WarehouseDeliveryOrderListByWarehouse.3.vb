@@ -332,6 +332,7 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
                 DateTimePicker1.Value = Today()
                 DateTimePicker2.Value = Today()
                 MsgBox("La fecha final debe ser posterior a la inicial.")
+                MDIParent1.MDIMessage_lbl.Text = "..."
                 Exit Sub
             End If
 
@@ -375,6 +376,7 @@ Partial Public Class WarehouseDeliveryOrderListByWarehouse
         ' binding.
         If rowcount <= 0 Then
             GroupBox2.Text = "Resultado: 0"
+            MDIParent1.MDIMessage_lbl.Text = "..."
             MsgBox("Sin resultados en la busqueda", MsgBoxStyle.Critical, "Sin resultados")
             Exit Sub
         Else
