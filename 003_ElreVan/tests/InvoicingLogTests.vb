@@ -47,6 +47,17 @@ Public Class InvoicingLogTests
             Select(Function(r) r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) CStr(c.Value)).ToArray()).ToList()
     End Function
 
+    Private Shared Sub ApplyAnsweringNo(log As BitacoraFacturacion, action As String, ParamArray orders() As Integer)
+        Tick(log, orders)
+        log.ActionMerchantCB.SelectedValue = action
+        ' The first question (a bulk change) is answered Yes, the action's own question No.
+        Dim asked = 0
+        Ui.WithDialogs(Sub() log.BtnAplicar.PerformClick(), Sub(f)
+                                                               asked += 1
+                                                               Ui.Click(f, If(asked = 1, "Yes", "No"))
+                                                           End Sub)
+    End Sub
+
     Private Shared Function Documents(order As Integer) As DataTable
         Dim cmd As New MySqlCommand("SELECT * FROM Bsale_request WHERE sale_order_id = @p0 ORDER BY id")
         cmd.Parameters.AddWithValue("@p0", order)
@@ -111,6 +122,8 @@ Public Class InvoicingLogTests
     <Fact>
     Public Sub BoletearPedidoIssuesTheReceiptOfEachOrderWithItsPdf()
         Dim log = OpenLog("10004,10005")
+        ApplyAnsweringNo(log, "Boletear Pedido", 10004)
+        Assert.Equal(0, Documents(10004).Rows.Count)
         Apply(log, "Boletear Pedido", {10004})
         Dim boleta = Documents(10004).Rows.Cast(Of DataRow)().Single()
         Assert.Equal({"10004", "OK", "Se solicito Boleta Timbrado correctamente Folio: " & boleta("folio").ToString()}, Logged().Single())
@@ -128,6 +141,8 @@ Public Class InvoicingLogTests
     <Fact>
     Public Sub TimbrarActionsIssueEachChannelsDocumentFromItsBillingData()
         Dim log = OpenLog("10006,10007,10008,10009")
+        ApplyAnsweringNo(log, "TimbrarFacturasML", 10006)
+        Assert.Equal(0, Documents(10006).Rows.Count)
         Assert.Contains(Apply(log, "TimbrarFacturasML", {10006}), Function(t) t.Contains("El proceso termino con exito"))
         Assert.Equal("11111111-1", Documents(10006).Rows(0)("rut"))
 
@@ -195,8 +210,16 @@ Public Class InvoicingLogTests
     <Fact>
     Public Sub CartActionsIssueOneDocumentForAllTheTickedOrders()
         Dim log = OpenLog("10012,10013,10014,10015")
-        Apply(log, "Facturar Pedido /carrito", {10012, 10013}, AddressOf Camila)
+        ' A workstation whose culture writes a decimal comma reads the prices the same.
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-CL")
+        Try
+            Apply(log, "Facturar Pedido /carrito", {10012, 10013}, AddressOf Camila)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
         Dim factura = Documents(10012).Rows(0)
+        Assert.Contains("""netUnitValue"":16798.32", factura("request").ToString())
         Assert.Equal(factura("id_bsale"), Documents(10013).Rows(0)("id_bsale"))
         Assert.Equal(5, CInt(factura("document_type_id")))
         Assert.Equal({"10013", "OK", "Factura consolidada creada exitosamente: Timbrado correctamente. Folio: " & factura("folio").ToString()}, Logged().Single())
@@ -204,6 +227,7 @@ Public Class InvoicingLogTests
         Apply(log, "Boletear Pedido/Con Datos/Carrito", {10014, 10015}, AddressOf Camila)
         Dim boleta = Documents(10014).Rows(0)
         Assert.Equal(boleta("id_bsale"), Documents(10015).Rows(0)("id_bsale"))
+        Assert.Contains("""amount"":35970.0", boleta("request").ToString())
         Assert.Equal(22, CInt(boleta("document_type_id")))
         Assert.Equal({"OK", "OK"}, Logged().Select(Function(r) r(1)))
     End Sub

@@ -178,9 +178,11 @@ Public Class ReturnsTests
     End Sub
 
     <Fact>
-    Public Sub PartialRefundIsPiecesTimesPrice()
+    Public Sub TotalAndPartialRefundsArePiecesTimesPrice()
         Dim f = Search("9001")
         f.BtnCrear.PerformClick()
+        f.CmbDevolucion.SelectedIndex = 0    ' T-TOTAL
+        Assert.Equal("4,500.00", f.TxtCantidadDev.Text)
         f.CmbDevolucion.SelectedIndex = 1    ' P-PARCIAL
         Assert.Equal(3, f.DwCantidadDevolver.Items.Count)
         Assert.Equal("1,500.00", f.TxtCantidadDev.Text)
