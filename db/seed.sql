@@ -179,12 +179,12 @@ INSERT INTO tblResults (channel_name, meli_oid, sale_order_id, product, result, 
   ('Mercadolibre', '2000001234', 101, 'AUD-001', 'CREATED', NOW() - INTERVAL 3 DAY),
   ('Mercadolibre', '2000001234', 101, 'AUD-001', 'DUPLICATED', NOW() - INTERVAL 2 DAY);
 
--- Bulk loads (issue 8, ids 8000-8999): a product that the sale-order workbook names by seller_sku or reference,
+-- Bulk loads (ids 8000-8999): a product that the sale-order workbook names by seller_sku or reference,
 -- and one that the Walmart fulfilment sheet names by SKU.
 INSERT INTO product (product_id, seller_sku, reference, product_name, supplier_id, cost) VALUES
   (8001, 'CM-8001', 'CM-REF-8001', 'Bocina Portatil', 1, 116),
   (8002, 'WM-8002', 'WM-REF-8002', 'Lampara LED', 1, 58);
--- Salidas (WarehouseDeliveryOrderList), issue 12 (ids 12000-12999). Its last action, and the statuses of a purchase line.
+-- Salidas (WarehouseDeliveryOrderList) (ids 12000-12999). Its last action, and the statuses of a purchase line.
 INSERT INTO merchant_action (action_name, action_form, action_active, action_order) VALUES
   ('SyncZoho', 'WarehouseDeliveryOrderList', 1, 16);
 INSERT INTO purchase_order_status (purchase_order_status_id, status_name) VALUES (1, 'Pendiente'), (2, 'Recibido');
@@ -250,7 +250,7 @@ INSERT INTO sale_order_tracking_number (sale_order_id, tracking_number, tracking
 INSERT INTO shipping_label_info (sale_order_id, tracking_number, carrier_name) VALUES
   (12016, 'RP0012016', 'REDPACK'), (12017, 'RP0012017', 'REDPACK'), (12018, 'IE0012018', 'iEnvios'), (12019, 'IE0012019', 'iEnvios'),
   (12020, 'FX100012020', 'FEDEX'), (12021, '8055241528464712021000', 'ESTAFETA'), (12022, 'DHL0012022', 'DHL');
--- Shipping, warranty and return labels (issue 11). The warehouse that ships and receives returns.
+-- Shipping, warranty and return labels. The warehouse that ships and receives returns.
 UPDATE warehouse SET address_1 = 'Av. Matta 1000', address_2 = 'Santiago Centro', company = 'ELNOREN SPA',
   contact_name = 'Bodega Elnoren', contact_phone = '+56220001000', contact_email = 'bodega@elrevan.local', country = 'CL',
   city = 'Santiago', state = 'Region Metropolitana', statecode = 'RM', zipcode = '8320000',
@@ -442,7 +442,7 @@ INSERT INTO sale_order_tracking_number (sale_order_id, tracking_number, tracking
   (13005, 'FX1300052', 'JVBERi0xLjQKJeLjz9MKMSAwIG9iago8PC9UeXBlL1hPYmplY3QvU3VidHlwZS9JbWFnZS9XaWR0aCAyNDAvSGVpZ2h0IDYwL0xlbmd0aCAxMjgvQ29sb3JTcGFjZS9EZXZpY2VHcmF5L0JpdHNQZXJDb21wb25lbnQgOC9GaWx0ZXIvRmxhdGVEZWNvZGU+PnN0cmVhbQp4nO3PUQoAIQgFQO9/aXcr3QsEsh/zCA1SaDLvEpGR65wSu7yt+36NqMF1i1PqZPee6c2szW/q7F9+9zq8vLy8vLy88+Hl5eXl5eWdDy8vLy8vL+98eHl5eXl5eefDy8vLy8vLOx9eXl5eXl7e+fDy8vLy8vLOh5f3T94HE/EIRwplbmRzdHJlYW0KZW5kb2JqCjQgMCBvYmoKPDwvTGVuZ3RoIDE3OC9GaWx0ZXIvRmxhdGVEZWNvZGU+PnN0cmVhbQp4nG3PwQrCMAwG4Huf4j8qqEvq6mRH0XkSnfbgtbgqFbY5N0Hf3tadhCWXH/IlkEY0kDEh9ILAMeJ5MlO4lIhceSOsa+QiF41YaRGmzDMJXQjCVCYhRBmDl9BXMcpsYd9jfRfhWm9Y9UaC6WfWtu1cZTrzdHWKU311Bkf7se3Q3uhg7h52dQuek5pgZ9zjNSj3z8JWKST58pbUoNq+nEmRnYMgJf/NIjzu40b7h7/mo0MGCmVuZHN0cmVhbQplbmRvYmoKNiAwIG9iago8PC9UeXBlL1BhZ2UvTWVkaWFCb3hbMCAwIDYxMiA3OTJdL1Jlc291cmNlczw8L1Byb2NTZXQgWy9QREYgL1RleHQgL0ltYWdlQiAvSW1hZ2VDIC9JbWFnZUldL0ZvbnQ8PC9GMSAyIDAgUi9GMiAzIDAgUj4+L1hPYmplY3Q8PC9pbWcwIDEgMCBSPj4+Pi9Db250ZW50cyA0IDAgUi9QYXJlbnQgNSAwIFI+PgplbmRvYmoKMiAwIG9iago8PC9UeXBlL0ZvbnQvU3VidHlwZS9UeXBlMS9CYXNlRm9udC9IZWx2ZXRpY2EtQm9sZC9FbmNvZGluZy9XaW5BbnNpRW5jb2Rpbmc+PgplbmRvYmoKMyAwIG9iago8PC9UeXBlL0ZvbnQvU3VidHlwZS9UeXBlMS9CYXNlRm9udC9IZWx2ZXRpY2EvRW5jb2RpbmcvV2luQW5zaUVuY29kaW5nPj4KZW5kb2JqCjUgMCBvYmoKPDwvVHlwZS9QYWdlcy9Db3VudCAxL0tpZHNbNiAwIFJdL0lUWFQoMy44LjEuMCk+PgplbmRvYmoKNyAwIG9iago8PC9UeXBlL0NhdGFsb2cvUGFnZXMgNSAwIFI+PgplbmRvYmoKOCAwIG9iago8PC9Qcm9kdWNlcihpVGV4dFNoYXJwLkxHUEx2Mi5Db3JlIDMuOC4xLjApL0NyZWF0aW9uRGF0ZShEOjIwMjYxMjE1MTQyMTUyKzAwJzAwJykvTW9kRGF0ZShEOjIwMjYxMjE1MTQyMTUyKzAwJzAwJyk+PgplbmRvYmoKeHJlZgowIDkKMDAwMDAwMDAwMCA2NTUzNSBmIAowMDAwMDAwMDE1IDAwMDAwIG4gCjAwMDAwMDA3MzIgMDAwMDAgbiAKMDAwMDAwMDgyNSAwMDAwMCBuIAowMDAwMDAwMjk4IDAwMDAwIG4gCjAwMDAwMDA5MTMgMDAwMDAgbiAKMDAwMDAwMDU0MyAwMDAwMCBuIAowMDAwMDAwOTc4IDAwMDAwIG4gCjAwMDAwMDEwMjMgMDAwMDAgbiAKdHJhaWxlcgo8PC9TaXplIDkvUm9vdCA3IDAgUi9JbmZvIDggMCBSL0lEIFs8NTlkYzA4NjBlODc3MjAwZGQzZTBjMGJkYmYyNzM1N2Q+PDk2Yzc4MDFkZWY1Nzk0MDUzNDlmNDZmODNlOGYwMjkxPl0+PgpzdGFydHhyZWYKMTE1NQolJUVPRgo=', NOW());
 INSERT INTO sale_order_tracking_number (sale_order_id, tracking_base64, date_created)
   SELECT 13003, tracking_base64, NOW() FROM sale_order_tracking_number WHERE sale_order_id = 13001;
--- Channel status in Salidas (ActualizaEstatusMkp, issue 14, ids 14500-14999): the channels' APIs on the service
+-- Channel status in Salidas (ActualizaEstatusMkp, ids 14500-14999): the channels' APIs on the service
 -- stand-in and their keys, and an order of each channel: Linio (14501), Claroshop (14502), Walmart (14504), Elektra
 -- (14505), Liverpool (14506) and Coppel (14507); a Linio and a Liverpool order their channels don't hold (14508,
 -- 14509); a Liverpool and a Coppel order whose labels their channels hold (14510 as ZPL, 14511).
@@ -478,7 +478,7 @@ INSERT INTO sale_order_header (sale_order_id, customer_id, user_id, carrier_id, 
   (14601, 80, 1, 1, 1, 'CS14601', 'Pendiente', 'FX1460100', 'Fedex', 'Irene Campos', NOW());
 INSERT INTO sale_order_detail (sale_order_detail_id, sale_order_id, product_id, quantity, unit_price_tax_inc, sale_order_status_id) VALUES
   (14601, 14601, 1, 1, 899, 6);
--- Salidas' marketplace and EBOX actions (issue 14, ids 14000-14499): Mercado Libre orders whose status is asked
+-- Salidas' marketplace and EBOX actions (ids 14000-14499): Mercado Libre orders whose status is asked
 -- (14005 assigned with tracking, 14006 pending without, 14007 whose shipment Mercado Libre doesn't hold), a cart to
 -- split (14008, 14009), one to message (14010), one to cancel (14011, listing MLC1400011); orders for EBOX: a
 -- Mercado Libre one (14001, custom shipping), a Falabella kit (14002, label address in its comments), a Paris order
