@@ -114,9 +114,8 @@ namespace MerchantBLLWPF.Modelos
 
         /// <summary>
         /// Syncs shipping status, substatus and order type from a marketplace order and shipment
-        /// into the local header. The local row is looked up by the order's shipment (shipping_id_number) and
-        /// updated by its order number (reference_order_number, pedido.id). Returns the affected
-        /// row count, or 0 on any failure.
+        /// into the local header. The local row is looked up and updated by the order's shipment
+        /// (shipping_id_number). Returns the affected row count, or 0 on any failure.
         /// </summary>
         public int ActualizaEstatus(clsPedidoMercadoLibre pedido, clsShipmentMercadoLibre shipment)
         {
@@ -165,23 +164,21 @@ namespace MerchantBLLWPF.Modelos
                 // locally, so an existing tracking number is never overwritten by this method.
                 if (dr["tracking_number"].ToString().Length == 0)
                 {
-                    iReturn = objConn.EjecutaConsulta("UPDATE sale_order_header SET shipment_provider = @shipment_provider, shipping_status=@shipping_status, tracking_number=@tracking_number, shipping_id_number=@shipping_id_number, shipping_substatus=@shipping_substatus, sale_order_type_id=@sale_order_type_id WHERE reference_order_number=@reference_order_number",
+                    iReturn = objConn.EjecutaConsulta("UPDATE sale_order_header SET shipment_provider = @shipment_provider, shipping_status=@shipping_status, tracking_number=@tracking_number, shipping_id_number=@shipping_id_number, shipping_substatus=@shipping_substatus, sale_order_type_id=@sale_order_type_id WHERE shipping_id_number=@shipping_id_number",
                         new MySqlParameter("@shipment_provider", paqueteria),
                         new MySqlParameter("@shipping_status", estatus),
                         new MySqlParameter("@tracking_number", shipment.tracking_number),
-                        new MySqlParameter("@shipping_id_number", pedido.shipping.id),
+                        new MySqlParameter("@shipping_id_number", pedido.shipping.id.ToString()),
                         new MySqlParameter("@shipping_substatus", shipment.substatus),
-                        new MySqlParameter("@sale_order_type_id", sale_order_type_id),
-                        new MySqlParameter("@reference_order_number", pedido.id.ToString()));
+                        new MySqlParameter("@sale_order_type_id", sale_order_type_id));
                 }
                 else
                 {
-                    iReturn = objConn.EjecutaConsulta("UPDATE sale_order_header SET shipping_status=@shipping_status,  shipping_id_number=@shipping_id_number, shipping_substatus=@shipping_substatus, sale_order_type_id=@sale_order_type_id WHERE reference_order_number=@reference_order_number",
+                    iReturn = objConn.EjecutaConsulta("UPDATE sale_order_header SET shipping_status=@shipping_status,  shipping_id_number=@shipping_id_number, shipping_substatus=@shipping_substatus, sale_order_type_id=@sale_order_type_id WHERE shipping_id_number=@shipping_id_number",
                         new MySqlParameter("@shipping_status", estatus),
-                        new MySqlParameter("@shipping_id_number", pedido.shipping.id),
+                        new MySqlParameter("@shipping_id_number", pedido.shipping.id.ToString()),
                         new MySqlParameter("@shipping_substatus", shipment.substatus),
-                        new MySqlParameter("@sale_order_type_id", sale_order_type_id),
-                        new MySqlParameter("@reference_order_number", pedido.id.ToString()));
+                        new MySqlParameter("@sale_order_type_id", sale_order_type_id));
                 }
 
 
@@ -209,7 +206,7 @@ namespace MerchantBLLWPF.Modelos
                 string estatus = string.Empty;
                 int sale_order_type_id = 0;
 
-                DataTable dt = objConn.TraeDataTable("select `soh`.`sale_order_id`                                          AS `sale_order_id`,\r\n       `soh`.`customer_id`                                            AS `customer_id`,\r\n       `c`.`customer_name`                                            AS `customer_name`,\r\n       `c`.`customer_phone`                                           AS `customer_phone`,\r\n       `c`.`customer_address1`                                        AS `customer_address1`,\r\n       `c`.`customer_address2`                                        AS `customer_address2`,\r\n       `c`.`customer_address3`                                        AS `customer_address3`,\r\n       `c`.`customer_taxid`                                           AS `customer_taxid`,\r\n       `c`.`grouptype`                                                AS `grouptype`,\r\n       `soh`.`user_id`                                                AS `user_id`,\r\n       `u`.`user_name`                                                AS `user_name`,\r\n       `soh`.`sale_order_type_id`                                     AS `sale_order_type_id`,\r\n       `sot`.`order_sale_name`                                        AS `sale_order_type_name`,\r\n       `soh`.`payment_id`                                             AS `payment_id`,\r\n       `sopl`.`payment_name`                                          AS `payment_name`,\r\n       `soh`.`sale_order_status_id`                                   AS `sale_order_status_id`,\r\n       `sos`.`status_name`                                            AS `status_name`,\r\n       `soh`.`carrier_id`                                             AS `carrier_id`,\r\n       `cc`.`carrier_name`                                            AS `carrier_name`,\r\n       `soh`.`date_add`                                               AS `date_add`,\r\n       `soh`.`shipping_recipient`                                     AS `shipping_recipient`,\r\n       `soh`.`shipping_address1`                                      AS `shipping_address1`,\r\n       `soh`.`shipping_address2`                                      AS `shipping_address2`,\r\n       `soh`.`shipping_city`                                          AS `shipping_city`,\r\n       `soh`.`shipping_zipcode`                                       AS `shipping_zipcode`,\r\n       `soh`.`shipping_phone`                                         AS `shipping_phone`,\r\n       `soh`.`shipping_cost`                                          AS `shipping_cost`,\r\n       `soh`.`comments`                                               AS `comments`,\r\n       `soh`.`linio_order_number`                                     AS `linio_order_number`,\r\n       `soh`.`ml_order_number`                                        AS `ml_order_number`,\r\n       `soh`.`reference_order_number`                                 AS `reference_order_number`,\r\n       `soh`.`shipment_provider`                                      AS `shipment_provider`,\r\n       `soh`.`shipping_status`                                        AS `shipping_status`,\r\n       `soh`.`shipping_substatus`                                     AS `shipping_substatus`,\r\n       ifnull(`soh`.`tracking_number`, (select `merchantu`.`shipping_label_info`.`tracking_number`\r\n                                                from `merchantu`.`shipping_label_info`\r\n                                                where `soh`.`sale_order_id` = `soh`.`sale_order_id`\r\n                                                limit 1) ) AS `tracking_number`\r\nfrom `merchantu`.`sale_order_header` `soh`\r\n   join `merchantu`.`customer` `c` on `soh`.`customer_id` = `c`.`customer_id`\r\n   join `merchantu`.`user` `u` on `soh`.`user_id` = `u`.`user_id`\r\n   join `merchantu`.`sale_order_type` `sot` on `soh`.`sale_order_type_id` = `sot`.`sale_order_type_id`\r\n   join `merchantu`.`sale_order_payment_list` `sopl` on `soh`.`payment_id` = `sopl`.`payment_id`\r\n   join `merchantu`.`sale_order_status` `sos` on `soh`.`sale_order_status_id` = `sos`.`sale_order_status_id`\r\n        join `merchantu`.`carrier` `cc` on `soh`.`carrier_id` = `cc`.`carrier_id` WHERE soh.reference_order_number=@reference_order_number",
+                DataTable dt = objConn.TraeDataTable("select `soh`.`sale_order_id`                                          AS `sale_order_id`,\r\n       `soh`.`customer_id`                                            AS `customer_id`,\r\n       `c`.`customer_name`                                            AS `customer_name`,\r\n       `c`.`customer_phone`                                           AS `customer_phone`,\r\n       `c`.`customer_address1`                                        AS `customer_address1`,\r\n       `c`.`customer_address2`                                        AS `customer_address2`,\r\n       `c`.`customer_address3`                                        AS `customer_address3`,\r\n       `c`.`customer_taxid`                                           AS `customer_taxid`,\r\n       `c`.`grouptype`                                                AS `grouptype`,\r\n       `soh`.`user_id`                                                AS `user_id`,\r\n       `u`.`user_name`                                                AS `user_name`,\r\n       `soh`.`sale_order_type_id`                                     AS `sale_order_type_id`,\r\n       `sot`.`order_sale_name`                                        AS `sale_order_type_name`,\r\n       `soh`.`payment_id`                                             AS `payment_id`,\r\n       `sopl`.`payment_name`                                          AS `payment_name`,\r\n       `soh`.`sale_order_status_id`                                   AS `sale_order_status_id`,\r\n       `sos`.`status_name`                                            AS `status_name`,\r\n       `soh`.`carrier_id`                                             AS `carrier_id`,\r\n       `cc`.`carrier_name`                                            AS `carrier_name`,\r\n       `soh`.`date_add`                                               AS `date_add`,\r\n       `soh`.`shipping_recipient`                                     AS `shipping_recipient`,\r\n       `soh`.`shipping_address1`                                      AS `shipping_address1`,\r\n       `soh`.`shipping_address2`                                      AS `shipping_address2`,\r\n       `soh`.`shipping_city`                                          AS `shipping_city`,\r\n       `soh`.`shipping_zipcode`                                       AS `shipping_zipcode`,\r\n       `soh`.`shipping_phone`                                         AS `shipping_phone`,\r\n       `soh`.`shipping_cost`                                          AS `shipping_cost`,\r\n       `soh`.`comments`                                               AS `comments`,\r\n       `soh`.`linio_order_number`                                     AS `linio_order_number`,\r\n       `soh`.`ml_order_number`                                        AS `ml_order_number`,\r\n       `soh`.`reference_order_number`                                 AS `reference_order_number`,\r\n       `soh`.`shipment_provider`                                      AS `shipment_provider`,\r\n       `soh`.`shipping_status`                                        AS `shipping_status`,\r\n       `soh`.`shipping_substatus`                                     AS `shipping_substatus`,\r\n       ifnull(`soh`.`tracking_number`, (select `merchantu`.`shipping_label_info`.`tracking_number`\r\n                                                from `merchantu`.`shipping_label_info`\r\n                                                where `merchantu`.`shipping_label_info`.`sale_order_id` = `soh`.`sale_order_id`\r\n                                                limit 1) ) AS `tracking_number`\r\nfrom `merchantu`.`sale_order_header` `soh`\r\n   join `merchantu`.`customer` `c` on `soh`.`customer_id` = `c`.`customer_id`\r\n   join `merchantu`.`user` `u` on `soh`.`user_id` = `u`.`user_id`\r\n   join `merchantu`.`sale_order_type` `sot` on `soh`.`sale_order_type_id` = `sot`.`sale_order_type_id`\r\n   join `merchantu`.`sale_order_payment_list` `sopl` on `soh`.`payment_id` = `sopl`.`payment_id`\r\n   join `merchantu`.`sale_order_status` `sos` on `soh`.`sale_order_status_id` = `sos`.`sale_order_status_id`\r\n        join `merchantu`.`carrier` `cc` on `soh`.`carrier_id` = `cc`.`carrier_id` WHERE soh.reference_order_number=@reference_order_number",
                     new MySqlParameter[] { new MySqlParameter("@reference_order_number", pedido.id.ToString()) }, CommandType.Text);
 
                 // No matching row throws here and the method returns 0.
@@ -238,7 +235,7 @@ namespace MerchantBLLWPF.Modelos
                         new MySqlParameter("@shipping_id_number", pedido.shipping.id),
                         new MySqlParameter("@shipping_substatus", shipment.substatus),
                         new MySqlParameter("@sale_order_type_id", sale_order_type_id),
-                        new MySqlParameter("@reference_order_number", pedido.id));
+                        new MySqlParameter("@reference_order_number", pedido.id.ToString()));
                 }
                 else
                 {
@@ -247,7 +244,7 @@ namespace MerchantBLLWPF.Modelos
                         new MySqlParameter("@shipping_id_number", pedido.shipping.id),
                         new MySqlParameter("@shipping_substatus", shipment.substatus),
                         new MySqlParameter("@sale_order_type_id", sale_order_type_id),
-                        new MySqlParameter("@reference_order_number", pedido.id));
+                        new MySqlParameter("@reference_order_number", pedido.id.ToString()));
                 }
 
 
@@ -679,13 +676,16 @@ namespace MerchantBLLWPF.Modelos
                 request.AddHeader("Authorization", "Bearer " + this.Token);
                 requestZPL.AddHeader("Authorization", "Bearer " + this.Token);
 
-                // Both requests run before either file is written. Null RawBytes from a failed
-                // call make the write throw, and the method returns "0".
+                // Both requests run before either file is written. A refused PDF request returns
+                // "0" with nothing written; a refused ZPL request leaves its file unwritten.
                 IRestResponse response = client.Execute(request);
                 IRestResponse responseZPL = clientZPL.Execute(requestZPL);
+                if (!response.IsSuccessful)
+                    return "0";
 
                 File.WriteAllBytes(Path.Combine(savePath, filename_pdf), response.RawBytes);
-                File.WriteAllBytes(Path.Combine(savePath, filename_zpl), responseZPL.RawBytes);
+                if (responseZPL.IsSuccessful)
+                    File.WriteAllBytes(Path.Combine(savePath, filename_zpl), responseZPL.RawBytes);
 
                 return Convert.ToBase64String(response.RawBytes);
             }

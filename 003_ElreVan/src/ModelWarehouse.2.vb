@@ -125,35 +125,35 @@ Partial Module ModelWarehouse
                                 ' Each stamp adds four fields 20 dots apart below the anchor, here
                                 ' at y = 460, 480, 500 and 520. The anchor text is kept so the
                                 ' original field still prints.
-                                TxtEdit += Txtline.Replace("^FO478,240^AdN,0,0^FWN^FH^FDBILL THIRD PARTY^FS", "^FO478,240^AdN,0,0^FWN^FH^FDBILL THIRD PARTY^FS " _
+                                TxtEdit = TxtEdit.Replace("^FO478,240^AdN,0,0^FWN^FH^FDBILL THIRD PARTY^FS", "^FO478,240^AdN,0,0^FWN^FH^FDBILL THIRD PARTY^FS " _
                                      & "^FO478,460^AdN,0,0^FWN^FH\^FDso: " & sale_order_id & "^FS " _
                                      & "^FO478,480^AdN,0,0^FWN^FH\^FDsku: " & product_id & "^FS " _
                                      & "^FO478,500^AdN,0,0^FWN^FH\^FD" & seller_sku & "^FS " _
                                      & "^FO478,520^AdN,0,0^FWN^FH\^FDqty: " & quantity & "^FS") + vbCrLf
                                 WasChanged = True
                             ElseIf InStr(1, Txtline, "^FO135,365^A0N,23,23^FWN^FH\^FDOTROS^FS", vbTextCompare) > 0 Then
-                                TxtEdit += Txtline.Replace("^FO135,365^A0N,23,23^FWN^FH\^FDOTROS^FS", "^FO135,365^A0N,23,23^FWN^FH\^FDOTROS^FS" _
+                                TxtEdit = TxtEdit.Replace("^FO135,365^A0N,23,23^FWN^FH\^FDOTROS^FS", "^FO135,365^A0N,23,23^FWN^FH\^FDOTROS^FS" _
                                      & " ^FO135,385^A0N,23,23^FWN^FH\^FDso:" & sale_order_id & "^FS" _
                                      & " ^FO135,405^A0N,23,23^FWN^FH\^FDsku:" & product_id & "^FS" _
                                      & " ^FO135,425^A0N,23,23^FWN^FH\^FD" & seller_sku & "^FS" _
                                      & " ^FO135,445^A0N,23,23^FWN^FH\^FDqty:" & quantity & "^FS") + vbCrLf
                                 WasChanged = True
                             ElseIf InStr(1, Txtline, "^FX CUSTOM_DATA", vbTextCompare) > 0 Then
-                                TxtEdit += Txtline.Replace("^FX CUSTOM_DATA", "^FX CUSTOM_DATA " _
+                                TxtEdit = TxtEdit.Replace("^FX CUSTOM_DATA", "^FX CUSTOM_DATA " _
                                       & "^FO235,585^A0N,23,23^FWN^FH\^FDso:" & sale_order_id & "^FS" _
                                       & " ^FO235,605^A0N,23,23^FWN^FH\^FDsku:" & product_id & "^FS" _
                                       & " ^FO235,625^A0N,23,23^FWN^FH\^FD" & seller_sku & "^FS" _
                                       & " ^FO235,645^A0N,23,23^FWN^FH\^FDqty:" & quantity & "^FS") + vbCrLf
                                 WasChanged = True
                             ElseIf InStr(1, Txtline, "^FO28,415^A0N,40,35^FWN^FH^FDDESTINATARIO^FS", vbTextCompare) > 0 Then
-                                TxtEdit += Txtline.Replace("^FO28,415^A0N,40,35^FWN^FH^FDDESTINATARIO^FS", "^FO28,415^A0N,40,35^FWN^FH^FDDESTINATARIO^FS" _
+                                TxtEdit = TxtEdit.Replace("^FO28,415^A0N,40,35^FWN^FH^FDDESTINATARIO^FS", "^FO28,415^A0N,40,35^FWN^FH^FDDESTINATARIO^FS" _
                                      & " ^FO235,685^A0N,23,23^FWN^FH\^FDso:" & sale_order_id & "^FS" _
                                      & " ^FO235,705^A0N,23,23^FWN^FH\^FDsku:" & product_id & "^FS" _
                                      & " ^FO235,725^A0N,23,23^FWN^FH\^FD" & seller_sku & "^FS" _
                                      & " ^FO235,745^A0N,23,23^FWN^FH\^FDqty:" & quantity & "^FS") + vbCrLf
                                 WasChanged = True
                             ElseIf InStr(1, Txtline, "^FDRef:^FS", vbTextCompare) > 0 Then
-                                TxtEdit += Txtline.Replace("^FDRef:^FS", "^FDRef:^FS" _
+                                TxtEdit = TxtEdit.Replace("^FDRef:^FS", "^FDRef:^FS" _
                                      & " ^FO235,685^A0N,23,23^FWN^FH\^FDso:" & sale_order_id & "^FS" _
                                      & " ^FO235,705^A0N,23,23^FWN^FH\^FDsku:" & product_id & "^FS" _
                                      & " ^FO235,725^A0N,23,23^FWN^FH\^FD" & seller_sku & "^FS" _

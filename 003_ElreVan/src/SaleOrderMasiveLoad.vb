@@ -174,9 +174,10 @@ Public Class SaleOrderMasiveLoad
         LblTotal.Text = "Procesando..."
 
         ' Each row gets its own Try, so one failing row does not stop the others. If the detail
-        ' call throws, the header created just before it stays saved, and the row is still counted
-        ' as an error.
+        ' call throws, the header created just before it is deleted, and the row is counted as an
+        ' error.
         For Each row As DataGridViewRow In OrdenesDGV.Rows
+            Dim soId As String = Nothing
             Try
                 Dim noOrdenPlataforma As String = ObtenerCelda(row, "no_orden_plataforma")
                 Dim skuFila As String = ObtenerCelda(row, "sku")
@@ -189,8 +190,7 @@ Public Class SaleOrderMasiveLoad
                 cmdProd.Parameters.AddWithValue("@sku", skuFila)
                 Dim dtProd As DataTable = ModelMain._GetDataTable(cmdProd)
 
-                ' When no product matches, the detail gets product id "0", which sale_order_detail
-                ' refuses: the header stays saved and the row counts as an error.
+                ' When no product matches, the row counts as an error before any order is saved.
                 Dim idProductoDetalle As String = "0"
                 Dim costoProducto As Double = 0
                 If Not dtProd Is Nothing AndAlso dtProd.Rows.Count > 0 Then
@@ -198,6 +198,8 @@ Public Class SaleOrderMasiveLoad
                     ' A cost that cannot be parsed stays at 0, and every cost-without-VAT figure
                     ' then becomes 0.
                     Double.TryParse(dtProd.Rows(0)("cost").ToString(), costoProducto)
+                Else
+                    Throw New Exception("No existe un producto con el SKU " & skuFila)
                 End If
 
                 Dim precioConIva As Double = 0
@@ -222,7 +224,7 @@ Public Class SaleOrderMasiveLoad
                 Dim costoSinIva As Double = If(costoProducto > 0, costoProducto / 1.16 * cantidad, 0)
 
                 ' Crea el encabezado de la orden de venta
-                Dim soId As String = ModelSales._addSaleOrderHeader(
+                soId = ModelSales._addSaleOrderHeader(
                     0,
                     saleOrderTypeId,
                     1, 1, 1,
@@ -265,6 +267,11 @@ Public Class SaleOrderMasiveLoad
                 exitos += 1
 
             Catch ex As Exception
+                If soId IsNot Nothing Then
+                    Dim cmdBorra As New MySqlCommand("DELETE FROM sale_order_header WHERE sale_order_id = @sale_order_id")
+                    cmdBorra.Parameters.AddWithValue("@sale_order_id", soId)
+                    ModelMain._InsertUpdateData(cmdBorra)
+                End If
                 errores += 1
                 ' This is the 1-based grid row, so the first data row shows as "Fila 1" whatever
                 ' its row number in the spreadsheet.

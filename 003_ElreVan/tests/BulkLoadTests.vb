@@ -132,6 +132,7 @@ Public Class BulkLoadTests
         Assert.Contains("Órdenes creadas: 0", mensajes.Last())
         Assert.Contains("Errores: 1", mensajes.Last())
         Assert.Contains("Fila 1: ", mensajes.Last())
+        Assert.Equal(0, Tabla("SELECT * FROM sale_order_header WHERE reference_order_number = @p0", ref).Rows.Count)
         Assert.Equal(0, Tabla("SELECT d.* FROM sale_order_detail d JOIN sale_order_header h USING (sale_order_id) WHERE h.reference_order_number = @p0", ref).Rows.Count)
     End Sub
 

@@ -1,4 +1,6 @@
+Imports System.IO
 Imports System.Windows.Forms
+Imports MerchantBLLWPF.Modelos
 Imports Newtonsoft.Json.Linq
 
 ' Almacen > Salidas > Salidas (WarehouseDeliveryOrderList): the actions that talk to Mercado Libre and to the EBOX
@@ -110,5 +112,38 @@ Public Class SalidasMarketplaceTests
         Assert.Equal("False|neutral|OTHER_MY_RESPONSIBILITY|Cliente desiste", String.Join("|", {"fulfilled", "rating", "reason", "message"}.Select(Function(k) feedback(k).ToString)))
         ' The listing shows the product's stock.
         Assert.Equal("4", JObject.Parse(Recorded("response_str", "ML Stock", "MLC1400011"))("available_quantity").ToString)
+    End Sub
+
+    <Fact>
+    Public Sub StatusSyncWritesTheOrderItLooksUp()
+        Dim mercadoLibre As New mdlMercadoLibre
+        Dim shipment As New clsShipmentMercadoLibre With {.mode = "me2", .tracking_method = "Fedex", .status = "shipped", .tracking_number = "FXS1"}
+        Dim number = 9000000000L + Now.Ticks Mod 100000000L
+        Const insert = "INSERT INTO sale_order_header (customer_id, user_id, carrier_id, payment_id, reference_order_number, shipping_id_number) VALUES (27, 1, 1, 1, @p0, @p1); SELECT LAST_INSERT_ID()"
+        ' Found by its shipment, under another order number.
+        Dim found = CInt(Ui.Scalar(insert, "P" & number, number))
+        Assert.Equal(1, mercadoLibre.ActualizaEstatus(New clsPedidoMercadoLibre With {.id = number + 1, .status = "paid", .shipping = New clsEnvioPedidoMercadoLibre With {.id = number}}, shipment))
+        Assert.Equal("shipped|FXS1|Fedex", Header(found, "shipping_status, tracking_number, shipment_provider"))
+        ' With no tracking of its own, another order's label is no tracking for it.
+        found = CInt(Ui.Scalar(insert, number + 2, number + 2))
+        Assert.Equal(1, mercadoLibre.ActualizaEstatus2(New clsPedidoMercadoLibre2 With {.id = number + 2, .status = "paid", .shipping = New clsEnvioPedidoMercadoLibre With {.id = number + 2}}, shipment))
+        Assert.Equal("shipped|FXS1|Fedex", Header(found, "shipping_status, tracking_number, shipment_provider"))
+    End Sub
+
+    <Fact>
+    Public Sub LabelsAreSavedOnlyAsMercadoLibreHandsThemOut()
+        Dim guias = Path.Combine(Configuration.ConfigurationManager.AppSettings("ExportFolder"), "guias")
+        ' A refused label request saves and returns no label.
+        Dim mercadoLibre As New mdlMercadoLibre
+        mercadoLibre.Login()
+        File.Delete(Path.Combine(guias, "refused.pdf"))
+        Assert.Equal("0", mercadoLibre.GetLabelPDF(49999999, "refused"))
+        Assert.False(File.Exists(Path.Combine(guias, "refused.pdf")))
+        ' A thermal label's anchor line is stamped, not repeated.
+        Directory.CreateDirectory(Path.Combine(guias, "stamped"))
+        File.WriteAllText(Path.Combine(guias, "stamped", "Etiqueta de envio.txt"), "^XA" & vbCrLf & "^FX CUSTOM_DATA" & vbCrLf & "^XZ" & vbCrLf)
+        Dim zpl = ModelWarehouse._getMLLabelZPL("stamped", 0, 0, "", 27, 14001, "S14-A", 2)
+        Assert.Equal(2, zpl.Split({"^FX CUSTOM_DATA"}, StringSplitOptions.None).Length)
+        Assert.Contains("^FDqty:2^FS", zpl)
     End Sub
 End Class

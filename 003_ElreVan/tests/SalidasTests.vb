@@ -303,4 +303,14 @@ Public Class SalidasTests
         Assert.Equal({"12017 En ruta de entrega", "12018 En camino", "12019 NULL", "12020 On FedEx vehicle for delivery", "12021 EN_RUTA", "12022 Entregado"},
                      statuses.Rows.Cast(Of DataRow)().Select(Function(r) r(0) & " " & r(1)))
     End Sub
+
+    <Fact>
+    Public Sub KitAndLocationLookupsTakeTheirFallbacks()
+        ' A component with no average cost takes its last invoiced amount.
+        Ui.Scalar("INSERT INTO purchase_order_detail (purchase_order_id, product_id, purchase_order_status_id, purchase_type, invoice_amount) VALUES (12003, 12005, 2, 1, 950.5)")
+        Dim components = ModelWarehouse._getKitItems(12003).Tables(0)
+        Assert.Equal(950.5D, CDec(components.Select("product_id = 12005")(0)("product_avg_cost")))
+        ' A null quantity asks for no stock.
+        Assert.Equal("A-12-01", ModelWarehouse._getLocationIdbyName("A-12-01", DBNull.Value).Tables(0).Rows(0)("location_name").ToString())
+    End Sub
 End Class

@@ -145,7 +145,7 @@ Public Class AtributosResponse
     Public Property DocumentType As DocumentType
 
     <JsonProperty("client")>
-    Public Property Client As Client
+    Public Property Client As Cliente
 
     <JsonProperty("office")>
     Public Property Office As Office
